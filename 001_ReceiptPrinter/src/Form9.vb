@@ -1,0 +1,121 @@
+Public Class Form9
+    Public _selectedTypeIndex As Short
+    Public _savedFormatIndex As Short
+    Public _savedSecondaryIndex As Short
+    Public _isDataTypeLocked As Boolean
+    Private Sub Form3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        TextFormatCombo.SelectedIndex = 0
+        NumberFormatCombo.SelectedIndex = 0
+        CurrencyFormatCombo.SelectedIndex = 0
+        DateFormatCombo.SelectedIndex = 0
+        BooleanFormatCombo.SelectedIndex = 0
+        Call setcbv()
+        ' All format combos share one position, since only one is visible at a time.
+        NumberFormatCombo.Top = TextFormatCombo.Top
+        CurrencyFormatCombo.Top = TextFormatCombo.Top
+        DateFormatCombo.Top = TextFormatCombo.Top
+        BooleanFormatCombo.Top = TextFormatCombo.Top
+        ' The digit-unit controls take the decimal-places spot, as number and currency never show
+        ' together.
+        HighestDigitLabel.Location = DecimalPlacesLabel.Location
+        DigitUnitCombo.Location = DecimalPlacesUpDown.Location
+        ' Defaults to 万 unless a saved currency setting overrides it.
+        DigitUnitCombo.SelectedIndex = 1
+        ' Setting the index raises SelectedIndexChanged, which shows only that type's controls; a
+        ' value outside 0–4 throws.
+        ListBox1.SelectedIndex = _selectedTypeIndex
+        If _isDataTypeLocked Then
+            ListBox1.Enabled = False
+        End If ' 如果该项目以存在 只可修改 
+
+        ' Restores the saved choices after the defaults above; a secondary value outside the
+        ' up-down's range or the unit list throws.
+        Call setlsa(_selectedTypeIndex, _savedFormatIndex, _savedSecondaryIndex)
+
+    End Sub
+    Private Sub setcbv()
+        TextFormatCombo.Visible = False
+        NumberFormatCombo.Visible = False
+        CurrencyFormatCombo.Visible = False
+        DateFormatCombo.Visible = False
+        BooleanFormatCombo.Visible = False
+        DecimalPlacesLabel.Visible = False
+        DecimalPlacesUpDown.Visible = False
+        HighestDigitLabel.Visible = False
+        DigitUnitCombo.Visible = False
+    End Sub
+
+    Private Sub ListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox1.SelectedIndexChanged
+
+        Call setcbv()
+        Select Case ListBox1.SelectedIndex
+            Case 0
+                TextFormatCombo.Visible = True
+            Case 1
+                NumberFormatCombo.Visible = True
+                DecimalPlacesLabel.Visible = True
+                DecimalPlacesUpDown.Visible = True
+            Case 2
+                CurrencyFormatCombo.Visible = True
+                HighestDigitLabel.Visible = True
+                DigitUnitCombo.Visible = True
+            Case 3
+                DateFormatCombo.Visible = True
+            Case 4
+                BooleanFormatCombo.Visible = True
+        End Select
+
+    End Sub
+
+    Private Sub setlsa(ByVal k1 As Short, ByVal k2 As Short, ByVal xxs As Short)
+        Select Case k1
+            Case 0
+                TextFormatCombo.SelectedIndex = k2
+            Case 1
+                NumberFormatCombo.SelectedIndex = k2
+                DecimalPlacesUpDown.Value = xxs
+            Case 2
+                CurrencyFormatCombo.SelectedIndex = k2
+                DigitUnitCombo.SelectedIndex = xxs
+            Case 3
+                DateFormatCombo.SelectedIndex = k2
+            Case 4
+                BooleanFormatCombo.SelectedIndex = k2
+        End Select
+    End Sub
+
+    Private Sub Lan1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveButton.Click
+        ' The title becomes "ok" only on Save, so a Cancel close leaves the original title and the
+        ' fields unchanged.
+        Me.Text = "ok"
+        _selectedTypeIndex = Me.ListBox1.SelectedIndex
+        ' Reset so text, date and yes/no types return 0 as the secondary value.
+        _savedSecondaryIndex = 0
+        Select Case _selectedTypeIndex
+            Case 0
+                _savedFormatIndex = TextFormatCombo.SelectedIndex
+            Case 1
+                _savedFormatIndex = NumberFormatCombo.SelectedIndex
+                _savedSecondaryIndex = DecimalPlacesUpDown.Value
+
+            Case 2
+                _savedFormatIndex = CurrencyFormatCombo.SelectedIndex
+                _savedSecondaryIndex = DigitUnitCombo.SelectedIndex
+
+            Case 3
+                _savedFormatIndex = DateFormatCombo.SelectedIndex
+
+            Case 4
+                _savedFormatIndex = BooleanFormatCombo.SelectedIndex
+
+        End Select
+        Me.Text = "ok"
+        Me.Close()
+    End Sub
+
+    Private Sub Lan2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton.Click
+
+        Me.Close()
+
+    End Sub
+End Class

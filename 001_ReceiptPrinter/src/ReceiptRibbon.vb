@@ -1,0 +1,146 @@
+Imports System.Drawing.Graphics
+Imports Microsoft.Office.Tools.Ribbon
+Imports Microsoft.Office.Interop.Excel
+
+Public Class ReceiptRibbon
+
+    ''' <summary>
+    ''' The Handles clause picks the button, not the method name. This runs for NewTemplateButton,
+    ''' and Button3_Click_1 is the one for Button3.
+    ''' </summary>
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles NewTemplateButton.Click
+        Dim pr As New TemplateDesignerForm()
+        pr.ShowDialog()
+
+    End Sub
+
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles EditTemplateButton.Click
+        ' Nothing means there are no saved templates, so the picker is never shown empty.
+        If ReceiptData.ListReceiptNames() Is Nothing Then
+            MsgBox("您还没有票据票据，请点新增票据。", 64, "小菜鸟票据软件")
+            Exit Sub
+        End If
+        Dim pnm As New Form3()
+
+        pnm.ShowDialog()
+
+        ' An empty name, which Nothing also equals here, opens no designer.
+        If pnm.SelectedName <> "" Then
+            Dim pr As New TemplateDesignerForm()
+            ' Set before ShowDialog, because the modal call returns only after the designer
+            ' closes.
+            pr._templateName = pnm.SelectedName
+            pr.ShowDialog()
+        End If
+
+
+    End Sub
+
+    Private Sub bn1_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles PrintButton.Click
+        If prmenu.Templates Is Nothing Then
+            MsgBox("提示：您没有票据模板。", 64, "小菜鸟票据软件")
+            Exit Sub
+        End If
+        ' The menu opens at the mouse's screen position at the time of the click.
+        prmenu.rtmenu.Show(System.Windows.Forms.Cursor.Position.X, System.Windows.Forms.Cursor.Position.Y)
+
+
+    End Sub
+
+    Private Sub Button16_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs)
+        TestProperties()
+    End Sub
+
+    Private Sub Button17_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs)
+        MsgBox(ReadDocumentProperty("Project Name"))
+    End Sub
+
+    Private Sub TestProperties()
+        '***********************************************************************
+        ' TestProperties Subroutine
+        '***********************************************************************
+        Const PROPERTY_NAME As String = "Project Name"
+        Const PROPERTY_VALUE As String = "White Papers"
+
+        ' References the custom properties of the active workbook
+        Dim workBook As Microsoft.Office.Core.DocumentProperties = _
+            Globals.ThisAddIn.Application.ActiveWorkbook. _
+            CustomDocumentProperties
+
+        ' Check if document property exists. Delete if it does.
+        If ReadDocumentProperty(PROPERTY_NAME) <> Nothing Then
+            ' The old property is deleted first so that Add can recreate it under the same name
+            ' with the new value.
+            workBook(PROPERTY_NAME).Delete()
+        End If
+
+        ' Create new document property
+        workBook.Add(PROPERTY_NAME, False, _
+            Microsoft.Office.Core.MsoDocProperties.msoPropertyTypeString, PROPERTY_VALUE)
+
+    End Sub
+
+    Private Function ReadDocumentProperty(ByVal propertyName As String) As String
+        '***********************************************************************
+        ' ReadDocumentProperty Function
+        '***********************************************************************
+        Dim workBook As Microsoft.Office.Core.DocumentProperties = _
+                    Globals.ThisAddIn.Application.ActiveWorkbook. _
+                    CustomDocumentProperties
+
+        For Each customDocumentProperty As Microsoft.Office.Core.DocumentProperty In workBook
+            If customDocumentProperty.Name = propertyName Then
+                ' Any property type is returned as text.
+                Return customDocumentProperty.Value.ToString()
+            End If
+        Next
+        ' Callers test the result with <> Nothing, which in VB also matches an empty string, so an
+        ' existing property with an empty value reads the same as a missing one.
+        Return Nothing
+    End Function
+
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs)
+        ' Without this flag the activation form is shown instead.
+        If (LicenseState.adtf) Then
+            Dim adtf As New Form13
+            adtf.ShowDialog()
+        Else
+            Dim ad As New ActivationForm
+            ad.ShowDialog()
+            ' A form shown with ShowDialog is hidden rather than disposed on close, so it is
+            ' released here.
+            ad.Dispose()
+        End If
+    End Sub
+
+    Private Sub adm_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs)
+        If (LicenseState.adtf) Then
+            Dim fu As New Form5
+            fu.ShowDialog()
+        Else
+            Dim ad As New ActivationForm
+            ad.ShowDialog()
+            ad.Dispose()
+        End If
+    End Sub
+
+    Private Sub xz_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles DownloadButton.Click
+        System.Diagnostics.Process.Start("http://receipt-tool.example/mb.aspx")
+    End Sub
+
+    Private Sub hlp_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles AboutButton.Click
+        Dim hl As New Form8
+        hl.ShowDialog()
+        hl.Dispose()
+
+    End Sub
+
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles Button2.Click
+        System.Diagnostics.Process.Start("http://receipt-tool.example/dzpr.aspx")
+    End Sub
+
+    Private Sub Button3_Click_1(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles Button3.Click
+        System.Diagnostics.Process.Start("http://receipt-tool.example/help/xclsy.aspx")
+
+    End Sub
+End Class

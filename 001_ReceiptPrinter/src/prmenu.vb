@@ -1,0 +1,368 @@
+Imports System.Xml
+
+Module prmenu
+    Public Templates() As BillTemplate
+    Public Structure BillTemplate
+        Public Fields() As FieldDefinition
+        Public TemplateName As String
+        Public PageWidth As Single
+        Public PageHeight As Single
+        Public ScaleToFit As Short
+        Public ShowHeader As Boolean
+        Public ShowDate As Boolean
+        Public DateImageName As String
+        Public HasBackground As Boolean
+        Public BackgroundImage As Bitmap '打印说明图片
+        Public ZoomRatio As Single
+        Public Spacing As Single  '页面顶部位置/每页之间的空白
+        Public lodt As Boolean
+        Public lotop As Single
+        Public loleft As Single
+        Public lowidth As Single
+        Public loheight As Single
+        Public LogoFileName As String
+        Public lobm As Bitmap
+        Public HeaderGrid As GridLayout
+        Public TitleCells() As GridControl.GridCell
+        Public ClientCells() As GridControl.GridCell
+        Public Section1Cells() As GridControl.GridCell
+        Public Section2Cells() As GridControl.GridCell
+
+    End Structure
+    Public Structure FieldDefinition
+        Public name As String
+        Public txt As String
+        Public GroupName As String
+        Public GroupHeader As String
+        Public GroupHeight As Integer
+        Public LeftMargin As Short
+        Public RightMargin As Short
+        Public LineSpacing As Short
+        Public font As Font
+        Public TextFormat As StringFormat
+        Public ForeColor As System.Drawing.Color
+        Public top As Single
+        Public left As Single
+        Public width As Single
+        Public height As Single
+        Public Gap As Single
+        Public MaxLines As Short
+        Public Caption As String
+    End Structure
+    Public Structure GridLayout
+        Public IsVisible As Boolean
+        Public BorderWidth As Short
+        Public InnerBorderWidth As Short
+        Public RowCount As Short
+        Public ColumnCount As Short
+        Public HasTopLine As Boolean
+        Public LineHeight As Single
+
+        '第一段说明
+        Public HasLine1 As Boolean
+        Public Line1Height As Single
+        Public Line1Cells As Short
+
+        '第二段说明
+        Public HasLine2 As Boolean
+        Public Line2Height As Single
+        Public Line2Cells As Short
+
+        '表格位置信息
+        Public Top As Single
+        Public Left As Single
+        Public Width As Single
+        Public height As Single
+    End Structure
+    Public rtmenu As New ContextMenuStrip
+    Public Sub setbjmenu()
+        Dim bjntemp() As String
+        If DataSheetExists() = False Then
+            Erase Templates
+            Exit Sub
+        End If
+
+        bjntemp = ListReceiptNames() '获取标签名称
+        rtmenu.Items.Clear()
+        Templates = bjxml()
+
+        If Templates Is Nothing Then Exit Sub
+
+        For Each tmep In bjntemp
+            rtmenu.Items.Add(tmep)
+            AddHandler rtmenu.Items(rtmenu.Items.Count - 1).Click, AddressOf ComMouseClickedk '增加事件
+        Next
+    End Sub
+    Private Sub ComMouseClickedk(sender As Object, e As EventArgs)
+        Dim s As PrintForm = New PrintForm
+        s.BillName = CType(sender, System.Windows.Forms.ToolStripMenuItem).Text
+        s.ShowDialog()
+    End Sub
+    Private Function bjxml() As BillTemplate()
+        ReDim Templates(0)
+        Try
+            Dim wstemp As Microsoft.Office.Interop.Excel.Worksheet = app.Worksheets("#$小菜鸟票据打印数据<请不要修改和删除它>#$")
+            Dim i As Integer
+            Dim tj As Integer = Val(ReadSheetCell(wstemp, 2, 2).ToString) - 1
+
+            If tj < 0 Then Return Nothing
+
+            ReDim Templates(tj)
+
+            Dim bjtemp As String
+            For i = 1 To tj + 1
+                bjtemp = ""
+                For j = 2 To 10000
+                    If ReadSheetCell(wstemp, i + 2, j).ToString = "" Then Exit For
+                    bjtemp &= ReadSheetCell(wstemp, i + 2, j).ToString
+                Next
+                Templates(i - 1) = rexmlbh(decrypt(bjtemp))
+            Next
+
+        Catch ex As Exception
+            MsgBox("错误：读取票据模板时出现错误。" & vbCrLf & "详情：" & ex.ToString & vbCrLf & "错误号：0X10001", MsgBoxStyle.Critical, "小菜鸟票据软件")
+            Erase Templates
+        End Try
+        Return Templates
+    End Function
+
+    Private Function rebha(ByVal xml As String) As String
+        Try
+            Dim xml1 As XmlDocument = New XmlDocument
+            xml1.Load(New System.IO.StringReader(xml))
+
+            Dim xnode As XmlNode = xml1.SelectSingleNode("pbzpr")
+            Dim xnode1 As XmlNode = xnode.SelectSingleNode("bj")
+            Dim xeleme As XmlElement = xnode1
+            Return xeleme.GetAttribute("bnm")
+        Catch ex As Exception
+            Return ""
+        End Try
+    End Function
+
+    Private Function rexmlbh(ByVal xml As String) As BillTemplate
+        Dim pabh As BillTemplate = New BillTemplate
+        Try
+            Dim bjbh As String
+            Dim xml1 As XmlDocument = New XmlDocument
+            xml1.Load(New System.IO.StringReader(xml))
+            Dim xnode As XmlNode = xml1.SelectSingleNode("pbzpr")
+            Dim xchild As XmlNode
+            Dim xeleme As XmlElement
+
+            Dim xnode1 As XmlNode = xnode.SelectSingleNode("bh")
+            xeleme = xnode1
+            bjbh = xeleme.GetAttribute("var")
+            bjbh = xeleme.GetAttribute("dh")
+
+            xnode1 = xnode.SelectSingleNode("bj")
+
+            xeleme = xnode1
+            pabh.TemplateName = xeleme.GetAttribute("bnm")
+            pabh.PageWidth = Val(xeleme.GetAttribute("ww"))
+            pabh.PageHeight = Val(xeleme.GetAttribute("hh"))
+            pabh.ScaleToFit = FlagToBool(xeleme.GetAttribute("fs"))
+            pabh.ShowHeader = FlagToBool(xeleme.GetAttribute("ft"))
+            pabh.HasBackground = FlagToBool(xeleme.GetAttribute("bmtf"))
+            pabh.ZoomRatio = Val(xeleme.GetAttribute("zbj"))
+            pabh.Spacing = Val(xeleme.GetAttribute("sbj"))
+
+
+            '获取页面打印说明相关信息
+            If pabh.HasBackground Then
+                pabh.BackgroundImage = LoadBackgroundImage(xeleme.GetAttribute("bm"))
+                pabh.DateImageName = xeleme.GetAttribute("bm")
+                pabh.ShowDate = FlagToBool(xeleme.GetAttribute("dt"))
+            End If
+
+            '读取LOGO信息
+            pabh.lodt = FlagToBool(xeleme.GetAttribute("lodt"))
+            pabh.lotop = Val(xeleme.GetAttribute("lotop"))
+            pabh.loleft = Val(xeleme.GetAttribute("loleft"))
+            pabh.lowidth = Val(xeleme.GetAttribute("lowidth"))
+            pabh.loheight = Val(xeleme.GetAttribute("loheight"))
+            pabh.LogoFileName = xeleme.GetAttribute("lobm")
+            If Not pabh.LogoFileName = "" And pabh.lodt = True Then
+                pabh.lobm = LoadBackgroundImage(pabh.LogoFileName)
+            End If
+
+
+            xnode1 = xnode.SelectSingleNode("kjs")
+            Dim xint As Short = -1
+
+            For Each xchild In xnode1.ChildNodes
+                xint += 1
+                xeleme = xchild
+                Dim phm As FieldDefinition = New FieldDefinition
+                phm.name = xeleme.GetAttribute("name")
+                Dim a As Font = New FontConverter().ConvertFromString(xeleme.GetAttribute("font"))
+                phm.font = a
+                phm.ForeColor = Color.FromArgb(Val(xeleme.GetAttribute("color")))
+                phm.Gap = Val(xeleme.GetAttribute("bg"))
+                phm.txt = xeleme.GetAttribute("txt")
+                phm.MaxLines = Val(xeleme.GetAttribute("ms"))
+                phm.Caption = xeleme.GetAttribute("nm")
+                phm.GroupName = xeleme.GetAttribute("gnm")
+                phm.GroupHeader = xeleme.GetAttribute("ghs")
+                phm.GroupHeight = Val(xeleme.GetAttribute("gh"))
+                phm.LeftMargin = Val(xeleme.GetAttribute("ls"))
+                phm.RightMargin = Val(xeleme.GetAttribute("xs"))
+                phm.LineSpacing = Val(xeleme.GetAttribute("lsa"))
+                phm.top = Val(xeleme.GetAttribute("top"))
+                phm.left = Val(xeleme.GetAttribute("left"))
+                phm.width = Val(xeleme.GetAttribute("width"))
+                phm.height = Val(xeleme.GetAttribute("height"))
+                phm.TextFormat = ToStringFormat(xeleme.GetAttribute("df"))
+                ReDim Preserve pabh.Fields(xint)
+                pabh.Fields(xint) = phm
+            Next
+
+            '读取表格相关属性
+            xnode1 = xnode.SelectSingleNode("tab")
+            xeleme = xnode1
+            Dim tf As Boolean = FlagToBool(xeleme.GetAttribute("tf"))
+
+            pabh.HeaderGrid.BorderWidth = Val(xeleme.GetAttribute("bg"))
+            pabh.HeaderGrid.InnerBorderWidth = Val(xeleme.GetAttribute("bgi"))
+            pabh.HeaderGrid.RowCount = Val(xeleme.GetAttribute("zl"))
+            pabh.HeaderGrid.ColumnCount = Val(xeleme.GetAttribute("zh"))
+            pabh.HeaderGrid.HasTopLine = FlagToBool(xeleme.GetAttribute("tsl"))
+            pabh.HeaderGrid.LineHeight = Val(xeleme.GetAttribute("slh"))
+            '第一段说明参数
+            pabh.HeaderGrid.HasLine1 = FlagToBool(xeleme.GetAttribute("tsj1"))
+            pabh.HeaderGrid.Line1Height = Val(xeleme.GetAttribute("sth1"))
+            pabh.HeaderGrid.Line1Cells = Val(xeleme.GetAttribute("sths1"))
+
+
+            '第二段说明参数
+            pabh.HeaderGrid.HasLine2 = FlagToBool(xeleme.GetAttribute("tsj2"))
+            pabh.HeaderGrid.Line2Height = Val(xeleme.GetAttribute("sth2"))
+            pabh.HeaderGrid.Line2Cells = Val(xeleme.GetAttribute("sths2"))
+
+            '表格位置信息
+            pabh.HeaderGrid.Top = Val(xeleme.GetAttribute("top"))
+            pabh.HeaderGrid.Left = Val(xeleme.GetAttribute("left"))
+            pabh.HeaderGrid.Width = Val(xeleme.GetAttribute("width"))
+            pabh.HeaderGrid.height = Val(xeleme.GetAttribute("height"))
+
+            pabh.HeaderGrid.IsVisible = tf
+
+            Dim btte(pabh.HeaderGrid.RowCount) As GridControl.GridCell
+            Dim ctte(pabh.HeaderGrid.RowCount) As GridControl.GridCell
+            Dim s1tte(pabh.HeaderGrid.Line1Cells) As GridControl.GridCell
+            Dim s2tte(pabh.HeaderGrid.Line2Cells) As GridControl.GridCell
+
+
+            '获取标题的先关描述信息
+            xnode1 = xnode.SelectSingleNode("bq")
+
+            Dim bgint As Short = 0
+            For Each xchild In xnode1.ChildNodes
+                xeleme = xchild
+                btte(bgint).name = xeleme.GetAttribute("name")
+                btte(bgint).txt = xeleme.GetAttribute("txt")
+
+                btte(bgint).KeyName = xeleme.GetAttribute("nm")
+                btte(bgint).BoundName = xeleme.GetAttribute("gnm")
+                btte(bgint).BoundIndex = xeleme.GetAttribute("gh")
+                btte(bgint).BoundSource = xeleme.GetAttribute("ghs")
+                btte(bgint).TextFormat = ToStringFormat(xeleme.GetAttribute("df"))
+                btte(bgint).ContentKind = Val(xeleme.GetAttribute("ls"))
+                btte(bgint).CharCount = Val(xeleme.GetAttribute("xs"))
+                btte(bgint).ContentSubKind = Val(xeleme.GetAttribute("lsa"))
+                btte(bgint).Width = Val(xeleme.GetAttribute("ww"))
+
+                Dim a As Font = New FontConverter().ConvertFromString(xeleme.GetAttribute("font"))
+                btte(bgint).font = a
+                btte(bgint).forecolor = Color.FromArgb(Val(xeleme.GetAttribute("color")))
+                bgint = bgint + 1
+
+            Next
+
+
+            xnode1 = xnode.SelectSingleNode("cl")
+
+            bgint = 0
+            For Each xchild In xnode1.ChildNodes
+                xeleme = xchild
+                ctte(bgint).name = xeleme.GetAttribute("name")
+                ctte(bgint).txt = xeleme.GetAttribute("txt")
+                ctte(bgint).KeyName = xeleme.GetAttribute("nm")
+                ctte(bgint).BoundName = xeleme.GetAttribute("gnm")
+                ctte(bgint).BoundIndex = xeleme.GetAttribute("gh")
+                ctte(bgint).BoundSource = xeleme.GetAttribute("ghs")
+                ctte(bgint).TextFormat = ToStringFormat(xeleme.GetAttribute("df"))
+                ctte(bgint).ContentKind = Val(xeleme.GetAttribute("ls"))
+                ctte(bgint).CharCount = Val(xeleme.GetAttribute("xs"))
+                ctte(bgint).ContentSubKind = Val(xeleme.GetAttribute("lsa"))
+                ctte(bgint).Width = Val(xeleme.GetAttribute("ww"))
+
+                Dim a As Font = New FontConverter().ConvertFromString(xeleme.GetAttribute("font"))
+                ctte(bgint).font = a
+                ctte(bgint).forecolor = Color.FromArgb(Val(xeleme.GetAttribute("color")))
+                bgint = bgint + 1
+            Next
+
+            xnode1 = xnode.SelectSingleNode("sj1")
+
+            bgint = 0
+            For Each xchild In xnode1.ChildNodes
+                xeleme = xchild
+                s1tte(bgint).name = xeleme.GetAttribute("name")
+                s1tte(bgint).txt = xeleme.GetAttribute("txt")
+                s1tte(bgint).KeyName = xeleme.GetAttribute("nm")
+                s1tte(bgint).BoundName = xeleme.GetAttribute("gnm")
+                s1tte(bgint).BoundIndex = xeleme.GetAttribute("gh")
+                s1tte(bgint).BoundSource = xeleme.GetAttribute("ghs")
+                s1tte(bgint).TextFormat = ToStringFormat(xeleme.GetAttribute("df"))
+                s1tte(bgint).ContentKind = Val(xeleme.GetAttribute("ls"))
+                s1tte(bgint).CharCount = Val(xeleme.GetAttribute("xs"))
+                s1tte(bgint).ContentSubKind = Val(xeleme.GetAttribute("lsa"))
+                s1tte(bgint).Width = Val(xeleme.GetAttribute("ww"))
+
+                Dim a As Font = New FontConverter().ConvertFromString(xeleme.GetAttribute("font"))
+                s1tte(bgint).font = a
+                s1tte(bgint).forecolor = Color.FromArgb(Val(xeleme.GetAttribute("color")))
+                bgint = bgint + 1
+            Next
+
+            xnode1 = xnode.SelectSingleNode("sj2")
+
+            bgint = 0
+            For Each xchild In xnode1.ChildNodes
+                xeleme = xchild
+                s2tte(bgint).name = xeleme.GetAttribute("name")
+                s2tte(bgint).txt = xeleme.GetAttribute("txt")
+                s2tte(bgint).KeyName = xeleme.GetAttribute("nm")
+                s2tte(bgint).BoundName = xeleme.GetAttribute("gnm")
+                s2tte(bgint).BoundIndex = xeleme.GetAttribute("gh")
+                s2tte(bgint).BoundSource = xeleme.GetAttribute("ghs")
+                s2tte(bgint).TextFormat = ToStringFormat(xeleme.GetAttribute("df"))
+                s2tte(bgint).ContentKind = Val(xeleme.GetAttribute("ls"))
+                s2tte(bgint).CharCount = Val(xeleme.GetAttribute("xs"))
+                s2tte(bgint).ContentSubKind = Val(xeleme.GetAttribute("lsa"))
+                s2tte(bgint).Width = Val(xeleme.GetAttribute("ww"))
+
+                Dim a As Font = New FontConverter().ConvertFromString(xeleme.GetAttribute("font"))
+                s2tte(bgint).font = a
+                s2tte(bgint).forecolor = Color.FromArgb(Val(xeleme.GetAttribute("color")))
+                bgint = bgint + 1
+            Next
+
+            pabh.TitleCells = btte
+            pabh.ClientCells = ctte
+            pabh.Section1Cells = s1tte
+            pabh.Section2Cells = s2tte
+
+            xnode1 = xnode.SelectSingleNode("bgs")
+            For Each xchild In xnode.ChildNodes
+                xeleme = xchild
+            Next
+
+            Return pabh
+        Catch ex As Exception
+            Return pabh
+        End Try
+
+    End Function
+End Module
