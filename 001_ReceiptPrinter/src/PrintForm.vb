@@ -404,14 +404,14 @@ Public Class PrintForm
     End Function
 
     Private Function rhs() As Short
-        If CShort(p1.HeaderGrid.vl) = fssa Then Return 1
+        If CShort(p1.HeaderGrid.IsVisible) = fssa Then Return 1
 
         ' Rows per page is the grid rows minus the title and sub rows. 8 rows with a title and sub
         ' row 1 give 6.
         rhs = p1.HeaderGrid.RowCount
-        If p1.HeaderGrid.HasTitleRow = True Then rhs -= 1
-        If p1.HeaderGrid.HasSubRow2 = True Then rhs -= 1
-        If p1.HeaderGrid.HasSubRow1 = True Then rhs -= 1
+        If p1.HeaderGrid.HasTopLine = True Then rhs -= 1
+        If p1.HeaderGrid.HasLine2 = True Then rhs -= 1
+        If p1.HeaderGrid.HasLine1 = True Then rhs -= 1
     End Function
     ''' <summary>
     ''' This is the height of one data row. Example: grid height 60, title 10 and sub row 1 of 8
@@ -419,9 +419,9 @@ Public Class PrintForm
     ''' </summary>
     Private Function rhh() As Single
         rhh = p1.HeaderGrid.height
-        If p1.HeaderGrid.HasTitleRow = True Then rhh -= p1.HeaderGrid.TitleRowHeight
-        If p1.HeaderGrid.HasSubRow1 = True Then rhh -= p1.HeaderGrid.SubRow1Height
-        If p1.HeaderGrid.HasSubRow2 = True Then rhh -= p1.HeaderGrid.SubRow2Height
+        If p1.HeaderGrid.HasTopLine = True Then rhh -= p1.HeaderGrid.LineHeight
+        If p1.HeaderGrid.HasLine1 = True Then rhh -= p1.HeaderGrid.Line1Height
+        If p1.HeaderGrid.HasLine2 = True Then rhh -= p1.HeaderGrid.Line2Height
         rhh = rhh / rhs()
 
     End Function
@@ -452,7 +452,7 @@ Public Class PrintForm
     End Function
 
     Private Sub prtxt(ByVal g As Graphics)
-        If p1.HeaderGrid.vl = False Then Exit Sub
+        If p1.HeaderGrid.IsVisible = False Then Exit Sub
 
         gbx(g)
         Dim zh As Short
@@ -461,8 +461,8 @@ Public Class PrintForm
         Dim width, height As Single
         Dim i2, i As Short
 
-        height = p1.HeaderGrid.TitleRowHeight
-        If p1.HeaderGrid.HasTitleRow = True Then
+        height = p1.HeaderGrid.LineHeight
+        If p1.HeaderGrid.HasTopLine = True Then
             For i = 0 To p1.TitleCells.Length - 1
                 rf = New RectangleF(left, top, p1.TitleCells(i).Width, height)
                 rf = rff(rf)
@@ -477,7 +477,7 @@ Public Class PrintForm
         i2 = rhs()
         height = rhh()
         top = 0
-        If p1.HeaderGrid.HasTitleRow = True Then top = p1.HeaderGrid.TitleRowHeight
+        If p1.HeaderGrid.HasTopLine = True Then top = p1.HeaderGrid.LineHeight
 
         For zh = 1 To i2
             left = 0
@@ -492,13 +492,13 @@ Public Class PrintForm
             Next
             top += height
         Next
-        If p1.HeaderGrid.HasSubRow1 = True Then
+        If p1.HeaderGrid.HasLine1 = True Then
             left = 0
             ' Sub rows are placed from the bottom of the grid, with sub row 1 above sub row 2 when
             ' both exist.
-            top = p1.HeaderGrid.height - p1.HeaderGrid.SubRow1Height
-            height = p1.HeaderGrid.SubRow1Height
-            If p1.HeaderGrid.HasSubRow2 = True Then top = top - p1.HeaderGrid.SubRow2Height
+            top = p1.HeaderGrid.height - p1.HeaderGrid.Line1Height
+            height = p1.HeaderGrid.Line1Height
+            If p1.HeaderGrid.HasLine2 = True Then top = top - p1.HeaderGrid.Line2Height
             For i = 0 To p1.Section1Cells.Length - 1
                 rf = New RectangleF(left, top, p1.Section1Cells(i).Width, height)
                 rf = rff(rf)
@@ -508,10 +508,10 @@ Public Class PrintForm
                 left += p1.Section1Cells(i).Width
             Next
         End If
-        If p1.HeaderGrid.HasSubRow2 = True Then
+        If p1.HeaderGrid.HasLine2 = True Then
             left = 0
-            top = p1.HeaderGrid.height - p1.HeaderGrid.SubRow2Height
-            height = p1.HeaderGrid.SubRow2Height
+            top = p1.HeaderGrid.height - p1.HeaderGrid.Line2Height
+            height = p1.HeaderGrid.Line2Height
             For i = 0 To p1.Section2Cells.Length - 1
                 rf = New RectangleF(left, top, p1.Section2Cells(i).Width, height)
                 rf = rff(rf)
@@ -530,7 +530,7 @@ Public Class PrintForm
         rfA(0) = rf
 
         Dim p As Pen
-        Select Case p1.HeaderGrid.bg
+        Select Case p1.HeaderGrid.BorderWidth
             Case 1
                 p = New Pen(Color.Black, 0.1)
 
@@ -549,7 +549,7 @@ Public Class PrintForm
         Dim p As New Pen(Color.Black, 0.1)
         ' Vertical dividers are drawn only for LineStyle 1. gbsb draws the section lines for any
         ' nonzero style, but the data-row lines only for style 1.
-        If Not p1.HeaderGrid.LineStyle = 1 Then Exit Sub
+        If Not p1.HeaderGrid.InnerBorderWidth = 1 Then Exit Sub
         Dim ps, pb As PointF
         Dim rf As RectangleF
 
@@ -557,8 +557,8 @@ Public Class PrintForm
         Dim z As Single
         Dim lf As Single
         z = p1.HeaderGrid.height
-        If p1.HeaderGrid.HasSubRow1 = True Then z = z - p1.HeaderGrid.SubRow1Height
-        If p1.HeaderGrid.HasSubRow2 = True Then z = z - p1.HeaderGrid.SubRow2Height
+        If p1.HeaderGrid.HasLine1 = True Then z = z - p1.HeaderGrid.Line1Height
+        If p1.HeaderGrid.HasLine2 = True Then z = z - p1.HeaderGrid.Line2Height
         lf = 0
         ' n columns have n − 1 inner dividers. The outer edges come from the box drawn in gbx.
         For i = 0 To p1.HeaderGrid.ColumnCount - 2
@@ -569,21 +569,21 @@ Public Class PrintForm
             g.DrawLine(p, rf.Left, rf.Top, rf.Width, rf.Height)
         Next
         Dim tp, xp As Single
-        If p1.HeaderGrid.HasSubRow1 = True Then
+        If p1.HeaderGrid.HasLine1 = True Then
             lf = 0
-            tp = z + p1.HeaderGrid.SubRow1Height
-            For i = 0 To p1.HeaderGrid.SubRow1Columns - 2
+            tp = z + p1.HeaderGrid.Line1Height
+            For i = 0 To p1.HeaderGrid.Line1Cells - 2
                 lf = lf + p1.Section1Cells(i).Width
                 rf = New RectangleF(lf, z, lf, tp)
                 rf = rff2(rf)
                 g.DrawLine(p, rf.Left, rf.Top, rf.Width, rf.Height)
             Next
         End If
-        If p1.HeaderGrid.HasSubRow2 = True Then
+        If p1.HeaderGrid.HasLine2 = True Then
             lf = 0
             z = tp
-            tp = z + p1.HeaderGrid.SubRow2Height
-            For i = 0 To p1.HeaderGrid.SubRow2Columns - 2
+            tp = z + p1.HeaderGrid.Line2Height
+            For i = 0 To p1.HeaderGrid.Line2Cells - 2
                 lf = lf + p1.Section2Cells(i).Width
                 rf = New RectangleF(lf, z, lf, tp)
                 rf = rff2(rf)
@@ -592,14 +592,14 @@ Public Class PrintForm
         End If
     End Sub
     Private Sub gbsb(ByVal g As Graphics)
-        If p1.HeaderGrid.LineStyle = 0 Then Exit Sub
+        If p1.HeaderGrid.InnerBorderWidth = 0 Then Exit Sub
         Dim p As New Pen(Color.Black, 0.1)
         Dim rf As RectangleF
         Dim z As Single
         Dim lzh As Short
         z = 0
-        If p1.HeaderGrid.HasTitleRow = True Then
-            z = p1.HeaderGrid.TitleRowHeight
+        If p1.HeaderGrid.HasTopLine = True Then
+            z = p1.HeaderGrid.LineHeight
             rf = New RectangleF(0, z, p1.HeaderGrid.Width, z)
             rf = rff2(rf)
             g.DrawLine(p, rf.Left, rf.Top, rf.Width, rf.Height)
@@ -610,9 +610,9 @@ Public Class PrintForm
             z = z + lx
             rf = New RectangleF(0, z, p1.HeaderGrid.Width, z)
             rf = rff2(rf)
-            If p1.HeaderGrid.LineStyle = 1 Then g.DrawLine(p, rf.Left, rf.Top, rf.Width, rf.Height)
+            If p1.HeaderGrid.InnerBorderWidth = 1 Then g.DrawLine(p, rf.Left, rf.Top, rf.Width, rf.Height)
         Next
-        If p1.HeaderGrid.HasSubRow1 = True Then
+        If p1.HeaderGrid.HasLine1 = True Then
             ' After the loop, z is at the top of the last data row. Adding one row height reaches
             ' the top of sub row 1.
             z = z + lx
@@ -621,8 +621,8 @@ Public Class PrintForm
             g.DrawLine(p, rf.Left, rf.Top, rf.Width, rf.Height)
 
         End If
-        If p1.HeaderGrid.HasSubRow2 = True Then
-            z = z + p1.HeaderGrid.SubRow1Height
+        If p1.HeaderGrid.HasLine2 = True Then
+            z = z + p1.HeaderGrid.Line1Height
             rf = New RectangleF(0, z, p1.HeaderGrid.Width, z)
             rf = rff2(rf)
             g.DrawLine(p, rf.Left, rf.Top, rf.Width, rf.Height)

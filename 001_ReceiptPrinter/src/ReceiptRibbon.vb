@@ -99,31 +99,6 @@ Public Class ReceiptRibbon
         Return Nothing
     End Function
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs)
-        ' Without this flag the activation form is shown instead.
-        If (LicenseState.adtf) Then
-            Dim adtf As New Form13
-            adtf.ShowDialog()
-        Else
-            Dim ad As New ActivationForm
-            ad.ShowDialog()
-            ' A form shown with ShowDialog is hidden rather than disposed on close, so it is
-            ' released here.
-            ad.Dispose()
-        End If
-    End Sub
-
-    Private Sub adm_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs)
-        If (LicenseState.adtf) Then
-            Dim fu As New Form5
-            fu.ShowDialog()
-        Else
-            Dim ad As New ActivationForm
-            ad.ShowDialog()
-            ad.Dispose()
-        End If
-    End Sub
-
     Private Sub xz_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles DownloadButton.Click
         System.Diagnostics.Process.Start("http://receipt-tool.example/mb.aspx")
     End Sub

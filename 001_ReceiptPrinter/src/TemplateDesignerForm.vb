@@ -1395,11 +1395,11 @@ Public Class TemplateDesignerForm
 
     Private Sub ToolStripButton9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton9.Click
         Dim f As New Form12
-        f.LogoToggle.Checked = Lgk.Visible
+        f.EnableLogoCheck.Checked = Lgk.Visible
         f.LogoBitmap = Lgk.BackgroundImage
         f.ShowDialog()
         If f.Text = "" Then
-            Lgk.Visible = f.LogoToggle.Checked
+            Lgk.Visible = f.EnableLogoCheck.Checked
             Lgk.BackgroundImage = f.LogoBitmap
         End If
 

@@ -138,4 +138,7 @@ Namespace Global.App.AdService
             End Get
         End Property
     End Class
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1590.0")>  _
+    Public Delegate Sub adCompletedEventHandler(ByVal sender As Object, ByVal e As adCompletedEventArgs)
+
 End Namespace

@@ -321,4 +321,10 @@ Namespace Global.Remote.Update
             End Get
         End Property
     End Class
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1590.0")>  _
+    Public Delegate Sub upCompletedEventHandler(ByVal sender As Object, ByVal e As upCompletedEventArgs)
+
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1590.0")>  _
+    Public Delegate Sub updcnCompletedEventHandler(ByVal sender As Object, ByVal e As updcnCompletedEventArgs)
+
 End Namespace

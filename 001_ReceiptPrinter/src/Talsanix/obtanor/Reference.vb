@@ -439,4 +439,19 @@ Namespace Global.Talsanix.obtanor
             End Get
         End Property
     End Class
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1590.0")>  _
+    Public Delegate Sub codeCompletedEventHandler(ByVal sender As Object, ByVal e As codeCompletedEventArgs)
+
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1590.0")>  _
+    Public Delegate Sub adCompletedEventHandler(ByVal sender As Object, ByVal e As adCompletedEventArgs)
+
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1590.0")>  _
+    Public Delegate Sub adnCompletedEventHandler(ByVal sender As Object, ByVal e As adnCompletedEventArgs)
+
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1590.0")>  _
+    Public Delegate Sub rtfCompletedEventHandler(ByVal sender As Object, ByVal e As rtfCompletedEventArgs)
+
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1590.0")>  _
+    Public Delegate Sub rdaCompletedEventHandler(ByVal sender As Object, ByVal e As rdaCompletedEventArgs)
+
 End Namespace
