@@ -19,12 +19,11 @@ Public Class Form1
         If form.Text = "ok" And form.FileName <> "" Then
             BackgroundFileName = form.FileName
             HasBackgroundFile = True
-            ' Size and bitmap change only when scaling to the image; otherwise the entered size
-            ' stays.
+            BackgroundImage = form.PageBitmap
+            ' The size changes only when scaling to the image; otherwise the entered size stays.
             If form.ScaleToImage Then
                 WidthBox.Text = form.WidthCm.ToString
                 HeightBox.Text = form.HeightCm.ToString
-                BackgroundImage = form.PageBitmap
             End If
         End If
         form.Dispose()

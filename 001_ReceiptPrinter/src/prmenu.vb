@@ -224,8 +224,8 @@ Module prmenu
 
             pabh.HeaderGrid.BorderWidth = Val(xeleme.GetAttribute("bg"))
             pabh.HeaderGrid.InnerBorderWidth = Val(xeleme.GetAttribute("bgi"))
-            pabh.HeaderGrid.RowCount = Val(xeleme.GetAttribute("zl"))
-            pabh.HeaderGrid.ColumnCount = Val(xeleme.GetAttribute("zh"))
+            pabh.HeaderGrid.RowCount = Val(xeleme.GetAttribute("zh"))
+            pabh.HeaderGrid.ColumnCount = Val(xeleme.GetAttribute("zl"))
             pabh.HeaderGrid.HasTopLine = FlagToBool(xeleme.GetAttribute("tsl"))
             pabh.HeaderGrid.LineHeight = Val(xeleme.GetAttribute("slh"))
             '第一段说明参数
@@ -247,8 +247,8 @@ Module prmenu
 
             pabh.HeaderGrid.IsVisible = tf
 
-            Dim btte(pabh.HeaderGrid.RowCount) As GridControl.GridCell
-            Dim ctte(pabh.HeaderGrid.RowCount) As GridControl.GridCell
+            Dim btte(pabh.HeaderGrid.ColumnCount) As GridControl.GridCell
+            Dim ctte(pabh.HeaderGrid.ColumnCount) As GridControl.GridCell
             Dim s1tte(pabh.HeaderGrid.Line1Cells) As GridControl.GridCell
             Dim s2tte(pabh.HeaderGrid.Line2Cells) As GridControl.GridCell
 

@@ -5,7 +5,6 @@ using System.Collections;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Linq;
-using System.Windows.Forms;
 using Microsoft.Office.Core;
 
 namespace Microsoft.Office.Interop.Excel
@@ -273,7 +272,7 @@ namespace Microsoft.Office.Interop.Excel
         internal Bitmap Picture { get; }
 
         /// <summary>Puts the picture on the clipboard.</summary>
-        public void Copy() => Clipboard.SetImage(Picture);
+        public void Copy() => PictureClipboard.Copy(Picture);
 
         public void Delete() => owner.Remove(this);
     }

@@ -42,7 +42,7 @@ Module Book
     ''' </summary>
     Function Answering(ByVal action As Action, Optional ByVal answer As Action(Of Form) = Nothing) As List(Of String)
         Dim said As New List(Of String)
-        Dim seen As New HashSet(Of Form)
+        Dim seen As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
@@ -54,7 +54,7 @@ Module Book
                                    ElseIf answer Is Nothing Then
                                        f.Close()
                                    Else
-                                       answer(f)
+                                       f.BeginInvoke(answer, f)
                                    End If
                                Next
                            End Sub
@@ -67,4 +67,18 @@ Module Book
         End Try
         Return said
     End Function
+
+    ''' <summary>
+    ''' Clicks a control as the mouse does (the forms' rounded buttons are plain controls).
+    ''' </summary>
+    Sub Click(ByVal c As Control)
+        Raise(c, "OnClick", EventArgs.Empty)
+    End Sub
+
+    ''' <summary>
+    ''' Raises one of a control's events as Windows Forms does, through its On... method.
+    ''' </summary>
+    Sub Raise(ByVal c As Control, ByVal onEvent As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(onEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
+    End Sub
 End Module
