@@ -895,12 +895,13 @@ Public Class TemplateDesignerForm
                 node0.SetAttribute("xs", dz1.CharCount.ToString)
                 node0.SetAttribute("lsa", dz1.ContentSubKind.ToString)
                 node0.SetAttribute("ww", dz1.Width * MmPerPixelX / Module1.ScaleY.ToString)
-                If Not dz1.font Is Nothing Then
-                    ncvt = New FontConverter
-                    Dim nf As New Font(dz1.font.FontFamily, dz1.font.Size / Module1.ScaleY, dz1.font.Style)
-                    snctr = ncvt.ConvertToString(nf) '字体
-                    node0.SetAttribute("font", snctr)
+                If dz1.font Is Nothing Then
+                    dz1.font = mfont
                 End If
+                ncvt = New FontConverter
+                Dim nf As New Font(dz1.font.FontFamily, dz1.font.Size / Module1.ScaleY, dz1.font.Style)
+                snctr = ncvt.ConvertToString(nf) '字体
+                node0.SetAttribute("font", snctr)
 
                 node0.SetAttribute("color", dz1.forecolor.ToArgb.ToString)
                 elem.AppendChild(node0)
@@ -1130,10 +1131,10 @@ Public Class TemplateDesignerForm
             bgk.Width = Val(elem.GetAttribute("width")) / MmPerPixelX * ScaleY
             bgk.Height = Val(elem.GetAttribute("height")) / MmPerPixelX * ScaleY
 
-            Dim btt(bgk.ColumnCount) As GridControl.GridCell
-            Dim clt(bgk.ColumnCount) As GridControl.GridCell
-            Dim sj1t(bgk.SubRow1Columns) As GridControl.GridCell
-            Dim sj2t(bgk.SubRow2Columns) As GridControl.GridCell
+            Dim btt(bgk.ColumnCount - 1) As GridControl.GridCell
+            Dim clt(bgk.ColumnCount - 1) As GridControl.GridCell
+            Dim sj1t(bgk.SubRow1Columns - 1) As GridControl.GridCell
+            Dim sj2t(bgk.SubRow2Columns - 1) As GridControl.GridCell
             '标签
             nodec = xmlnode.SelectSingleNode("bq") ''标签部分
             Dim kz As Short = 0

@@ -247,10 +247,10 @@ Module prmenu
 
             pabh.HeaderGrid.IsVisible = tf
 
-            Dim btte(pabh.HeaderGrid.ColumnCount) As GridControl.GridCell
-            Dim ctte(pabh.HeaderGrid.ColumnCount) As GridControl.GridCell
-            Dim s1tte(pabh.HeaderGrid.Line1Cells) As GridControl.GridCell
-            Dim s2tte(pabh.HeaderGrid.Line2Cells) As GridControl.GridCell
+            Dim btte(pabh.HeaderGrid.ColumnCount - 1) As GridControl.GridCell
+            Dim ctte(pabh.HeaderGrid.ColumnCount - 1) As GridControl.GridCell
+            Dim s1tte(pabh.HeaderGrid.Line1Cells - 1) As GridControl.GridCell
+            Dim s2tte(pabh.HeaderGrid.Line2Cells - 1) As GridControl.GridCell
 
 
             '获取标题的先关描述信息

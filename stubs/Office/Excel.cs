@@ -27,7 +27,12 @@ namespace Microsoft.Office.Interop.Excel
     {
         Range selection;
 
-        public Application() { ActiveWorkbook = new Workbook(this); }
+        public Application()
+        {
+            ActiveWorkbook = new Workbook(this);
+            PageUnitText.Install();
+            PreviewController.Install();
+        }
 
         public event AppEvents_WindowActivateEventHandler WindowActivate;
         public event AppEvents_SheetSelectionChangeEventHandler SheetSelectionChange;

@@ -37,6 +37,21 @@ Module Book
     End Function
 
     ''' <summary>
+    ''' The add-in on a workbook of 7 rows under a header (name, qty, price, date), with
+    ''' rows 2 to 8 selected.
+    ''' </summary>
+    Function SelectRows() As Excel.Application
+        Dim rows As New List(Of Object())
+        rows.Add({"name", "qty", "price", "date"})
+        For i As Integer = 1 To 7
+            rows.Add({"item" & i, CDbl(i), i * 1.5, "2024-01-0" & i})
+        Next
+        Dim app = Fresh(rows.ToArray())
+        Excel.Range.Of(app.ActiveSheet, 2, 1, 8, 4).Select()
+        Return app
+    End Function
+
+    ''' <summary>
     ''' Runs the action; each dialog it opens is handed to answer (which closes it), and the
     ''' message boxes' texts are returned.
     ''' </summary>

@@ -1,0 +1,67 @@
+Imports System.Drawing.Printing
+
+''' <summary>
+''' Printing a saved template from the selected rows through PrintForm.
+''' </summary>
+Public Class PrintTests
+    Inherits AddInTest
+
+    ''' <summary>
+    ''' A template with a page number field and a table whose first column lists column A,
+    ''' saved through the designer; the table prints 4 rows a page.
+    ''' </summary>
+    Private Shared Sub SaveTemplate()
+        Dim d As New TemplateDesignerForm
+        d.Show()
+        d.ToolStripButton7.PerformClick()
+        Dim page = d.Canvas.ImagePanel.Controls.OfType(Of ResizableControl)().Single()
+        page.GroupName = "页码       如打印第1页共几页"
+        page.Bounds = New Rectangle(400, 10, 200, 30)
+        Dim grid = d.Canvas.ImagePanel.Controls.OfType(Of GridControl)().Single()
+        Dim cells = grid.ContentCells
+        cells(0).BoundName = "A列"
+        cells(0).BoundSource = "表格行填充 在表格内容中行数递增填充"
+        grid.ContentCells = cells
+        Application.DoEvents() 'the grid fills in its cells' colours as it paints
+        d.ToolStripButton1.PerformClick()
+        Answering(AddressOf d.Close)
+    End Sub
+
+    ''' <summary>
+    ''' The dark pixels of a band of a preview page, from top to bottom (mm), across the page.
+    ''' </summary>
+    Private Shared Function Band(ByVal page As Image, ByVal top As Single, ByVal bottom As Single) As String
+        Dim b = DirectCast(page, Bitmap)
+        Dim perMm = 100 / 25.4 'preview pages are drawn at 100 dots an inch
+        Dim s As New System.Text.StringBuilder
+        For y As Integer = CInt(top * perMm) To CInt(bottom * perMm)
+            For x As Integer = 0 To b.Width - 1
+                s.Append(If(b.GetPixel(x, y).GetBrightness() < 0.5, "#", "."))
+            Next
+        Next
+        Return s.ToString
+    End Function
+
+    <Fact>
+    Sub EachPageShowsItsOwnRowsAndPageNumber()
+        SelectRows()
+        SaveTemplate()
+        Dim t = prmenu.Templates(0)
+        Dim pageField = t.Fields(0)
+        Dim pages As New PreviewPrintController
+        Dim p As New PrintForm With {.BillName = "票据1"}
+        p.Show()
+        p.PrintDocument.PrintController = pages
+        Click(p.PrintButton)
+        Dim shots = pages.GetPreviewPageInfo()
+        Assert.Equal(2, shots.Length)
+        Dim numbers = shots.Select(Function(s) Band(s.Image, pageField.top, pageField.top + pageField.height)).ToList()
+        Dim firstRows = shots.Select(Function(s) Band(s.Image, t.HeaderGrid.Top + t.HeaderGrid.LineHeight, t.HeaderGrid.Top + t.HeaderGrid.LineHeight + 5)).ToList()
+        Assert.Contains("#", numbers(0))
+        Assert.NotEqual(numbers(0), numbers(1))
+        Assert.Contains("#", firstRows(1))
+        Assert.NotEqual(firstRows(0), firstRows(1))
+        Assert.True(p.BillPrinted)
+        Assert.True(p.IsDisposed)
+    End Sub
+End Class
