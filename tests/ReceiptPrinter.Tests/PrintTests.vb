@@ -64,4 +64,31 @@ Public Class PrintTests
         Assert.True(p.BillPrinted)
         Assert.True(p.IsDisposed)
     End Sub
+
+    <Fact>
+    Sub ThePrintTestOfTheDesignerKeepsTheMarginsPrintedWith()
+        SelectRows()
+        Dim d As New TemplateDesignerForm
+        d.Show()
+        d.ToolStripButton7.PerformClick()
+        Answering(AddressOf d.ToolStripButton6.PerformClick,
+                  Sub(f)
+                      Dim p = DirectCast(f, PrintForm)
+                      p.LeftMarginBox.Value = 2
+                      p.TopMarginBox.Value = 1.5D
+                      p.PrintDocument.PrintController = New PreviewPrintController
+                      Click(p.PrintButton)
+                  End Sub)
+        Assert.Equal({2.0!, 1.5!}, {d.Canvas.ZeroOffset, d.Canvas.ScrollOffset})
+        Assert.Equal({"票据1"}, prmenu.rtmenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
+        d.Dispose()
+    End Sub
+
+    <Fact>
+    Sub TheMarginPictureOpensWithItsPicture()
+        Dim f As New Form4
+        f.Show()
+        Assert.NotNull(f.PictureBox1.Image)
+        f.Dispose()
+    End Sub
 End Class
