@@ -117,7 +117,7 @@ namespace upd {
             Stream url1 = null;
             FileStream fnm1 = null;
             try {
-                string ydir = Path.GetFullPath(Application.StartupPath + @"\uphl116").TrimEnd('\\') + @"\";
+                string ydir = Path.GetFullPath(Application.StartupPath + @"\uphl116").TrimEnd(Path.DirectorySeparatorChar) + Path.DirectorySeparatorChar;
                 string yfn1 = Path.GetFullPath(Application.StartupPath + @"\uphl116\" + fnm);
                 if (!yfn1.StartsWith(ydir, StringComparison.OrdinalIgnoreCase) || yfn1.Length <= ydir.Length) {
                     return false;

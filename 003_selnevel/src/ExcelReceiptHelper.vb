@@ -18,7 +18,7 @@ Module ExcelReceiptHelper
     Public Const ProtectionHashSeed As String = "#$pbz23wjpr#$"
     Public DefaultPageRows As Integer = 4
 
-    Public err As New ErrorInfo
+    Public err As New ErrorNotifier
 
     Public Structure RowSpan
         Dim FirstRow As Integer
@@ -354,7 +354,7 @@ Module ExcelReceiptHelper
             sh.Protect(SheetPassword)
             Return True
         Catch ex As Exception
-            err.err = "建议数据时出现错误：错误号0x00601。" & vbCr & ex.ToString
+            err.ErrorMessage = "建议数据时出现错误：错误号0x00601。" & vbCr & ex.ToString
             Return False
         End Try
     End Function
@@ -365,7 +365,7 @@ Module ExcelReceiptHelper
         Try
             xsh = app.Worksheets(SheetName)
         Catch ex As Exception
-            err.err = "读取票据数据时出现错误：错误号0x00602。" & vbCr & ex.ToString
+            err.ErrorMessage = "读取票据数据时出现错误：错误号0x00602。" & vbCr & ex.ToString
             Return False
         End Try
         xsh.Unprotect(SheetPassword)
@@ -386,12 +386,12 @@ Module ExcelReceiptHelper
                 End If
             Next
             If vs = False Then
-                err.err = "保存票据数据时出现错误：错误号0x00603。" & vbCr & "找不到原有的票据。"
+                err.ErrorMessage = "保存票据数据时出现错误：错误号0x00603。" & vbCr & "找不到原有的票据。"
                 Return False
             End If
             xsh.Protect(SheetPassword)
         Catch ex As Exception
-            err.err = "保存票据数据时出现错误：错误号0x00604。" & vbCr & ex.ToString
+            err.ErrorMessage = "保存票据数据时出现错误：错误号0x00604。" & vbCr & ex.ToString
             Return False
         End Try
         xsh.Protect(SheetPassword)
@@ -411,14 +411,14 @@ Module ExcelReceiptHelper
                 xsh.Cells(2, 2) = "0"
                 xsh.Protect(SheetPassword)
             Catch ex As Exception
-                err.err = "建立票据数据时出现错误：错误号0x00605。" & vbCr & ex.ToString
+                err.ErrorMessage = "建立票据数据时出现错误：错误号0x00605。" & vbCr & ex.ToString
                 Return False
             End Try
         Else
             Try
                 xsh = app.Worksheets(SheetName)
             Catch ex As Exception
-                err.err = "读取票据数据时出现错误：错误号0x00606。" & vbCr & ex.ToString
+                err.ErrorMessage = "读取票据数据时出现错误：错误号0x00606。" & vbCr & ex.ToString
                 Return False
             End Try
         End If
@@ -434,7 +434,7 @@ Module ExcelReceiptHelper
                 asi += 32000
             Next
         Catch ex As Exception
-            err.err = "新建票据数据时出现错误：错误号0x00607。" & vbCr & ex.ToString
+            err.ErrorMessage = "新建票据数据时出现错误：错误号0x00607。" & vbCr & ex.ToString
             Return False
         End Try
         xsh.Protect(SheetPassword)
@@ -492,7 +492,7 @@ Module ExcelReceiptHelper
             Next
             Return js
         Catch ex As Exception
-            err.err = "读取票据数据时出现错误：错误号0x00610。" & vbCr & ex.ToString
+            err.ErrorMessage = "读取票据数据时出现错误：错误号0x00610。" & vbCr & ex.ToString
         End Try
         Return Nothing
     End Function
@@ -520,9 +520,9 @@ Module ExcelReceiptHelper
                 End If
             Next
         Catch ex As Exception
-            err.err = "读取票据底图时出现错误：错误号0x00611。" & vbCr & ex.ToString
+            err.ErrorMessage = "读取票据底图时出现错误：错误号0x00611。" & vbCr & ex.ToString
         End Try
-        err.err = "读取票据底图时出现错误：错误号0x00612。" & vbCr & "找不到票据底图"
+        err.ErrorMessage = "读取票据底图时出现错误：错误号0x00612。" & vbCr & "找不到票据底图"
 
         Return Nothing
     End Function

@@ -31,12 +31,12 @@ Partial Class Form1
         Me.Label3 = New System.Windows.Forms.Label()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.Label1 = New System.Windows.Forms.Label()
-        Me.FontButton = New StyledButton()
-        Me.BackgroundButton = New StyledButton()
-        Me.SaveButton = New StyledButton()
-        Me.ExitButton = New StyledButton()
-        Me.HeightTextBox = New StyledTextBox()
-        Me.WidthTextBox = New StyledTextBox()
+        Me.FontButton = New RoundedButton()
+        Me.BackgroundButton = New RoundedButton()
+        Me.SaveButton = New RoundedButton()
+        Me.ExitButton = New RoundedButton()
+        Me.HeightTextBox = New NumericTextBox()
+        Me.WidthTextBox = New NumericTextBox()
         Me.NameTextBox = New System.Windows.Forms.TextBox()
         Me.FontLabel = New System.Windows.Forms.Label()
         Me.HeaderPrintCheckBox = New System.Windows.Forms.CheckBox()
@@ -141,8 +141,8 @@ Partial Class Form1
         Me.FontButton.Name = "FontButton"
         Me.FontButton.Size = New System.Drawing.Size(128, 23)
         Me.FontButton.TabIndex = 58
-        Me.FontButton.txt = "设置默认票据打印字体"
-        Me.FontButton.txt1 = ""
+        Me.FontButton.Caption = "设置默认票据打印字体"
+        Me.FontButton.SubCaption = ""
         '
         'BackgroundButton
         '
@@ -150,8 +150,8 @@ Partial Class Form1
         Me.BackgroundButton.Name = "BackgroundButton"
         Me.BackgroundButton.Size = New System.Drawing.Size(89, 23)
         Me.BackgroundButton.TabIndex = 57
-        Me.BackgroundButton.txt = "设置票据底图"
-        Me.BackgroundButton.txt1 = ""
+        Me.BackgroundButton.Caption = "设置票据底图"
+        Me.BackgroundButton.SubCaption = ""
         '
         'SaveButton
         '
@@ -159,8 +159,8 @@ Partial Class Form1
         Me.SaveButton.Name = "SaveButton"
         Me.SaveButton.Size = New System.Drawing.Size(72, 31)
         Me.SaveButton.TabIndex = 55
-        Me.SaveButton.txt = "保存"
-        Me.SaveButton.txt1 = ""
+        Me.SaveButton.Caption = "保存"
+        Me.SaveButton.SubCaption = ""
         '
         'ExitButton
         '
@@ -168,15 +168,15 @@ Partial Class Form1
         Me.ExitButton.Name = "ExitButton"
         Me.ExitButton.Size = New System.Drawing.Size(72, 31)
         Me.ExitButton.TabIndex = 55
-        Me.ExitButton.txt = "退出"
-        Me.ExitButton.txt1 = ""
+        Me.ExitButton.Caption = "退出"
+        Me.ExitButton.SubCaption = ""
         '
         'HeightTextBox
         '
         Me.HeightTextBox.Location = New System.Drawing.Point(159, 145)
         Me.HeightTextBox.Name = "HeightTextBox"
         Me.HeightTextBox.Size = New System.Drawing.Size(128, 21)
-        Me.HeightTextBox.ss = 2
+        Me.HeightTextBox.NumericMode = 2
         Me.HeightTextBox.TabIndex = 54
         '
         'WidthTextBox
@@ -184,7 +184,7 @@ Partial Class Form1
         Me.WidthTextBox.Location = New System.Drawing.Point(159, 115)
         Me.WidthTextBox.Name = "WidthTextBox"
         Me.WidthTextBox.Size = New System.Drawing.Size(128, 21)
-        Me.WidthTextBox.ss = 2
+        Me.WidthTextBox.NumericMode = 2
         Me.WidthTextBox.TabIndex = 60
         '
         'NameTextBox
@@ -257,13 +257,13 @@ Partial Class Form1
     Friend WithEvents Label5 As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents HeightTextBox As StyledTextBox
-    Friend WithEvents ExitButton As StyledButton
-    Friend WithEvents SaveButton As StyledButton
+    Friend WithEvents HeightTextBox As NumericTextBox
+    Friend WithEvents ExitButton As RoundedButton
+    Friend WithEvents SaveButton As RoundedButton
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents BackgroundButton As StyledButton
-    Friend WithEvents FontButton As StyledButton
-    Friend WithEvents WidthTextBox As StyledTextBox
+    Friend WithEvents BackgroundButton As RoundedButton
+    Friend WithEvents FontButton As RoundedButton
+    Friend WithEvents WidthTextBox As NumericTextBox
     Friend WithEvents NameTextBox As System.Windows.Forms.TextBox
     Friend WithEvents FontLabel As System.Windows.Forms.Label
     Friend WithEvents HeaderPrintCheckBox As System.Windows.Forms.CheckBox

@@ -15,15 +15,15 @@ Public Class Form1
     Private Sub Lan3_Load(sender As Object, e As EventArgs) Handles BackgroundButton.Click
         Dim qq As New Form7
         qq.ShowDialog()
-        If qq.Text = "ok" And qq.fn <> "" Then
-            BackgroundFileName = qq.fn
+        If qq.Text = "ok" And qq.FileName <> "" Then
+            BackgroundFileName = qq.FileName
             HasBackgroundFile = True
-            ' Without wh, only the file name is taken from Form7. The size boxes and bitmap stay
+            ' Without ScaleToImage, only the file name is taken from Form7. The size boxes and bitmap stay
             ' as they were.
-            If qq.wh Then
-                WidthTextBox.Text = qq.ww.ToString
-                HeightTextBox.Text = qq.hh.ToString
-                BackgroundBitmap = qq.bm
+            If qq.ScaleToImage Then
+                WidthTextBox.Text = qq.WidthCm.ToString
+                HeightTextBox.Text = qq.HeightCm.ToString
+                BackgroundBitmap = qq.PageBitmap
             End If
         End If
         qq.Dispose()

@@ -26,7 +26,7 @@ Partial Public Class ReceiptRibbon
     End Sub
     Private Sub rym()
 
-        Dim clas As New ym.DataSyncClient
+        Dim clas As New App.AdService.AdServiceClient
         clas.ad(ExcelReceiptHelper.GetMachineCodeHash())
     End Sub
     Private Sub setmenu1()
@@ -100,7 +100,7 @@ Partial Public Class ReceiptRibbon
             Case "bn1"
                 prmenu.rtmenu.Show(Cursor.Position.X, Cursor.Position.Y)
             Case "adbj"
-                Dim frm As New ReceiptEditForm
+                Dim frm As New TemplateDesignerForm
 
                 frm.ShowDialog()
                 frm.Dispose()
@@ -112,9 +112,9 @@ Partial Public Class ReceiptRibbon
                 Dim frm As New Form3
 
                 frm.ShowDialog()
-                If frm.nm <> "" Then
-                    Dim fm As New ReceiptEditForm
-                    fm.bjnm = frm.nm
+                If frm.SelectedName <> "" Then
+                    Dim fm As New TemplateDesignerForm
+                    fm._templateName = frm.SelectedName
                     fm.ShowDialog()
                 End If
                 frm.Dispose()
@@ -141,7 +141,7 @@ Partial Public Class ReceiptRibbon
 
     Private Sub Application_SheetSelectionChange(ByVal Sh As Object, ByVal Target As Excel.Range)
 
-        If prmenu.bjt Is Nothing Then
+        If prmenu.Templates Is Nothing Then
         Else
             If rxntf() Then
                 prmenu.rtmenu.Show(Cursor.Position.X, Cursor.Position.Y)
@@ -213,16 +213,16 @@ Partial Public Class ReceiptRibbon
         End Try
         If ps1 = False Then
         Else
-            Dim ad As New obtanor.AuthClient
+            Dim ad As New Talsanix.obtanor.SessionClient
             ad.CookieContainer = LoginState.cc
             Dim str As String
-            str = ad.code()
-            Dim sre As obtanor.AuthResult
-            sre = ad.adn(ExcelReceiptHelper.decrypt(nm), sha(ExcelReceiptHelper.decrypt(ps)), ExcelReceiptHelper.GetMachineCodeHash())
-            If sre.err = "" Then
+            str = ad.GetCode()
+            Dim sre As Talsanix.obtanor.AuthResult
+            sre = ad.LoginSimple(ExcelReceiptHelper.decrypt(nm), sha(ExcelReceiptHelper.decrypt(ps)), ExcelReceiptHelper.GetMachineCodeHash())
+            If sre.AuthError = "" Then
                 LoginState.adtf = True
-                vpnm = sre.nm
-                vpda = sre.vip
+                vpnm = sre.UserName
+                vpda = sre.ExpiryDate
             Else
             End If
 
@@ -244,25 +244,25 @@ Partial Public Class ReceiptRibbon
     Private Sub up()
 
         Dim yn As String = refndr() & "\uphl116"
-        Dim sxbh As upc.bbh
-        sxbh = New upc.bbh
+        Dim sxbh As Remote.Update.UpdateInfo
+        sxbh = New Remote.Update.UpdateInfo
         Dim loobbh As VersionInfo
 
         Try
-            Using web As upc.UpdateChecker = New upc.UpdateChecker
-                Dim itst As String = web.up()
-                sxbh = web.updcn()
+            Using web As Remote.Update.UpdateClient = New Remote.Update.UpdateClient
+                Dim itst As String = web.CheckUpdate()
+                sxbh = web.ListUpdates()
 
             End Using
 
         Catch ex As Exception
 
-            sxbh.err = ex.ToString
+            sxbh.UpdateError = ex.ToString
         End Try
 
         loobbh = updcn()
-        If sxbh.err = "" Then
-            If Val(loobbh.Version) < Val(sxbh.bb) Then
+        If sxbh.UpdateError = "" Then
+            If Val(loobbh.Version) < Val(sxbh.Title) Then
                 My.Computer.FileSystem.CreateDirectory(yn)
                 If crxml(sxbh) Then
                     Try
@@ -282,7 +282,7 @@ Partial Public Class ReceiptRibbon
 
         End If
     End Sub
-    Private Function crxml(ByVal sbh As upc.bbh) As Boolean
+    Private Function crxml(ByVal sbh As Remote.Update.UpdateInfo) As Boolean
         Try
             Dim docx As New XmlDocument
             Dim xmlh As String = "<?xml version=""1.0"" encoding=""UTF-8""?><up/>"
@@ -292,17 +292,17 @@ Partial Public Class ReceiptRibbon
 
             Dim es As XmlElement = ele
 
-            es.SetAttribute("bb", sbh.bb)
-            es.SetAttribute("sm", sbh.sm)
+            es.SetAttribute("bb", sbh.Title)
+            es.SetAttribute("sm", sbh.Summary)
 
 
-            For Each b As upc.bbnz In sbh.bbn
+            For Each b As Remote.Update.UpdateFile In sbh.Files
 
 
                 Dim ele5 As XmlElement = docx.CreateElement("cn")
                 ele5.SetAttribute("name", b.name)
                 ele5.SetAttribute("size", b.size)
-                ele5.SetAttribute("bb", b.bb)
+                ele5.SetAttribute("bb", b.Label)
                 ele5.SetAttribute("url", b.url)
                 ele.AppendChild(ele5)
 

@@ -218,8 +218,13 @@ namespace Microsoft.Office.Interop.Excel
 
         public string Text => Convert.ToString(Value);
 
+        /// <summary>The whole rows of this range.</summary>
+        public Range EntireRow => new Range(Worksheet, row1, 1, row2, MaxColumns);
+
+        /// <summary>Like "$A$2:$C$5", "$B$3", or "$2:$5" for whole rows.</summary>
         public string Address(object RowAbsolute = null, object ColumnAbsolute = null, XlReferenceStyle ReferenceStyle = XlReferenceStyle.xlA1)
         {
+            if (col1 == 1 && col2 == MaxColumns) return "$" + row1 + ":$" + row2;
             string first = "$" + ColumnName(col1) + "$" + row1;
             return row1 == row2 && col1 == col2 ? first : first + ":$" + ColumnName(col2) + "$" + row2;
         }

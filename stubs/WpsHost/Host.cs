@@ -124,8 +124,10 @@ namespace WpsHost
         {
             if (filling || grid.SelectedCells.Count == 0) return;
             var cells = grid.SelectedCells.Cast<DataGridViewCell>().ToList();
-            Excel.Range.Of(app.ActiveSheet, cells.Min(c => c.RowIndex) + 1, cells.Min(c => c.ColumnIndex) + 1,
-                cells.Max(c => c.RowIndex) + 1, cells.Max(c => c.ColumnIndex) + 1).Select();
+            var range = Excel.Range.Of(app.ActiveSheet, cells.Min(c => c.RowIndex) + 1, cells.Min(c => c.ColumnIndex) + 1,
+                cells.Max(c => c.RowIndex) + 1, cells.Max(c => c.ColumnIndex) + 1);
+            // Rows picked by their headers are whole rows, as in the spreadsheet.
+            (grid.SelectedRows.Count > 0 ? range.EntireRow : range).Select();
         }
 
         void LoadAddIn(string dll, bool com)

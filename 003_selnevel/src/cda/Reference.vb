@@ -182,4 +182,10 @@ Namespace cda
             End Get
         End Property
     End Class
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1590.0")>  _
+    Public Delegate Sub HelloWorldCompletedEventHandler(ByVal sender As Object, ByVal e As HelloWorldCompletedEventArgs)
+
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1590.0")>  _
+    Public Delegate Sub cdaCompletedEventHandler(ByVal sender As Object, ByVal e As cdaCompletedEventArgs)
+
 End Namespace
