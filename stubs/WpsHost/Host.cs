@@ -212,6 +212,7 @@ namespace WpsHost
             };
             button.Click += (s, e) => click();
             ribbon.Controls.Add(button);
+            Console.WriteLine("button " + name + " " + label + (image == null ? "" : " with image"));
             return button;
         }
 
