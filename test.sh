@@ -5,7 +5,8 @@ set -eo pipefail
 cd "$(dirname "$0")"
 dotnet build ReceiptPrinter.slnx -nologo -v q
 export MONO_IOMAP=all
-runner=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
+# The runner copy in upd.Tests: the updater works in the folder of the program that runs it.
+runner=tests/upd.Tests/bin/Debug/net48/xunit.console.exe
 log=$(mktemp)
 set +e
 mono "$runner" tests/*/bin/Debug/net48/*.Tests.dll -noshadow 2>&1 | tee "$log"
