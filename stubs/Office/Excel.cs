@@ -32,6 +32,7 @@ namespace Microsoft.Office.Interop.Excel
             ActiveWorkbook = new Workbook(this);
             PageUnitText.Install();
             PreviewController.Install();
+            ImageRotation.Install();
         }
 
         public event AppEvents_WindowActivateEventHandler WindowActivate;
