@@ -103,6 +103,22 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
+    Sub TheCdeServiceGreetsAndRefusesTheLicence()
+        Dim cde As New selnevel.cda.ReceiptService
+        Assert.Equal("Hello World", cde.HelloWorld())
+        Assert.Throws(Of SoapException)(Function() cde.cda("用户", "码"))
+        Dim done As New ManualResetEvent(False)
+        Dim answer As String = Nothing
+        AddHandler cde.HelloWorldCompleted, Sub(s, e)
+                                                answer = e.Result
+                                                done.Set()
+                                            End Sub
+        cde.HelloWorldAsync()
+        Assert.True(done.WaitOne(10000))
+        Assert.Equal("Hello World", answer)
+    End Sub
+
+    <Fact>
     Sub TheTrialStaysInForceBehindTheRefusingLicenceServer()
         My.Computer.Registry.CurrentUser.CreateSubKey("bjnmpr").DeleteValue("bjda1", False)
         My.Computer.Registry.CurrentUser.CreateSubKey("bjnmpr").DeleteValue("bjda2", False)
