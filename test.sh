@@ -9,7 +9,7 @@ export MONO_IOMAP=all
 runner=tests/upd.Tests/bin/Debug/net48/xunit.console.exe
 log=$(mktemp)
 set +e
-mono "$runner" tests/*/bin/Debug/net48/*.Tests.dll -noshadow 2>&1 | tee "$log"
+timeout 1200 mono "$runner" tests/*/bin/Debug/net48/*.Tests.dll -noshadow 2>&1 | tee "$log"
 set -e
 # One assembly: "Total: T, Errors: E, Failed: F, Skipped: S"; several: "GRAND TOTAL: T E F S ...".
 read -r total failed skipped < <(grep -E "GRAND TOTAL|Total:" "$log" | tail -1 | sed 's/([^)]*)//g' |

@@ -895,13 +895,12 @@ Public Class TemplateDesignerForm
                 node0.SetAttribute("xs", dz1.CharCount.ToString)
                 node0.SetAttribute("lsa", dz1.ContentSubKind.ToString)
                 node0.SetAttribute("ww", dz1.Width * MmPerPixelX / Module1.ScaleY.ToString)
-                If dz1.font Is Nothing Then
-                    dz1.font = mfont
+                If Not dz1.font Is Nothing Then
+                    ncvt = New FontConverter
+                    Dim nf As New Font(dz1.font.FontFamily, dz1.font.Size / Module1.ScaleY, dz1.font.Style)
+                    snctr = ncvt.ConvertToString(nf) '字体
+                    node0.SetAttribute("font", snctr)
                 End If
-                ncvt = New FontConverter
-                Dim nf As New Font(dz1.font.FontFamily, dz1.font.Size / Module1.ScaleY, dz1.font.Style)
-                snctr = ncvt.ConvertToString(nf) '字体
-                node0.SetAttribute("font", snctr)
 
                 node0.SetAttribute("color", dz1.forecolor.ToArgb.ToString)
                 elem.AppendChild(node0)

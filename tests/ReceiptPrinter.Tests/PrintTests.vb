@@ -71,6 +71,7 @@ Public Class PrintTests
         Dim d As New TemplateDesignerForm
         d.Show()
         d.ToolStripButton7.PerformClick()
+        Application.DoEvents()
         Answering(AddressOf d.ToolStripButton6.PerformClick,
                   Sub(f)
                       Dim p = DirectCast(f, PrintForm)
