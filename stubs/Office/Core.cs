@@ -20,15 +20,12 @@ namespace Microsoft.Office.Core
         internal DocumentProperty(List<DocumentProperty> owner) { this.owner = owner; }
         public string Name { get; internal set; }
         public object Value { get; set; }
-        public MsoDocProperties Type { get; internal set; }
         public void Delete() => owner.Remove(this);
     }
 
     public class DocumentProperties : IEnumerable
     {
         readonly List<DocumentProperty> list = new List<DocumentProperty>();
-
-        public int Count => list.Count;
 
         public DocumentProperty this[object Index] =>
             (Index is string name ? list.FirstOrDefault(p => p.Name == name) : list.ElementAtOrDefault(Convert.ToInt32(Index) - 1))
@@ -37,7 +34,7 @@ namespace Microsoft.Office.Core
         public DocumentProperty Add(string Name, bool LinkToContent, object Type = null, object Value = null, object LinkSource = null)
         {
             if (list.Any(q => q.Name == Name)) throw new ArgumentException("A document property named " + Name + " exists");
-            var p = new DocumentProperty(list) { Name = Name, Type = (MsoDocProperties)Convert.ToInt32(Type ?? 4), Value = Value };
+            var p = new DocumentProperty(list) { Name = Name, Value = Value };
             list.Add(p);
             return p;
         }
@@ -52,7 +49,6 @@ namespace Microsoft.Office.Core
 
     public interface IRibbonUI
     {
-        void Invalidate();
         void InvalidateControl(string ControlID);
     }
 
@@ -94,8 +90,6 @@ namespace Microsoft.Office.Tools.Ribbon
 
     public class RibbonControlEventArgs : EventArgs
     {
-        public RibbonControlEventArgs(RibbonControl control) { Control = control; }
-        public RibbonControl Control { get; }
     }
 
     public class RibbonFactory
@@ -148,7 +142,7 @@ namespace Microsoft.Office.Tools.Ribbon
         public event RibbonControlEventHandler Click;
 
         /// <summary>What the host does when the user clicks the button.</summary>
-        public void PerformClick() => Click?.Invoke(this, new RibbonControlEventArgs(this));
+        public void PerformClick() => Click?.Invoke(this, new RibbonControlEventArgs());
     }
 
     public abstract class RibbonCollectionBase

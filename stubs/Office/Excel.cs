@@ -76,8 +76,6 @@ namespace Microsoft.Office.Interop.Excel
         readonly List<Worksheet> list = new List<Worksheet>();
         internal Sheets(Workbook book) { this.book = book; }
 
-        public int Count => list.Count;
-
         /// <summary>A sheet by its name or its 1-based position.</summary>
         public Worksheet this[object index]
         {
@@ -190,8 +188,6 @@ namespace Microsoft.Office.Interop.Excel
 
         public Worksheet Worksheet { get; }
         public Application Application => Worksheet.Application;
-        public int Row => row1;
-        public int Column => col1;
         internal Range TopLeft => new Range(Worksheet, row1, col1, row1, col1);
 
         /// <summary>A cell of this range, both indexes 1-based; with the column left out, a whole row.</summary>
@@ -216,8 +212,6 @@ namespace Microsoft.Office.Interop.Excel
             get => Worksheet.GetValue(row1, col1);
             set => Worksheet.SetValue(row1, col1, value);
         }
-
-        public string Text => Convert.ToString(Value);
 
         /// <summary>The whole rows of this range.</summary>
         public Range EntireRow => new Range(Worksheet, row1, 1, row2, MaxColumns);
@@ -254,15 +248,13 @@ namespace Microsoft.Office.Interop.Excel
         readonly List<Shape> list = new List<Shape>();
         internal Shapes(Worksheet sheet) { this.sheet = sheet; }
 
-        public int Count => list.Count;
-
         /// <summary>Loads the picture file into a new shape of the sheet.</summary>
         public Shape AddPicture(string Filename, MsoTriState LinkToFile, MsoTriState SaveWithDocument, float Left, float Top, float Width, float Height)
         {
             sheet.CheckWritable();
             Bitmap picture;
             using (var file = new Bitmap(Filename)) picture = new Bitmap(file);
-            var shape = new Shape(list, picture) { Name = "Picture " + (list.Count + 1), Left = Left, Top = Top, Width = Width, Height = Height };
+            var shape = new Shape(list, picture) { Name = "Picture " + (list.Count + 1) };
             list.Add(shape);
             return shape;
         }
@@ -276,10 +268,6 @@ namespace Microsoft.Office.Interop.Excel
         internal Shape(List<Shape> owner, Bitmap picture) { this.owner = owner; Picture = picture; }
 
         public string Name { get; set; }
-        public float Left { get; set; }
-        public float Top { get; set; }
-        public float Width { get; set; }
-        public float Height { get; set; }
         internal Bitmap Picture { get; }
 
         /// <summary>Puts the picture on the clipboard.</summary>
