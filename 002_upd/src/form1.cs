@@ -156,6 +156,7 @@ namespace upd {
         }
 
         private void setup() {
+            this.yfn = Application.StartupPath + @"\uphl116";
             this.Button1.Text = "安装更新";
             this.label1.Text = "安装更新";
             if (!clos()) return;

@@ -33,6 +33,7 @@ namespace Microsoft.Office.Interop.Excel
             PageUnitText.Install();
             PreviewController.Install();
             ImageRotation.Install();
+            WebAddress.Install();
         }
 
         public event AppEvents_WindowActivateEventHandler WindowActivate;

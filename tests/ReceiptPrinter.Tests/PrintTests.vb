@@ -51,12 +51,16 @@ Public Class PrintTests
         Dim pages As New PreviewPrintController
         Dim p As New PrintForm With {.BillName = "票据1"}
         p.Show()
+        p.LeftMarginBox.Value = 0 'not the margins an earlier print saved
+        p.TopMarginBox.Value = 0
         p.PrintDocument.PrintController = pages
         Click(p.PrintButton)
         Dim shots = pages.GetPreviewPageInfo()
         Assert.Equal(2, shots.Length)
         Dim numbers = shots.Select(Function(s) Band(s.Image, pageField.top, pageField.top + pageField.height)).ToList()
-        Dim firstRows = shots.Select(Function(s) Band(s.Image, t.HeaderGrid.Top + t.HeaderGrid.LineHeight, t.HeaderGrid.Top + t.HeaderGrid.LineHeight + 5)).ToList()
+        'the first table row, under the title row (4 rows a page); its text is centred in it
+        Dim rowTop = t.HeaderGrid.Top + t.HeaderGrid.LineHeight
+        Dim firstRows = shots.Select(Function(s) Band(s.Image, rowTop, rowTop + (t.HeaderGrid.height - t.HeaderGrid.LineHeight) / 4)).ToList()
         Assert.Contains("#", numbers(0))
         Assert.NotEqual(numbers(0), numbers(1))
         Assert.Contains("#", firstRows(1))

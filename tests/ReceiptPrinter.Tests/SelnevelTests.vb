@@ -137,4 +137,21 @@ Public Class SelnevelTests
         Assert.Equal({"您还没有票据票据，请点新增票据。"}, said)
         Assert.Equal({"TemplateDesignerForm 新增票据模板—票据1", "Form8 关于小菜鸟票据软件"}, opened)
     End Sub
+
+    <Fact>
+    Sub TheWebPageButtonsHandTheirAddressesToTheBrowser()
+        Dim opened = Path.Combine(install, "opened")
+        Dim browser = Path.Combine(install, "browser")
+        File.WriteAllText(browser, "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & opened & """" & vbLf)
+        Process.Start("chmod", "+x """ & browser & """").WaitForExit()
+        Environment.SetEnvironmentVariable("BROWSER", browser)
+        Dim ribbon As Microsoft.Office.Tools.Ribbon.RibbonBase = New ThisAddIn(Fresh()).Startup()
+        ribbon.Tabs(0).Groups.SelectMany(Function(g) g.Items).OfType(Of Microsoft.Office.Tools.Ribbon.RibbonButton).First(Function(b) b.Label = "下载模板").PerformClick()
+        Call New selnevel.ReceiptRibbon().GetRibbonOnAction(New Control With {.Id = "add"})
+        For i As Integer = 1 To 50
+            If File.Exists(opened) AndAlso File.ReadAllLines(opened).Length = 2 Then Exit For
+            Thread.Sleep(100)
+        Next
+        Assert.Equal({"http://receipt-templates.example/mb.aspx", "http://receipt-tool.example/mb.aspx"}, File.ReadAllLines(opened).OrderBy(Function(l) l))
+    End Sub
 End Class

@@ -125,6 +125,22 @@ namespace upd.Tests {
         }
 
         [Fact]
+        public void FilesDownloadedBeforeAreInstalledAtTheNextStart() {
+            Offer();
+            File.WriteAllText(Path.Combine(Offered, "c.dll"), "new c.dll");
+            MySettingsProperty.Settings.df = true;
+            var f = new form1();
+            f.Show();
+            f.Button1.PerformClick();
+            Assert.Equal(new[] { "已成功安装更新" }, RunUntilClosed(f));
+            Assert.Equal("new c.dll", File.ReadAllText(Path.Combine(Home, "c.dll")));
+            Assert.Contains("bb=\"2.0\"", File.ReadAllText(Path.Combine(Home, "ver.xml")));
+            Assert.Contains("bb=\"1.0\"", File.ReadAllText(Path.Combine(Home, "verbak.xml")));
+            Assert.False(Directory.Exists(Offered));
+            Assert.False(MySettingsProperty.Settings.df);
+        }
+
+        [Fact]
         public void AFailedDownloadRemovesTheOfferAndCloses() {
             Offer("missing.dll");
             var f = new form1();
