@@ -2,7 +2,6 @@
 // and throws Win32Exception; the add-ins open their web pages this way. While a workbook is open
 // this patch starts xdg-open (Debian's xdg-utils) itself with the address, without waiting for
 // it; anything else goes on to Mono's own Process.Start.
-using System;
 using System.Diagnostics;
 using HarmonyLib;
 
@@ -23,7 +22,7 @@ namespace Microsoft.Office.Interop.Excel
 
         static bool Start(string fileName, ref Process __result)
         {
-            if (!Uri.TryCreate(fileName, UriKind.Absolute, out var uri) || (uri.Scheme != "http" && uri.Scheme != "https")) return true;
+            if (!fileName.StartsWith("http://") && !fileName.StartsWith("https://")) return true;
             __result = Process.Start(new ProcessStartInfo("xdg-open", "\"" + fileName + "\"") { UseShellExecute = false });
             return false;
         }
