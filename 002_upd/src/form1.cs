@@ -78,7 +78,7 @@ namespace upd {
             foreach (ufn i in this.url) {
                 b = this.upd(i.url, i.fnm);
                 if (!b) {
-                    this.ddi = (long)Math.Round(this.ddi - this.k / 1024.0);
+                    this.k = 0.0;
                     b = this.upd(i.url, i.fnm);
                     if (!b) this.ex = true;
                 }
@@ -178,7 +178,7 @@ namespace upd {
                 try { MyProject.Computer.FileSystem.CopyDirectory(this.yfn, Application.StartupPath, true); }
                 catch (Exception ex) { ProjectData.SetProjectError(ex); Exception ex2 = ex; this.Timer1.Enabled = false; Interaction.MsgBox("安装时出现错误:" + ex2.ToString(), MsgBoxStyle.Critical, "错误"); MySettingsProperty.Settings.df = false; MySettingsProperty.Settings.Save(); rnmb(); Close(); this.Button1.Enabled = true; this.Button2.Enabled = true; ProjectData.ClearProjectError(); }
                 try { MyProject.Computer.FileSystem.DeleteDirectory(this.yfn, DeleteDirectoryOption.DeleteAllContents); }
-                catch (Exception ex) { ProjectData.SetProjectError(ex); Exception ex2 = ex; Microsoft.VisualBasic.FileSystem.Rename(Application.StartupPath + @"\verbak.xml", Application.StartupPath + @"\ver.xml"); ProjectData.ClearProjectError(); }
+                catch (Exception ex) { ProjectData.SetProjectError(ex); Exception ex2 = ex; ProjectData.ClearProjectError(); }
             }
             this.Ps.Value = (int)this.di;
             if (this.di == 100) {
@@ -222,7 +222,7 @@ namespace upd {
             catch (Exception ex) {
                 ProjectData.SetProjectError(ex);
                 Exception ex2 = ex;
-                b = true;
+                b = false;
                 ProjectData.ClearProjectError();
                 return b;
             }
@@ -236,7 +236,7 @@ namespace upd {
             XmlDocument ps = new XmlDocument();
             ps.XmlResolver = null;
             try { ps.Load(fn); }
-            catch (Exception ex) { ProjectData.SetProjectError(ex); Exception ex2 = ex; b.err = ex2.ToString(); ProjectData.ClearProjectError(); return b; }
+            catch (Exception ex) { ProjectData.SetProjectError(ex); Exception ex2 = ex; this.tf = true; b.err = ex2.ToString(); ProjectData.ClearProjectError(); return b; }
             XmlNode xmlNode = ps.SelectSingleNode("up");
             XmlNodeList childNodes = xmlNode.ChildNodes;
             try {
@@ -270,8 +270,10 @@ namespace upd {
             this.ubh = this.updcn(Application.StartupPath + @"\uphl116\ver.xml");
             if (this.tf) Interaction.MsgBox("更新时出现错误");
             this.TextBox1.Text = this.ubh.sm;
-            if (!MySettingsProperty.Settings.df)
+            if (!MySettingsProperty.Settings.df) {
                 this.Button1.Text = "下载更新";
+                this.Button1.Enabled = !this.tf;
+            }
             else {
                 this.Button1.Text = "安装更新";
                 this.label1.Text = "安装更新";

@@ -73,7 +73,12 @@ namespace upd.Tests {
         /// Pumps the form's messages until it closes; message boxes are answered and their texts
         /// returned.
         /// </summary>
-        static List<string> RunUntilClosed(form1 f) {
+        static List<string> RunUntilClosed(form1 f) => Answer(() => { }, () => f.IsDisposed);
+
+        /// <summary>
+        /// Runs the action and pumps messages until done, answering message boxes as above.
+        /// </summary>
+        static List<string> Answer(Action act, Func<bool> done) {
             var said = new List<string>();
             var text = Type.GetType("System.Windows.Forms.MessageBox+MessageBoxForm, System.Windows.Forms")
                 .GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
@@ -85,8 +90,9 @@ namespace upd.Tests {
                 }
             };
             timer.Start();
+            act();
             var until = DateTime.Now.AddSeconds(60);
-            while (!f.IsDisposed && DateTime.Now < until) Application.DoEvents();
+            while (!done() && DateTime.Now < until) Application.DoEvents();
             timer.Dispose();
             return said;
         }
@@ -150,6 +156,14 @@ namespace upd.Tests {
             Assert.False(Directory.Exists(Offered));
             Assert.False(MySettingsProperty.Settings.df);
             Assert.Contains("bb=\"1.0\"", File.ReadAllText(Path.Combine(Home, "ver.xml")));
+        }
+
+        [Fact]
+        public void AMissingOfferIsReportedAndNotDownloaded() {
+            var f = new form1();
+            Assert.Equal(new[] { "更新时出现错误" }, Answer(f.Show, () => true));
+            Assert.False(f.Button1.Enabled);
+            f.Close();
         }
 
         [Fact]
