@@ -8,7 +8,7 @@ Public Class Form1
     Public BackgroundFileName As String
     Public BackgroundImage As Bitmap
     Public HasBackgroundFile As Boolean
-    Private Sub Lan2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveButton.Click
+    Private Sub Lan2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Me.Text = "ok"
        
     End Sub

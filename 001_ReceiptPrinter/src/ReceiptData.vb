@@ -37,20 +37,20 @@ Module ReceiptData
                 Return hz.ToString
             Case "行分页统计 打印分页行数"
                 If h \ hs = h / hs Then     '整除
-                    Return h.ToString
+                    Return hs.ToString
                 Else
-                    Return (h - h \ hs * hs).ToString
+                    Return (h - (h \ hs) * hs).ToString
                 End If
 
             Case "页码       如打印第1页共几页"
-                Dim yz As Short = x.EndRow - x.StartRow + 1     '总行数
-                Dim ys1 As Short = Nothing          '总页数
+                Dim yz As Integer = x.EndRow - x.StartRow + 1     '总行数
+                Dim ys1 As Integer = Nothing          '总页数
                 If yz \ hs = yz / hs Then
                     ys1 = yz \ hs
                 Else
                     ys1 = yz \ hs + 1
                 End If
-                Dim ys2 As Short = Nothing
+                Dim ys2 As Integer = Nothing
                 If h \ hs = h / hs Then      '当前页数
                     ys2 = h \ hs
                 Else

@@ -42,13 +42,13 @@ Module ExcelReceiptHelper
                 Return CStr(nxn.LastRow - nxn.FirstRow + 1)
             Case "行分页统计 打印分页行数"
                 If h \ hs = h / hs Then
-                    Return CStr(h)
+                    Return CStr(hs)
                 End If
-                Return CStr(h - (h \ (hs * hs)))
+                Return CStr(h - (h \ hs) * hs)
             Case "页码       如打印第1页共几页"
-                Dim hz As Short = nxn.LastRow - nxn.FirstRow + 1
-                Dim ys As Short
-                Dim ye As Short
+                Dim hz As Integer = nxn.LastRow - nxn.FirstRow + 1
+                Dim ys As Integer
+                Dim ye As Integer
                 If hz \ hs = hz / hs Then
                     ys = hz \ hs
                 Else
@@ -387,11 +387,13 @@ Module ExcelReceiptHelper
             Next
             If vs = False Then
                 err.ErrorMessage = "保存票据数据时出现错误：错误号0x00603。" & vbCr & "找不到原有的票据。"
+                xsh.Protect(SheetPassword)
                 Return False
             End If
             xsh.Protect(SheetPassword)
         Catch ex As Exception
             err.ErrorMessage = "保存票据数据时出现错误：错误号0x00604。" & vbCr & ex.ToString
+            xsh.Protect(SheetPassword)
             Return False
         End Try
         xsh.Protect(SheetPassword)
@@ -435,6 +437,7 @@ Module ExcelReceiptHelper
             Next
         Catch ex As Exception
             err.ErrorMessage = "新建票据数据时出现错误：错误号0x00607。" & vbCr & ex.ToString
+            xsh.Protect(SheetPassword)
             Return False
         End Try
         xsh.Protect(SheetPassword)
@@ -475,7 +478,7 @@ Module ExcelReceiptHelper
                 End If
             Next
         Catch ex As Exception
-            Return False
+            Return ""
         End Try
         Return wl
     End Function

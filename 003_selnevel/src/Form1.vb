@@ -8,7 +8,7 @@ Public Class Form1
     Public BackgroundFileName As String '票据底图名称
     Public BackgroundBitmap As Bitmap  '票据模板底图
     Public HasBackgroundFile As Boolean '票据模板底图是否被修改
-    Private Sub Lan2_Load(sender As Object, e As EventArgs) Handles SaveButton.Click
+    Private Sub Lan2_Load(sender As Object, e As EventArgs)
         Me.Text = "ok"
     End Sub
 

@@ -116,6 +116,7 @@ Partial Public Class ReceiptRibbon
                     Dim fm As New TemplateDesignerForm
                     fm._templateName = frm.SelectedName
                     fm.ShowDialog()
+                    fm.Dispose()
                 End If
                 frm.Dispose()
             Case "add"

@@ -24,6 +24,14 @@ Public Class DialogTests
         Assert.Equal({"票据模板名称不能为空，请输入票据模板名称", "票据宽度不能为0，请输入票据宽度",
                       "票据高度不能为0，请输入票据高度", "不能有相同的票据模板名称，请修改票据模板名称"}, said)
         Assert.Equal("票据2", f.SavedTemplateName)
+        Assert.NotEqual("ok", f.Text)
+        Dim wps As New selnevel.Form1
+        Assert.Single(Answering(Sub()
+                                    wps.Show()
+                                    Click(wps.SaveButton)
+                                End Sub))
+        Assert.NotEqual("ok", wps.Text)
+        wps.Dispose()
         f.TemplateNameBox.Text = "票据2"
         f.WidthBox.Text = "21"
         Click(f.SaveButton)

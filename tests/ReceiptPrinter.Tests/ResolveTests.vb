@@ -16,6 +16,14 @@ Public Class ResolveTests
     End Sub
 
     <Fact>
+    Sub PageRowCountsRestartOnEachPage()
+        selnevel.ExcelReceiptHelper.app = SelectRows()
+        Dim count = "行分页统计 打印分页行数"
+        Assert.Equal({"2", "3"}, {ResolveSummaryText(count, "", 5, 3, ""), ResolveSummaryText(count, "", 6, 3, "")})
+        Assert.Equal({"2", "3"}, {selnevel.ExcelReceiptHelper.ResolvePrintValue(count, "", 5, 3, ""), selnevel.ExcelReceiptHelper.ResolvePrintValue(count, "", 6, 3, "")})
+    End Sub
+
+    <Fact>
     Sub SerialNumbersStopAfterTheLastRow()
         SelectRows()
         Assert.Equal("7", ResolveSummaryText("序号填充1  如在表格中打印 1 2 3", "", 7, 3, ""))
