@@ -6,6 +6,8 @@ Public Class Form12
         Dim openDialog As New OpenFileDialog
         openDialog.Filter = "图片文件|*.bmp;*.jpg;*.jpeg;*.png;*.ico"
         If openDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
+            ' An image picked before in this dialog is released with its file.
+            If LogoFileName <> "" Then LogoBitmap.Dispose()
             LogoFileName = openDialog.FileName
             ' The file stays locked while the loaded image is alive.
             LogoBitmap = Image.FromFile(openDialog.FileName)

@@ -29,9 +29,11 @@ Public Class Form2
         End If
         ' Maps Cj1 from panel pixels to image pixels. A 1206x600 image gives m=0.5 and
         ' jjy=(870-600)/2=135, so Cj1 at (69,107) becomes (138,79), sized 894x498. Clone needs
-        ' this rectangle to lie inside the bitmap.
+        ' this rectangle to lie inside the bitmap, so the part over the blank margin is cut off.
         Dim re As Rectangle = New Rectangle((Cj1.Left / m) - jjx, (Cj1.Top / m) - jjy, Cj1.Width / m, Cj1.Height / m)
+        re.Intersect(New Rectangle(0, 0, bm.Width, bm.Height))
         Dim bm_new As Bitmap = bm.Clone(re, Imaging.PixelFormat.Undefined)
+        bm.Dispose()
         PictureBox1.BackgroundImage = bm_new
     End Sub
 
@@ -66,6 +68,7 @@ Public Class Form2
         op.Filter = "图片文件|*.bmp;*.jpg;*.jpeg"
         If op.ShowDialog = Windows.Forms.DialogResult.OK Then
             fn = op.FileName
+            If Panel1.BackgroundImage IsNot Nothing Then Panel1.BackgroundImage.Dispose()
             Panel1.BackgroundImage = Image.FromFile(op.FileName)
         End If
     End Sub
@@ -89,7 +92,9 @@ Public Class Form2
                     jjy = (Panel1.Height / m - bm.Height) / 2
                 End If
                 Dim re As Rectangle = New Rectangle((Cj1.Left / m) - jjx, (Cj1.Top / m) - jjy, Cj1.Width / m, Cj1.Height / m)
+                re.Intersect(New Rectangle(0, 0, bm.Width, bm.Height))
                 CroppedImage = bm.Clone(re, Imaging.PixelFormat.Undefined)
+                bm.Dispose()
             Else
                 CroppedImage = New Bitmap(fn)
             End If

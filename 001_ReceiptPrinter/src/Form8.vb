@@ -50,6 +50,7 @@ Public Class Form8
             If RK Is Nothing Then RK = x.CreateSubKey("bjnmpr")
             Dim cc As New System.Text.StringBuilder
             dir = RK.GetValue("path")
+            RK.Close()
         Catch ex As Exception
 
         End Try

@@ -375,6 +375,7 @@ Public Class GridControl
         ' Alpha 60 of 255 lets the text show through the selection.
         Dim sbr As New SolidBrush(Color.FromArgb(60, 0, 0, 255))
         g.FillRectangle(sbr, _rf)
+        sbr.Dispose()
     End Sub
     Private Sub gbx(g As Graphics)
         Dim rf As Rectangle, po As Pen
@@ -397,6 +398,8 @@ Public Class GridControl
         pp = New Pen(Color.Black, 1)
         g.DrawLine(pp, 0, 8, 16, 8)
         g.DrawLine(pp, 8, 0, 8, 16)
+        pp.Dispose()
+        If po IsNot Nothing Then po.Dispose()
     End Sub
     Private Sub gbsa(g As Graphics) '画垂线
         Dim x, phi, phi2 As Single
@@ -441,7 +444,7 @@ Public Class GridControl
                 g.DrawLine(po, x, phi, x, phi2)
             Next
         End If
-
+        po.Dispose()
     End Sub
     Private Sub gbsb(g As Graphics) '画水平线
         Dim y, th As Single
@@ -494,6 +497,7 @@ Public Class GridControl
             End If
             g.DrawLine(po, 0, y, Me.Width, y)
         End If
+        po.Dispose() : ppi.Dispose()
     End Sub
     ''' <summary>
     ''' Number of data rows: RowCount minus the title row and the sub rows that are shown. Example:
@@ -887,7 +891,7 @@ Public Class GridControl
             If rf.Left + rf.Width < z.X + sx And rf.Left + rf.Width > z.X - sx And br = False Then
                 ' A right-edge match shifts Left so that the right edge lands on z.X, less the 0.1
                 ' × PixelsPerMmX × ScaleFactor gap.
-                rt = New Rectangle(z.X - rt.Width + +0.1 * PixelsPerMmX * ScaleFactor, rt.Top, rt.Width, rt.Height)
+                rt = New Rectangle(z.X - rt.Width - 0.1 * PixelsPerMmX * ScaleFactor, rt.Top, rt.Width, rt.Height)
                 br = True
             End If
             If rf.Left + rf.Width < z.Width + sx And rf.Left + rf.Width > z.Width - sx And bl = False Then
@@ -895,7 +899,7 @@ Public Class GridControl
                 bl = True
             End If
             If rf.Top + rf.Height < z.Y + sx And rf.Top + rf.Height > z.Y - sx And bu = False Then
-                rt = New Rectangle(rt.Left, z.Y - rt.Height + 0.1 * PixelsPerMmX * ScaleFactor, rt.Width, rt.Height)
+                rt = New Rectangle(rt.Left, z.Y - rt.Height - 0.1 * PixelsPerMmX * ScaleFactor, rt.Width, rt.Height)
                 bu = True
             End If
             If rf.Top + rf.Height < z.Height + sx And rf.Top + rf.Height > z.Height - sx And bd = False Then
@@ -980,7 +984,7 @@ Public Class GridControl
                     For i = ColumnCount - 1 To 0 Step -1
                         k -= TitleCells(i).Width
                         If k + mzw <= CType(Me.Width - 1, Single) Then
-                            TitleCells(i).Width = CType(Me.Width, Single) - k
+                            TitleCells(i).Width = CType(Me.Width - 1, Single) - k
                             Exit For
                         End If
                         TitleCells(i).Width = mzw
@@ -1016,7 +1020,7 @@ Public Class GridControl
                 For i = SubRow1Columns - 1 To 0 Step -1
                     tw -= SubRow1Cells(i).Width
                     If tw + mzw <= CType(Me.Width - 1, Single) Then
-                        SubRow1Cells(i).Width = CType(Me.Width, Single) - tw
+                        SubRow1Cells(i).Width = CType(Me.Width - 1, Single) - tw
                         Exit For
                     End If
                     SubRow1Cells(i).Width = mzw
@@ -1044,7 +1048,7 @@ Public Class GridControl
                 For i = SubRow2Columns - 1 To 0 Step -1
                     tw -= SubRow2Cells(i).Width
                     If tw + mzw <= CType(Me.Width - 1, Single) Then
-                        SubRow2Cells(i).Width = CType(Me.Width, Single) - tw
+                        SubRow2Cells(i).Width = CType(Me.Width - 1, Single) - tw
                         Exit For
                     End If
                     SubRow2Cells(i).Width = mzw
@@ -1321,7 +1325,7 @@ Public Class GridControl
                 ' width 50, new 60, so the neighbour shrinks by 10.
                 SubRow2Cells(pbxi + 1).Width = SubRow2Cells(pbxi + 1).Width - SubRow2Cells(pbxi).Width + tth
                 tjs = True
-                Call setbtcl()
+                Call setsj2()
                 Me.Refresh()
                 pbx = rx
             Else
@@ -1367,7 +1371,7 @@ Public Class GridControl
                 If SubRow1Cells(pbxi).Width < 10 Then SubRow1Cells(pbxi).Width = 10
                 SubRow1Cells(pbxi + 1).Width = SubRow1Cells(pbxi + 1).Width - SubRow1Cells(pbxi).Width + tth
                 tjs = True
-                Call setbtcl()
+                Call setsj1()
                 ' There is no Refresh here; the row is redrawn when Pb_MouseUp sees pban on
                 ' release.
                 pbx = rx

@@ -88,20 +88,20 @@ Module Module1
         Weights(10) = "佰"
         Weights(11) = "仟"
         St = Math.Round(Val(St), 2).ToString
-        ' Works on the amount in fen, so the last two characters are the jiao and fen digits. For
-        ' example, 1005.25 becomes "100525".
-        sValue = (Val(St) * 100.0#).ToString
+        ' Works on the amount in fen, at least two digits, so the last two characters are the jiao
+        ' and fen digits. For example, 1005.25 becomes "100525" and 0.05 becomes "05".
+        sValue = (Val(St) * 100.0#).ToString("00")
         lCount = sValue.Length
         lSign = False
         lStr = ""
-        ' Each integer digit's power of ten is lCount - 2 - i, which indexes Weights. A zero at 元,
-        ' 万 or 亿 still writes that unit. Other zeros set lSign so the next non-zero digit gets a
-        ' single 零, and 1005.25 gives 壹仟零伍元.
+        ' Each integer digit's power of ten is lCount - 2 - i, which indexes Weights. A zero at 元
+        ' or 亿 still writes that unit, and at 万 too unless the whole 万 group is zero. Other zeros
+        ' set lSign so the next non-zero digit gets a single 零, and 1005.25 gives 壹仟零伍元.
         For i = 1 To (lCount - 2)
             Dim x As Short
             x = Val(Mid(sValue, i, 1))
             If x = 0 Then
-                If ((lCount - 2 - i = 4) Or (lCount - 2 - i = 8) Or (lCount - 2 - i = 0)) Then
+                If ((lCount - 2 - i = 4 And Not lStr.EndsWith("亿")) Or (lCount - 2 - i = 8) Or (lCount - 2 - i = 0)) Then
                     lStr = lStr & Weights(lCount - 2 - i)
                     lSign = False
                 Else
@@ -119,7 +119,7 @@ Module Module1
         j = Val(Mid(sValue, i, 1))
         If (j <> 0) Then
             lStr = lStr & Digits(j) & "角"
-        Else
+        ElseIf lStr <> "" Then
             lSign = True
         End If
         j = Val(Mid(sValue, i + 1, 1))

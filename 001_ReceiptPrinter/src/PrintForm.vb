@@ -93,6 +93,7 @@ Public Class PrintForm
         setpag()
         setxy()
         fssa = CopiesBox.Value
+        PrintDocument.PrinterSettings.Copies = fssa
         PrintDocument.Print()
         ' This is only reached if Print returns without throwing. The printer and offsets are then
         ' saved and the form closes, even if saving fails.
@@ -188,8 +189,8 @@ Public Class PrintForm
         sf1.LineAlignment = StringAlignment.Center
 
         prtxt(g)
-        If p1.Fields Is Nothing Then Exit Sub
         Dim field As prmenu.FieldDefinition
+        If p1.Fields IsNot Nothing Then
         For Each field In p1.Fields
             ' ym * rhs is the last row index of the current page. On page 2 with 5 rows per page
             ' it is 10.
@@ -264,13 +265,12 @@ Public Class PrintForm
                                 Dim datt As Date
                                 Dim rf1 As RectangleF
                                 Dim x1, x2 As Single
-                                ' If the date cannot be converted, Return leaves op itself. The
-                                ' remaining fields are skipped and HasMorePages is left as it was.
+                                ' If the date cannot be converted, only this field is skipped.
                                 Try
                                     datt = FormatDateDashed(field.txt)
 
                                 Catch ex As Exception
-                                    Return
+                                    Continue For
                                 End Try
 
                                 x1 = 0
@@ -313,7 +313,7 @@ Public Class PrintForm
                                     datt = FormatDateDashed(field.txt)
 
                                 Catch ex As Exception
-                                    Return
+                                    Continue For
                                 End Try
 
                                 x1 = 0
@@ -377,6 +377,7 @@ Public Class PrintForm
                     End Select
             End Select
         Next
+        End If
         ' More pages are requested while the rows already placed are fewer than the selected rows.
         ' With 5 rows per page and 12 selected, pages 1 and 2 continue; after page 3, 3*5 = 15 ≥
         ' 12 stops.
@@ -404,7 +405,8 @@ Public Class PrintForm
     End Function
 
     Private Function rhs() As Short
-        If CShort(p1.HeaderGrid.IsVisible) = fssa Then Return 1
+        ' Without a table each page takes one row.
+        If p1.HeaderGrid.IsVisible = False Then Return 1
 
         ' Rows per page is the grid rows minus the title and sub rows. 8 rows with a title and sub
         ' row 1 give 6.
@@ -569,6 +571,7 @@ Public Class PrintForm
             g.DrawLine(p, rf.Left, rf.Top, rf.Width, rf.Height)
         Next
         Dim tp, xp As Single
+        tp = z
         If p1.HeaderGrid.HasLine1 = True Then
             lf = 0
             tp = z + p1.HeaderGrid.Line1Height
@@ -870,6 +873,7 @@ Public Class PrintForm
             pr.PrinterName = CStr(regKey.GetValue("pnm"))
             pr.left = CSng(regKey.GetValue("left"))
             pr.top = CSng(regKey.GetValue("top"))
+            regKey.Close()
 
 
         Catch ex As Exception
@@ -895,6 +899,7 @@ Public Class PrintForm
             ' A Single is stored as text, and rebjpr reads it back with CSng.
             regKey.SetValue("left", pnleft)
             regKey.SetValue("top", pntop)
+            regKey.Close()
 
 
         Catch ex As Exception

@@ -422,11 +422,13 @@ Module ReceiptData
             Next
             If Not isf Then                         '没有找到相同的票据
                 err.ErrorMessage = "保存票据数据时出现错误：错误号0x00603。" & vbCr & "找不到原有的票据。"
+                sh.Protect(SheetPassword)
                 Return False
             End If
             sh.Protect(SheetPassword)
         Catch ex As Exception
             err.ErrorMessage = "保存票据数据时出现错误：错误号0x00604。" & vbCr & ex.ToString
+            sh.Protect(SheetPassword)
             Return False
         End Try
         sh.Protect(SheetPassword)
@@ -477,6 +479,7 @@ Module ReceiptData
             Next
         Catch ex As Exception
             err.ErrorMessage = "新建票据数据时出现错误：错误号0x00607。" & vbCr & ex.ToString
+            sh.Protect(SheetPassword)
             Return False
         End Try
         sh.Protect(SheetPassword)
@@ -524,7 +527,7 @@ Module ReceiptData
                 End If
             Next
         Catch ex As Exception
-            Return False
+            Return ""
         End Try
         Return xml
     End Function

@@ -68,7 +68,7 @@ Public Class ReceiptRibbon
             CustomDocumentProperties
 
         ' Check if document property exists. Delete if it does.
-        If ReadDocumentProperty(PROPERTY_NAME) <> Nothing Then
+        If ReadDocumentProperty(PROPERTY_NAME) IsNot Nothing Then
             ' The old property is deleted first so that Add can recreate it under the same name
             ' with the new value.
             workBook(PROPERTY_NAME).Delete()
@@ -94,8 +94,8 @@ Public Class ReceiptRibbon
                 Return customDocumentProperty.Value.ToString()
             End If
         Next
-        ' Callers test the result with <> Nothing, which in VB also matches an empty string, so an
-        ' existing property with an empty value reads the same as a missing one.
+        ' Callers test the result with IsNot Nothing, so an existing property with an empty value
+        ' still counts as present.
         Return Nothing
     End Function
 

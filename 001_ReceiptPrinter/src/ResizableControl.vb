@@ -407,10 +407,11 @@ Public Class ResizableControl
         dgstr(g)
     End Sub
     Private Sub mspr3(ByVal g As Graphics)
-        ' Border-only mode draws the solid border without the dotted guide or handles.
+        ' Border-only mode draws the solid border without the dotted guide or handles; 3 is the
+        ' bottom rule alone.
         If Me.BorderWidth <> 0 Then
             Dim rc As Rectangle = New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
-            prf(g, rc)
+            If Me.BorderWidth = 3 Then g.DrawLine(Pens.Black, rc.Left, rc.Height, rc.Width, rc.Height) Else prf(g, rc)
         End If
         dgstr(g)
     End Sub

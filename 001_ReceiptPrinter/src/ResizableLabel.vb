@@ -174,6 +174,7 @@ Public Class ResizableLabel
             p = New Pen(Color.Black, BorderWidth)
             prf(g, rc)
         End If
+        p.Dispose()
     End Sub
 
     Private Sub prf(ByVal g As Graphics, ByVal rc As Rectangle)
@@ -188,6 +189,7 @@ Public Class ResizableLabel
         g.FillRectangle(sb, rcc)
         rcc = New Rectangle(rc.Width - Me.BorderWidth, 0, Me.BorderWidth, rc.Height)
         g.FillRectangle(sb, rcc)
+        sb.Dispose()
     End Sub
 
     Private Sub dgstr(ByVal g As Graphics)
@@ -277,6 +279,7 @@ Public Class ResizableLabel
 
         rc = New RectangleF(0, (hg - sbsize) / 2, sbsize, sbsize)
         g.FillRectangle(sb, rc)
+        sb.Dispose()
     End Sub
 
     Private Sub ltx_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load

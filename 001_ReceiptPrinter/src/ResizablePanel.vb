@@ -107,6 +107,7 @@ Public Class ResizablePanel
             p = New Pen(Color.Black, CType(Me.BorderWidth, Single))
             prf(g, rc)
         End If
+        p.Dispose()
     End Sub
 
     ''' <summary>
@@ -124,6 +125,7 @@ Public Class ResizablePanel
         g.FillRectangle(b, rcb)
         rcb = New Rectangle(rc.Width - Me.BorderWidth, 0, Me.BorderWidth, rc.Height)
         g.FillRectangle(b, rcb)
+        b.Dispose()
     End Sub
     ''' <summary>
     ''' The placeholder text shows only while IsNewTemplate is true and no BackgroundImage is set.

@@ -389,9 +389,11 @@ Public Class TemplateDesignerForm
     End Sub
 
     Private Sub Form1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+        If TypeOf Me.ActiveControl Is TextBoxBase Then Exit Sub ''keys typed in a text box edit its text
         If e.KeyValue = 46 Then ''delete
             IsTestMode = True
             Canvas.ImagePanel.Controls.Remove(Me.lt)
+            Me.lt.Dispose()
         End If
         If e.KeyValue = 45 Then ''insert
             copylt()
@@ -705,7 +707,6 @@ Public Class TemplateDesignerForm
     Private Sub setbmsa()
         Try
             If Canvas.BitmapChanged Then
-                Canvas.BitmapChanged = False ''是新图片
                 ''保存图片 保存到指定的单元中
                 Dim sht1 As excel.Worksheet = ReceiptData.app.Worksheets("#$小菜鸟票据打印数据<请不要修改和删除它>#$")
                 sht1.Unprotect("SHEET_PASSWORD_PLACEHOLDER")
@@ -727,6 +728,7 @@ Public Class TemplateDesignerForm
                 shp1.Name = bj
                 sht1.Protect("SHEET_PASSWORD_PLACEHOLDER")
                 IO.File.Delete(bj)
+                Canvas.BitmapChanged = False ''是新图片
             End If
         Catch ex As Exception
             MsgBox("错误：保存票据底图时出现错误。" + vbCrLf + "详情：" + ex.ToString + vbCrLf + "错误号：0X80002", MsgBoxStyle.Critical, "小菜鸟票据软件")
@@ -762,6 +764,7 @@ Public Class TemplateDesignerForm
     End Sub
     Private Function rfn() As String
         Dim bj As String = IO.Path.GetTempFileName()
+        IO.File.Delete(bj)
 
         bj = Mid(bj, 1, bj.Length - 4)
         bj = bj + DateTime.Now.ToBinary.ToString + Rnd(1000).ToString + ".jpg"
@@ -1003,7 +1006,7 @@ Public Class TemplateDesignerForm
             saxml = xmlDoc.OuterXml
         Catch ex As Exception
             MsgBox("错误：保存票据模板时出现错误。" + vbCrLf + "详情：" + ex.ToString + vbCrLf + "错误号：0X80003", MsgBoxStyle.Critical, "小菜鸟票据软件")
-            saxml = "" ''发生错误时清空
+            Throw
         End Try
     End Function
     Private Function rst(ByVal ST As String) As String
@@ -1250,7 +1253,6 @@ Public Class TemplateDesignerForm
 
         Dim ms1 As New MemoryStream(bt)
         Dim bm As New Bitmap(ms1)
-        ms1.Close()
 
         Return bm
     End Function

@@ -79,6 +79,7 @@ Module prmenu
         Dim bjntemp() As String
         If DataSheetExists() = False Then
             Erase Templates
+            rtmenu.Items.Clear()
             Exit Sub
         End If
 
@@ -97,6 +98,7 @@ Module prmenu
         Dim s As PrintForm = New PrintForm
         s.BillName = CType(sender, System.Windows.Forms.ToolStripMenuItem).Text
         s.ShowDialog()
+        s.Dispose()
     End Sub
     Private Function bjxml() As BillTemplate()
         ReDim Templates(0)

@@ -39,6 +39,24 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Sub TheCropFrameIsCutToTheImage()
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".bmp")
+        Using wide As New Bitmap(1200, 100)
+            wide.Save(file, Imaging.ImageFormat.Bmp)
+        End Using
+        Dim f As New Form2
+        f.Show()
+        GetType(Form2).GetField("fn", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, file)
+        f.CheckBox2.Checked = True
+        Click(f.Lan2)
+        Assert.Equal(100, f.PictureBox1.BackgroundImage.Height)
+        Click(f.Lan3)
+        Assert.True(f.HasCroppedImage)
+        Assert.Equal(100, f.CroppedImage.Height)
+        IO.File.Delete(file)
+    End Sub
+
+    <Fact>
     Sub TableSettingsKeepTotalsWithinTheTable()
         Dim f As New Form10
         Dim said = Answering(Sub()

@@ -7,6 +7,7 @@ Public Class Module1Tests
         Assert.Equal("壹拾贰元整", ToChineseCapitalAmount("12"))
         Assert.Equal("壹万元整", ToChineseCapitalAmount("10000"))
         Assert.Equal("伍元零伍分", ToChineseCapitalAmount("5.05"))
+        Assert.Equal("伍分", ToChineseCapitalAmount("0.05"))
     End Sub
 
     <Fact>

@@ -69,6 +69,43 @@ Public Class PrintTests
         Assert.True(p.IsDisposed)
     End Sub
 
+    ''' <summary>
+    ''' Prints a saved template to a preview with the copies given; returns the pages and the
+    ''' copies the printer was asked for.
+    ''' </summary>
+    Private Shared Function Print(ByVal name As String, ByVal copies As Integer) As Integer()
+        Dim pages As New PreviewPrintController
+        Dim p As New PrintForm With {.BillName = name}
+        p.Show()
+        p.CopiesBox.Value = copies
+        p.PrintDocument.PrintController = pages
+        Click(p.PrintButton)
+        Return {pages.GetPreviewPageInfo().Length, p.PrintDocument.PrinterSettings.Copies}
+    End Function
+
+    <Fact>
+    Sub PagesFollowTheRowsWithoutFieldsOrWithoutATable()
+        SelectRows()
+        Dim d As New TemplateDesignerForm
+        d.Show()
+        Application.DoEvents()
+        d.ToolStripButton1.PerformClick()
+        Answering(AddressOf d.Close)
+        Assert.Equal({2, 1}, Print("票据1", 1))
+
+        d = New TemplateDesignerForm
+        d.Show()
+        d.ToolStripButton7.PerformClick()
+        Dim split = d.Canvas.ImagePanel.Controls.OfType(Of ResizableControl)().Single()
+        split.KeyName = "not a date"
+        split.ContentKind = 3
+        split.ContentVariant = 2
+        d.Canvas.ImagePanel.Controls.OfType(Of GridControl)().Single().Visible = False
+        d.ToolStripButton1.PerformClick()
+        Answering(AddressOf d.Close)
+        Assert.Equal({7, 2}, Print("票据2", 2))
+    End Sub
+
     <Fact>
     Sub ThePrintTestOfTheDesignerKeepsTheMarginsPrintedWith()
         SelectRows()

@@ -49,6 +49,46 @@ Public Class TemplateTests
         Assert.Equal(40 * MmPerPixelX, sum.left, 2)
         Assert.Equal(150 * MmPerPixelX, sum.width, 2)
     End Sub
+
+    <Fact>
+    Sub KeysTypedInTheFieldBoxesEditTheirText()
+        Fresh()
+        Dim f As New TemplateDesignerForm
+        f.Show()
+        f.ToolStripButton7.PerformClick()
+        f.ActiveControl = f.NameBox
+        Raise(f, "OnKeyDown", New KeyEventArgs(Keys.Delete))
+        Assert.Single(Fields(f))
+        f.LeftBox.Focus()
+        Application.DoEvents()
+        f.LeftBox.Text = "1"
+        f.LeftBox.SelectionStart = 1
+        f.LeftBox.SelectedText = "2"
+        Assert.Equal("12", f.LeftBox.Text)
+        f.LeftBox.Text = ""
+        Assert.Equal("", f.LeftBox.Text)
+        f.Dispose()
+    End Sub
+
+    <Fact>
+    Sub DraggingATotalRowSplitterKeepsTheRowWithinTheTable()
+        Fresh()
+        Dim f As New TemplateDesignerForm
+        f.Show()
+        Dim grid = f.Canvas.ImagePanel.Controls.OfType(Of GridControl)().Single()
+        grid.SubRow1Columns = 3
+        grid.HasSubRow2 = True
+        Raise(grid, "OnEnter", EventArgs.Empty)
+        For Each y In {grid.Height - 1 - grid.SubRow2Height - grid.SubRow1Height / 2, grid.Height - 1 - grid.SubRow2Height / 2}
+            Dim row = Function() If(y < grid.Height - 1 - grid.SubRow2Height, grid.SubRow1Cells, grid.SubRow2Cells)
+            Raise(grid, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, row()(0).Width, y, 0))
+            Raise(grid, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, grid.Width - 5, y, 0))
+            Raise(grid, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, grid.Width - 5, y, 0))
+            Assert.All(row(), Sub(c) Assert.True(c.Width > 0))
+            Assert.Equal(grid.Width - 1, row().Sum(Function(c) c.Width), 2)
+        Next
+        f.Dispose()
+    End Sub
 End Class
 
 Public Class TemplateSettingsTests
