@@ -1682,7 +1682,7 @@ Public Class GridControl
                         Dim tsj As Date
                         ' If the text cannot become a Date the cell stays blank.
                         Try
-                            tsj = CType(FormatDateDashed(dz.txt), Date)
+                            tsj = CType(FormatDateDashed(dz.txt).Replace("－", "-"), Date)
                         Catch ex As Exception
                             Return
                         End Try
@@ -1725,7 +1725,7 @@ Public Class GridControl
                     Case 5 '显2012年3月
                         Dim tsj As Date
                         Try
-                            tsj = CType(FormatDateDashed(dz.txt), Date)
+                            tsj = CType(FormatDateDashed(dz.txt).Replace("－", "-"), Date)
                         Catch ex As Exception
                             Return
                         End Try

@@ -267,7 +267,7 @@ Public Class PrintForm
                                 Dim x1, x2 As Single
                                 ' If the date cannot be converted, only this field is skipped.
                                 Try
-                                    datt = FormatDateDashed(field.txt)
+                                    datt = FormatDateDashed(field.txt).Replace("－", "-")
 
                                 Catch ex As Exception
                                     Continue For
@@ -310,7 +310,7 @@ Public Class PrintForm
                                 Dim rf1 As RectangleF
                                 Dim x1, x2 As Single
                                 Try
-                                    datt = FormatDateDashed(field.txt)
+                                    datt = FormatDateDashed(field.txt).Replace("－", "-")
 
                                 Catch ex As Exception
                                     Continue For
@@ -703,7 +703,7 @@ Public Class PrintForm
                         Dim rf1 As RectangleF
                         Dim x1, x2 As Single
                         Try
-                            datt = FormatDateDashed(dz.txt)
+                            datt = FormatDateDashed(dz.txt).Replace("－", "-")
 
                         Catch ex As Exception
                             ' Here Return leaves dgtxt only, so only this cell is skipped.
@@ -746,7 +746,7 @@ Public Class PrintForm
                         Dim rf1 As RectangleF
                         Dim x1, x2 As Single
                         Try
-                            datt = FormatDateDashed(dz.txt)
+                            datt = FormatDateDashed(dz.txt).Replace("－", "-")
 
                         Catch ex As Exception
                             Return

@@ -302,7 +302,7 @@ Public Class ResizableControl
                         ' CDate parses with the current culture. Any value it rejects leaves the
                         ' field blank.
                         Try
-                            dv = CDate(FormatDateDashed(DisplayText))
+                            dv = CDate(FormatDateDashed(DisplayText).Replace("－", "-"))
                         Catch ex As Exception
                             Return
                         End Try
@@ -340,7 +340,7 @@ Public Class ResizableControl
                     Case 5
                         Dim dv As Date
                         Try
-                            dv = CDate(FormatDateDashed(DisplayText))
+                            dv = CDate(FormatDateDashed(DisplayText).Replace("－", "-"))
                         Catch ex As Exception
                             Return
                         End Try

@@ -70,40 +70,45 @@ Public Class PrintTests
     End Sub
 
     ''' <summary>
-    ''' Prints a saved template to a preview with the copies given; returns the pages and the
-    ''' copies the printer was asked for.
+    ''' Prints a saved template to a preview with the copies given; returns the pages, and the
+    ''' copies the printer was asked for in asked.
     ''' </summary>
-    Private Shared Function Print(ByVal name As String, ByVal copies As Integer) As Integer()
+    Private Shared Function Print(ByVal name As String, ByVal copies As Integer, ByRef asked As Integer) As PreviewPageInfo()
         Dim pages As New PreviewPrintController
         Dim p As New PrintForm With {.BillName = name}
         p.Show()
         p.CopiesBox.Value = copies
         p.PrintDocument.PrintController = pages
         Click(p.PrintButton)
-        Return {pages.GetPreviewPageInfo().Length, p.PrintDocument.PrinterSettings.Copies}
+        asked = p.PrintDocument.PrinterSettings.Copies
+        Return pages.GetPreviewPageInfo()
     End Function
 
     <Fact>
-    Sub PagesFollowTheRowsWithoutFieldsOrWithoutATable()
+    Sub PagesFollowTheRowsWithoutFieldsOrWithoutATableAndDatesPrintSplit()
         SelectRows()
         Dim d As New TemplateDesignerForm
         d.Show()
         Application.DoEvents()
         d.ToolStripButton1.PerformClick()
         Answering(AddressOf d.Close)
-        Assert.Equal({2, 1}, Print("票据1", 1))
+        Dim asked As Integer
+        Assert.Equal({2, 1}, {Print("票据1", 1, asked).Length, asked})
 
         d = New TemplateDesignerForm
         d.Show()
         d.ToolStripButton7.PerformClick()
         Dim split = d.Canvas.ImagePanel.Controls.OfType(Of ResizableControl)().Single()
-        split.KeyName = "not a date"
+        split.KeyName = "2024-01-05"
         split.ContentKind = 3
         split.ContentVariant = 2
         d.Canvas.ImagePanel.Controls.OfType(Of GridControl)().Single().Visible = False
         d.ToolStripButton1.PerformClick()
         Answering(AddressOf d.Close)
-        Assert.Equal({7, 2}, Print("票据2", 2))
+        Dim pages = Print("票据2", 2, asked)
+        Assert.Equal({7, 2}, {pages.Length, asked})
+        Dim printed = prmenu.Templates.Single(Function(t) t.TemplateName = "票据2").Fields.Single(Function(x) x.Caption = "2024-01-05")
+        Assert.Contains("#", Band(pages(0).Image, printed.top + 1, printed.top + printed.height - 1))
     End Sub
 
     <Fact>
