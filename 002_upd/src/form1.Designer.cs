@@ -5,12 +5,12 @@ namespace upd {
     public partial class form1 : Form {
         private System.ComponentModel.IContainer components;
         internal System.Windows.Forms.TextBox TextBox1;
-        internal System.Windows.Forms.ProgressBar Ps;
+        internal System.Windows.Forms.ProgressBar ProgressBar1;
         internal System.Windows.Forms.Label label1;
         internal System.Windows.Forms.Button Button2;
         internal System.Windows.Forms.Button Button1;
         internal System.Windows.Forms.Timer Timer1;
-        internal System.ComponentModel.BackgroundWorker upbak;
+        internal System.ComponentModel.BackgroundWorker DownloadWorker;
 
         [DebuggerNonUserCode()]
         protected override void Dispose(bool disposing) {
@@ -28,12 +28,12 @@ namespace upd {
         private void InitializeComponent() {
             this.components = new System.ComponentModel.Container();
             this.TextBox1 = new System.Windows.Forms.TextBox();
-            this.Ps = new System.Windows.Forms.ProgressBar();
+            this.ProgressBar1 = new System.Windows.Forms.ProgressBar();
             this.label1 = new System.Windows.Forms.Label();
             this.Button2 = new System.Windows.Forms.Button();
             this.Button1 = new System.Windows.Forms.Button();
             this.Timer1 = new System.Windows.Forms.Timer(this.components);
-            this.upbak = new System.ComponentModel.BackgroundWorker();
+            this.DownloadWorker = new System.ComponentModel.BackgroundWorker();
             this.SuspendLayout();
             // 
             // TextBox1
@@ -46,12 +46,12 @@ namespace upd {
             this.TextBox1.Size = new System.Drawing.Size(298, 89);
             this.TextBox1.TabIndex = 9;
             // 
-            // Ps
+            // ProgressBar1
             // 
-            this.Ps.Location = new System.Drawing.Point(34, 155);
-            this.Ps.Name = "Ps";
-            this.Ps.Size = new System.Drawing.Size(298, 23);
-            this.Ps.TabIndex = 8;
+            this.ProgressBar1.Location = new System.Drawing.Point(34, 155);
+            this.ProgressBar1.Name = "ProgressBar1";
+            this.ProgressBar1.Size = new System.Drawing.Size(298, 23);
+            this.ProgressBar1.TabIndex = 8;
             // 
             // label1
             // 
@@ -86,11 +86,11 @@ namespace upd {
             // 
             this.Timer1.Tick += new System.EventHandler(this.Timer1_Tick);
             // 
-            // upbak
+            // DownloadWorker
             // 
-            this.upbak.DoWork += new System.ComponentModel.DoWorkEventHandler(this.upbak_DoWork);
-            this.upbak.ProgressChanged += new System.ComponentModel.ProgressChangedEventHandler(this.upbak_ProgressChanged);
-            this.upbak.RunWorkerCompleted += new System.ComponentModel.RunWorkerCompletedEventHandler(this.upbak_RunWorkerCompleted);
+            this.DownloadWorker.DoWork += new System.ComponentModel.DoWorkEventHandler(this.DownloadWorker_DoWork);
+            this.DownloadWorker.ProgressChanged += new System.ComponentModel.ProgressChangedEventHandler(this.DownloadWorker_ProgressChanged);
+            this.DownloadWorker.RunWorkerCompleted += new System.ComponentModel.RunWorkerCompletedEventHandler(this.DownloadWorker_RunWorkerCompleted);
             // 
             // form1
             // 
@@ -98,7 +98,7 @@ namespace upd {
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
             this.ClientSize = new System.Drawing.Size(380, 244);
             this.Controls.Add(this.TextBox1);
-            this.Controls.Add(this.Ps);
+            this.Controls.Add(this.ProgressBar1);
             this.Controls.Add(this.label1);
             this.Controls.Add(this.Button2);
             this.Controls.Add(this.Button1);

@@ -3,185 +3,173 @@ using System.ComponentModel;
 using System.Diagnostics;
 using System.IO;
 using System.Net;
-using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 using System.Xml;
 using Microsoft.VisualBasic;
-using Microsoft.VisualBasic.CompilerServices;
 using Microsoft.VisualBasic.FileIO;
 using upd.My;
 
 namespace upd {
-    [DesignerGenerated()]
     public partial class form1 : System.Windows.Forms.Form {
-        private bbh ubh;
-        private bbh cbh;
-        private ufn[] url;
-        private long ddi;
-        private bool ex;
-        private double k;
-        private short di;
-        private string yfn;
-        private bool tf;
+        private UpdateInfo offered;
+        private UpdateInfo installed;
+        private Download[] downloads;
+        private long downloadedKb;
+        private bool downloadFailed;
+        private double bytesRead;
+        private short installTicks;
+        private string updateFolder;
+        private bool versionFileFailed;
 
         public form1() {
-            this.Load += UP_Load;
-            this.ddi = 0L;
-            this.ex = false;
-            this.k = 0.0;
+            this.Load += form1_Load;
+            this.downloadedKb = 0L;
+            this.downloadFailed = false;
+            this.bytesRead = 0.0;
             this.InitializeComponent();
         }
 
         private void Button1_Click(object sender, EventArgs e) {
             if (!MySettingsProperty.Settings.df) {
-                this.dod();
+                this.StartDownload();
             }
             else {
-                this.setup();
+                this.Install();
             }
         }
 
-        private void dod() {
-            bool a;
-            long yr = 0L;
+        private void StartDownload() {
+            bool upToDate;
+            long totalKb = 0L;
             short i = -1;
-            foreach (bbnz f in this.ubh.bbn) {
-                a = false;
-                foreach (bbnz i2 in this.cbh.bbn) {
-                    if (Operators.CompareString(f.name, i2.name, false) == 0 & (Conversion.Val(i2.bb) >= Conversion.Val(f.bb))) {
-                        a = true;
+            foreach (UpdateFile f in this.offered.files) {
+                upToDate = false;
+                foreach (UpdateFile have in this.installed.files) {
+                    if (f.name == have.name & (Conversion.Val(have.version) >= Conversion.Val(f.version))) {
+                        upToDate = true;
                         break;
                     }
                 }
-                if (!a) {
-                    yr = yr + f.size;
+                if (!upToDate) {
+                    totalKb = totalKb + f.size;
                     i = (short)(i + 1);
-                    Array.Resize<ufn>(ref this.url, i + 1);
-                    this.url[i].url = f.url;
-                    this.url[i].fnm = f.name;
+                    Array.Resize<Download>(ref this.downloads, i + 1);
+                    this.downloads[i].url = f.url;
+                    this.downloads[i].fileName = f.name;
                 }
             }
             this.label1.Text = "下载更新……";
             this.Button1.Enabled = false;
             this.Button2.Enabled = false;
-            this.yfn = Application.StartupPath + @"\uphl116";
-            MyProject.Computer.FileSystem.CreateDirectory(this.yfn);
-            this.label1.Text = "正在下载，请稍候（共计：" + yr.ToString() + "K）……";
-            this.Ps.Maximum = (int)yr;
-            this.upbak.RunWorkerAsync();
+            this.updateFolder = Application.StartupPath + @"\uphl116";
+            MyProject.Computer.FileSystem.CreateDirectory(this.updateFolder);
+            this.label1.Text = "正在下载，请稍候（共计：" + totalKb.ToString() + "K）……";
+            this.ProgressBar1.Maximum = (int)totalKb;
+            this.DownloadWorker.RunWorkerAsync();
         }
 
-        private void upbak_DoWork(object sender, DoWorkEventArgs e) {
-            if (this.url == null) return;
-            this.ddi = 0L;
-            bool b;
-            foreach (ufn i in this.url) {
-                b = this.upd(i.url, i.fnm);
-                if (!b) {
-                    this.k = 0.0;
-                    b = this.upd(i.url, i.fnm);
-                    if (!b) this.ex = true;
+        private void DownloadWorker_DoWork(object sender, DoWorkEventArgs e) {
+            if (this.downloads == null) return;
+            this.downloadedKb = 0L;
+            bool ok;
+            foreach (Download d in this.downloads) {
+                ok = this.DownloadFile(d.url, d.fileName);
+                if (!ok) {
+                    this.bytesRead = 0.0;
+                    ok = this.DownloadFile(d.url, d.fileName);
+                    if (!ok) this.downloadFailed = true;
                 }
-                this.ddi = (long)Math.Round(this.ddi + this.k / 1024.0);
-                this.k = 0.0;
+                this.downloadedKb = (long)Math.Round(this.downloadedKb + this.bytesRead / 1024.0);
+                this.bytesRead = 0.0;
             }
         }
 
-        private void upbak_ProgressChanged(object sender, ProgressChangedEventArgs e) {
-            try { this.Ps.Value = (int)Math.Round(this.ddi + this.k / 1024.0); }
-            catch (Exception ex) { ProjectData.SetProjectError(ex); Exception ex2 = ex; ProjectData.ClearProjectError(); }
+        private void DownloadWorker_ProgressChanged(object sender, ProgressChangedEventArgs e) {
+            try { this.ProgressBar1.Value = (int)Math.Round(this.downloadedKb + this.bytesRead / 1024.0); }
+            catch (Exception) { }
         }
 
-        private void upbak_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e) {
-            this.yfn = Application.StartupPath + @"\uphl116";
-            if (this.ex) {
+        private void DownloadWorker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e) {
+            this.updateFolder = Application.StartupPath + @"\uphl116";
+            if (this.downloadFailed) {
                 MySettingsProperty.Settings.df = false;
                 MySettingsProperty.Settings.Save();
-                MySettingsProperty.Settings.Save();
-                try { MyProject.Computer.FileSystem.DeleteDirectory(this.yfn, DeleteDirectoryOption.DeleteAllContents); }
-                catch (Exception ex) { ProjectData.SetProjectError(ex); Exception ex2 = ex; ProjectData.ClearProjectError(); }
+                try { MyProject.Computer.FileSystem.DeleteDirectory(this.updateFolder, DeleteDirectoryOption.DeleteAllContents); }
+                catch (Exception) { }
                 Interaction.MsgBox("下载时出错错误2", MsgBoxStyle.Critical, "错误");
                 this.Close();
             }
             else {
-                this.Ps.Value = this.Ps.Maximum;
+                this.ProgressBar1.Value = this.ProgressBar1.Maximum;
                 MySettingsProperty.Settings.df = true;
                 MySettingsProperty.Settings.Save();
                 this.label1.Text = "下载回成";
-                this.setup();
+                this.Install();
             }
         }
 
-        private bool upd(string url, string fnm) {
-            bool a;
-            Stream url1 = null;
-            FileStream fnm1 = null;
+        private bool DownloadFile(string url, string fileName) {
+            Stream source = null;
+            FileStream target = null;
             try {
-                string ydir = Path.GetFullPath(Application.StartupPath + @"\uphl116").TrimEnd(Path.DirectorySeparatorChar) + Path.DirectorySeparatorChar;
-                string yfn1 = Path.GetFullPath(Application.StartupPath + @"\uphl116\" + fnm);
-                if (!yfn1.StartsWith(ydir, StringComparison.OrdinalIgnoreCase) || yfn1.Length <= ydir.Length) {
+                string folder = Path.GetFullPath(Application.StartupPath + @"\uphl116").TrimEnd(Path.DirectorySeparatorChar) + Path.DirectorySeparatorChar;
+                string path = Path.GetFullPath(Application.StartupPath + @"\uphl116\" + fileName);
+                if (!path.StartsWith(folder, StringComparison.OrdinalIgnoreCase) || path.Length <= folder.Length) {
                     return false;
                 }
-                HttpWebRequest cs = (HttpWebRequest)WebRequest.Create(url);
-                HttpWebResponse yfn = (HttpWebResponse)cs.GetResponse();
-                url1 = yfn.GetResponseStream();
-                fnm1 = new FileStream(yfn1, FileMode.Create, FileAccess.Write);
-                int i = 1024;
-                byte[] j = new byte[1025];
-                int j2 = 0;
-                this.k = 0.0;
+                HttpWebRequest request = (HttpWebRequest)WebRequest.Create(url);
+                HttpWebResponse response = (HttpWebResponse)request.GetResponse();
+                source = response.GetResponseStream();
+                target = new FileStream(path, FileMode.Create, FileAccess.Write);
+                byte[] buffer = new byte[1025];
+                int count = 0;
+                this.bytesRead = 0.0;
                 while (true) {
-                    j2 = url1.Read(j, 0, i);
-                    if (j2 <= 0) {
+                    count = source.Read(buffer, 0, 1024);
+                    if (count <= 0) {
                         break;
                     }
-                    fnm1.Write(j, 0, j2);
-                    this.k = this.k + j2;
-                    this.upbak.ReportProgress(0);
+                    target.Write(buffer, 0, count);
+                    this.bytesRead = this.bytesRead + count;
+                    this.DownloadWorker.ReportProgress(0);
                 }
             }
-            catch (Exception ex) {
-                ProjectData.SetProjectError(ex);
-                Exception ex2 = ex;
-                a = false;
-                ProjectData.ClearProjectError();
-                return a;
+            catch (Exception) {
+                return false;
             }
             finally {
-                if (url1 != null) url1.Close();
-                if (fnm1 != null) fnm1.Close();
+                if (source != null) source.Close();
+                if (target != null) target.Close();
             }
-            a = true;
-            return a;
+            return true;
         }
 
-        private void setup() {
-            this.yfn = Application.StartupPath + @"\uphl116";
+        private void Install() {
+            this.updateFolder = Application.StartupPath + @"\uphl116";
             this.Button1.Text = "安装更新";
             this.label1.Text = "安装更新";
-            if (!clos()) return;
-            if (!clos()) return;
-            if (!clos()) return;
+            if (!CloseSpreadsheetPrograms()) return;
+            if (!CloseSpreadsheetPrograms()) return;
+            if (!CloseSpreadsheetPrograms()) return;
             this.label1.Text = "正在安装更新，请稍候……";
-            this.di = 0;
-            this.Ps.Maximum = 100;
+            this.installTicks = 0;
+            this.ProgressBar1.Maximum = 100;
             this.Button1.Enabled = false;
             this.Button2.Enabled = false;
             this.Timer1.Enabled = true;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
         private void Timer1_Tick(object sender, EventArgs e) {
-            this.di = (short)(this.di + 1);
-            if (this.di == 60) {
-                this.rnma();
-                try { MyProject.Computer.FileSystem.CopyDirectory(this.yfn, Application.StartupPath, true); }
-                catch (Exception ex) { ProjectData.SetProjectError(ex); Exception ex2 = ex; this.Timer1.Enabled = false; Interaction.MsgBox("安装时出现错误:" + ex2.ToString(), MsgBoxStyle.Critical, "错误"); MySettingsProperty.Settings.df = false; MySettingsProperty.Settings.Save(); rnmb(); Close(); this.Button1.Enabled = true; this.Button2.Enabled = true; ProjectData.ClearProjectError(); }
-                try { MyProject.Computer.FileSystem.DeleteDirectory(this.yfn, DeleteDirectoryOption.DeleteAllContents); }
-                catch (Exception ex) { ProjectData.SetProjectError(ex); Exception ex2 = ex; ProjectData.ClearProjectError(); }
+            this.installTicks = (short)(this.installTicks + 1);
+            if (this.installTicks == 60) {
+                this.BackUpVersionFile();
+                try { MyProject.Computer.FileSystem.CopyDirectory(this.updateFolder, Application.StartupPath, true); }
+                catch (Exception ex) { this.Timer1.Enabled = false; Interaction.MsgBox("安装时出现错误:" + ex.ToString(), MsgBoxStyle.Critical, "错误"); MySettingsProperty.Settings.df = false; MySettingsProperty.Settings.Save(); RestoreVersionFile(); Close(); this.Button1.Enabled = true; this.Button2.Enabled = true; }
+                try { MyProject.Computer.FileSystem.DeleteDirectory(this.updateFolder, DeleteDirectoryOption.DeleteAllContents); }
+                catch (Exception) { }
             }
-            this.Ps.Value = (int)this.di;
-            if (this.di == 100) {
+            this.ProgressBar1.Value = this.installTicks;
+            if (this.installTicks == 100) {
                 this.Timer1.Enabled = false;
                 Interaction.MsgBox("已成功安装更新", MsgBoxStyle.Information, "更新成功");
                 MySettingsProperty.Settings.df = false;
@@ -190,89 +178,76 @@ namespace upd {
             }
         }
 
-        private bool clos() {
-            bool b;
+        private bool CloseSpreadsheetPrograms() {
             try {
-                Process[] ej = Process.GetProcesses();
-                foreach (Process i in ej) {
-                    if (Conversions.ToDouble(i.MainWindowHandle.ToString()) != 0.0) {
-                        if (Operators.CompareString(i.ProcessName.ToLower(), "et", false) == 0) {
+                foreach (Process p in Process.GetProcesses()) {
+                    if (p.MainWindowHandle != IntPtr.Zero) {
+                        if (p.ProcessName.ToLower() == "et") {
                             if (Interaction.MsgBox("发现 WPS 软件已启动，是否现在关闭它？\r（必须先关闭它才能继续安装）", MsgBoxStyle.YesNo | MsgBoxStyle.Information, "提示") == MsgBoxResult.Yes) {
-                                i.Kill();
-                                i.Close();
+                                p.Kill();
+                                p.Close();
                             }
                             else {
-                                b = false;
-                                return b;
+                                return false;
                             }
                         }
-                        if (Operators.CompareString(i.ProcessName.ToLower(), "excel", false) == 0) {
+                        if (p.ProcessName.ToLower() == "excel") {
                             if (Interaction.MsgBox("发现 EXCEL 软件已启动，是否现在关闭它？\r（必须先关闭它才能继续安装）", MsgBoxStyle.YesNo | MsgBoxStyle.Information, "提示") == MsgBoxResult.Yes) {
-                                i.Kill();
-                                i.Close();
+                                p.Kill();
+                                p.Close();
                             }
                             else {
-                                b = false;
-                                return b;
+                                return false;
                             }
                         }
                     }
                 }
             }
-            catch (Exception ex) {
-                ProjectData.SetProjectError(ex);
-                Exception ex2 = ex;
-                b = false;
-                ProjectData.ClearProjectError();
-                return b;
+            catch (Exception) {
+                return false;
             }
-            b = true;
-            return b;
+            return true;
         }
 
-        private bbh updcn(string fn) {
-            bbh b = default(bbh);
-            b.err = "";
-            XmlDocument ps = new XmlDocument();
-            ps.XmlResolver = null;
-            try { ps.Load(fn); }
-            catch (Exception ex) { ProjectData.SetProjectError(ex); Exception ex2 = ex; this.tf = true; b.err = ex2.ToString(); ProjectData.ClearProjectError(); return b; }
-            XmlNode xmlNode = ps.SelectSingleNode("up");
-            XmlNodeList childNodes = xmlNode.ChildNodes;
+        private UpdateInfo ReadVersionFile(string fileName) {
+            UpdateInfo info = default(UpdateInfo);
+            info.error = "";
+            XmlDocument document = new XmlDocument();
+            document.XmlResolver = null;
+            try { document.Load(fileName); }
+            catch (Exception ex) { this.versionFileFailed = true; info.error = ex.ToString(); return info; }
+            XmlNode xmlNode = document.SelectSingleNode("up");
             try {
-                XmlElement en = (XmlElement)xmlNode;
-                b.bb = en.GetAttribute("bb");
-                b.sm = en.GetAttribute("sm");
+                XmlElement element = (XmlElement)xmlNode;
+                info.version = element.GetAttribute("bb");
+                info.summary = element.GetAttribute("sm");
                 short i = 0;
-                foreach (XmlNode ei in childNodes) {
-                    Array.Resize(ref b.bbn, i + 1);
-                    en = (XmlElement)ei;
-                    b.bbn[i].bb = en.GetAttribute("bb");
-                    b.bbn[i].name = en.GetAttribute("name");
-                    b.bbn[i].url = en.GetAttribute("url");
-                    b.bbn[i].size = (long)Math.Round(Conversion.Val(en.GetAttribute("size")));
+                foreach (XmlNode child in xmlNode.ChildNodes) {
+                    Array.Resize(ref info.files, i + 1);
+                    element = (XmlElement)child;
+                    info.files[i].version = element.GetAttribute("bb");
+                    info.files[i].name = element.GetAttribute("name");
+                    info.files[i].url = element.GetAttribute("url");
+                    info.files[i].size = (long)Math.Round(Conversion.Val(element.GetAttribute("size")));
                     i = (short)(i + 1);
                 }
             }
             catch (Exception ex) {
-                ProjectData.SetProjectError(ex);
-                Exception ex2 = ex;
-                this.tf = true;
-                b.err = ex2.ToString();
-                ProjectData.ClearProjectError();
+                this.versionFileFailed = true;
+                info.error = ex.ToString();
             }
-            return b;
+            return info;
         }
 
-        private void UP_Load(object sender, EventArgs e) {
-            this.upbak.WorkerReportsProgress = true;
-            this.cbh = this.updcn(Application.StartupPath + @"\ver.xml");
-            this.ubh = this.updcn(Application.StartupPath + @"\uphl116\ver.xml");
-            if (this.tf) Interaction.MsgBox("更新时出现错误");
-            this.TextBox1.Text = this.ubh.sm;
+        private void form1_Load(object sender, EventArgs e) {
+            this.DownloadWorker.WorkerReportsProgress = true;
+            this.installed = this.ReadVersionFile(Application.StartupPath + @"\ver.xml");
+            this.offered = this.ReadVersionFile(Application.StartupPath + @"\uphl116\ver.xml");
+            if (this.versionFileFailed) Interaction.MsgBox("更新时出现错误");
+            this.TextBox1.Text = this.offered.summary;
             if (!MySettingsProperty.Settings.df) {
                 this.Button1.Text = "下载更新";
-                this.Button1.Enabled = !this.tf;
+                this.Button1.Enabled = !this.versionFileFailed;
             }
             else {
                 this.Button1.Text = "安装更新";
@@ -285,53 +260,51 @@ namespace upd {
         }
 
         private void Button3_Click(object sender, EventArgs e) {
-            foreach (Process i in Process.GetProcesses()) {
-                if (Operators.CompareString(i.ProcessName.ToLower(), "et", false) == 0) Interaction.MsgBox(i.ProcessName);
-                if (Operators.CompareString(i.ProcessName.ToLower(), "excel", false) == 0) Interaction.MsgBox(i.ProcessName);
+            foreach (Process p in Process.GetProcesses()) {
+                if (p.ProcessName.ToLower() == "et") Interaction.MsgBox(p.ProcessName);
+                if (p.ProcessName.ToLower() == "excel") Interaction.MsgBox(p.ProcessName);
             }
         }
 
         private void Button3_Click_1(object sender, EventArgs e) {
-            this.rnma();
+            this.BackUpVersionFile();
         }
 
         private void Button4_Click(object sender, EventArgs e) {
-            this.rnmb();
+            this.RestoreVersionFile();
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
-        private void rnma() {
-            try { MyProject.Computer.FileSystem.DeleteFile(System.Windows.Forms.Application.StartupPath + @"\verbak.xml", Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin, Microsoft.VisualBasic.FileIO.UICancelOption.DoNothing); }
-            catch (Exception ex) { ProjectData.SetProjectError(ex); Exception ex2 = ex; ProjectData.ClearProjectError(); }
-            try { Microsoft.VisualBasic.FileSystem.Rename(System.Windows.Forms.Application.StartupPath + @"\ver.xml", System.Windows.Forms.Application.StartupPath + @"\verbak.xml"); }
-            catch (Exception ex) { ProjectData.SetProjectError(ex); Exception ex2 = ex; ProjectData.ClearProjectError(); }
+        private void BackUpVersionFile() {
+            try { MyProject.Computer.FileSystem.DeleteFile(Application.StartupPath + @"\verbak.xml", UIOption.OnlyErrorDialogs, RecycleOption.SendToRecycleBin, UICancelOption.DoNothing); }
+            catch (Exception) { }
+            try { Microsoft.VisualBasic.FileSystem.Rename(Application.StartupPath + @"\ver.xml", Application.StartupPath + @"\verbak.xml"); }
+            catch (Exception) { }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
-        private void rnmb() {
-            try { MyProject.Computer.FileSystem.DeleteFile(System.Windows.Forms.Application.StartupPath + @"\ver.xml", Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin, Microsoft.VisualBasic.FileIO.UICancelOption.DoNothing); }
-            catch (Exception ex) { ProjectData.SetProjectError(ex); Exception ex2 = ex; ProjectData.ClearProjectError(); }
-            try { Microsoft.VisualBasic.FileSystem.Rename(System.Windows.Forms.Application.StartupPath + @"\verbak.xml", System.Windows.Forms.Application.StartupPath + @"\ver.xml"); }
-            catch (Exception ex) { ProjectData.SetProjectError(ex); Exception ex2 = ex; ProjectData.ClearProjectError(); }
+        private void RestoreVersionFile() {
+            try { MyProject.Computer.FileSystem.DeleteFile(Application.StartupPath + @"\ver.xml", UIOption.OnlyErrorDialogs, RecycleOption.SendToRecycleBin, UICancelOption.DoNothing); }
+            catch (Exception) { }
+            try { Microsoft.VisualBasic.FileSystem.Rename(Application.StartupPath + @"\verbak.xml", Application.StartupPath + @"\ver.xml"); }
+            catch (Exception) { }
         }
 
-        public struct bbh {
-            public string err;
-            public string bb;
-            public string sm;
-            public bbnz[] bbn;
+        public struct UpdateInfo {
+            public string error;
+            public string version;
+            public string summary;
+            public UpdateFile[] files;
         }
 
-        public struct bbnz {
+        public struct UpdateFile {
             public string name;
-            public string bb;
+            public string version;
             public string url;
             public long size;
         }
 
-        public struct ufn {
+        public struct Download {
             public string url;
-            public string fnm;
+            public string fileName;
         }
     }
 }

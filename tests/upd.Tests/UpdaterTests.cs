@@ -171,9 +171,9 @@ namespace upd.Tests {
             Offer();
             var f = new form1();
             f.Show();
-            Assert.False((bool)Call(f, "upd", FileServer.Url + "a.dll", "../a.dll"));
+            Assert.False((bool)Call(f, "DownloadFile", FileServer.Url + "a.dll", "../a.dll"));
             Assert.False(File.Exists(Path.Combine(Home, "a.dll")));
-            Assert.True((bool)Call(f, "upd", FileServer.Url + "a.dll", "a.dll"));
+            Assert.True((bool)Call(f, "DownloadFile", FileServer.Url + "a.dll", "a.dll"));
             Assert.Equal("new a.dll", File.ReadAllText(Path.Combine(Offered, "a.dll")));
         }
 
@@ -181,12 +181,12 @@ namespace upd.Tests {
         public void VersionFilesAreReadWithEachFile() {
             Offer();
             var f = new form1();
-            var read = (form1.bbh)Call(f, "updcn", Path.Combine(Offered, "ver.xml"));
-            Assert.Equal(new[] { "", "2.0", "新版本说明" }, new[] { read.err, read.bb, read.sm });
-            Assert.Equal(new[] { "a.dll", "b.dll", "c.dll" }, read.bbn.Select(b => b.name));
-            Assert.Equal(new[] { "2.0", "2.0", "1.0" }, read.bbn.Select(b => b.bb));
-            Assert.Equal(FileServer.Url + "c.dll", read.bbn[2].url);
-            Assert.NotEqual("", ((form1.bbh)Call(f, "updcn", Path.Combine(Offered, "none.xml"))).err);
+            var read = (form1.UpdateInfo)Call(f, "ReadVersionFile", Path.Combine(Offered, "ver.xml"));
+            Assert.Equal(new[] { "", "2.0", "新版本说明" }, new[] { read.error, read.version, read.summary });
+            Assert.Equal(new[] { "a.dll", "b.dll", "c.dll" }, read.files.Select(b => b.name));
+            Assert.Equal(new[] { "2.0", "2.0", "1.0" }, read.files.Select(b => b.version));
+            Assert.Equal(FileServer.Url + "c.dll", read.files[2].url);
+            Assert.NotEqual("", ((form1.UpdateInfo)Call(f, "ReadVersionFile", Path.Combine(Offered, "none.xml"))).error);
         }
     }
 }
