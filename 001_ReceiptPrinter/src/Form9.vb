@@ -1,8 +1,8 @@
 Public Class Form9
-    Public _selectedTypeIndex As Short
-    Public _savedFormatIndex As Short
-    Public _savedSecondaryIndex As Short
-    Public _isDataTypeLocked As Boolean
+    Public ContentKind As Short
+    Public ContentVariant As Short
+    Public Digits As Short
+    Public DataTypeLocked As Boolean
     Private Sub Form3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         TextFormatCombo.SelectedIndex = 0
         NumberFormatCombo.SelectedIndex = 0
@@ -23,14 +23,14 @@ Public Class Form9
         DigitUnitCombo.SelectedIndex = 1
         ' Setting the index raises SelectedIndexChanged, which shows only that type's controls; a
         ' value outside 0–4 throws.
-        ListBox1.SelectedIndex = _selectedTypeIndex
-        If _isDataTypeLocked Then
+        ListBox1.SelectedIndex = ContentKind
+        If DataTypeLocked Then
             ListBox1.Enabled = False
         End If ' 如果该项目以存在 只可修改 
 
         ' Restores the saved choices after the defaults above; a secondary value outside the
         ' up-down's range or the unit list throws.
-        Call setlsa(_selectedTypeIndex, _savedFormatIndex, _savedSecondaryIndex)
+        Call setlsa(ContentKind, ContentVariant, Digits)
 
     End Sub
     Private Sub setcbv()
@@ -88,25 +88,25 @@ Public Class Form9
         ' The title becomes "ok" only on Save, so a Cancel close leaves the original title and the
         ' fields unchanged.
         Me.Text = "ok"
-        _selectedTypeIndex = Me.ListBox1.SelectedIndex
+        ContentKind = Me.ListBox1.SelectedIndex
         ' Reset so text, date and yes/no types return 0 as the secondary value.
-        _savedSecondaryIndex = 0
-        Select Case _selectedTypeIndex
+        Digits = 0
+        Select Case ContentKind
             Case 0
-                _savedFormatIndex = TextFormatCombo.SelectedIndex
+                ContentVariant = TextFormatCombo.SelectedIndex
             Case 1
-                _savedFormatIndex = NumberFormatCombo.SelectedIndex
-                _savedSecondaryIndex = DecimalPlacesUpDown.Value
+                ContentVariant = NumberFormatCombo.SelectedIndex
+                Digits = DecimalPlacesUpDown.Value
 
             Case 2
-                _savedFormatIndex = CurrencyFormatCombo.SelectedIndex
-                _savedSecondaryIndex = DigitUnitCombo.SelectedIndex
+                ContentVariant = CurrencyFormatCombo.SelectedIndex
+                Digits = DigitUnitCombo.SelectedIndex
 
             Case 3
-                _savedFormatIndex = DateFormatCombo.SelectedIndex
+                ContentVariant = DateFormatCombo.SelectedIndex
 
             Case 4
-                _savedFormatIndex = BooleanFormatCombo.SelectedIndex
+                ContentVariant = BooleanFormatCombo.SelectedIndex
 
         End Select
         Me.Text = "ok"

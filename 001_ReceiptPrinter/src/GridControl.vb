@@ -21,11 +21,11 @@ Public Class GridControl
     Public Structure GridCell
         Dim name, txt As String
         Dim KeyName As String
-        Dim BoundName As String
+        Dim ColumnLink As String
         Dim BoundIndex As Short
-        Dim BoundSource As String
+        Dim RowLink As String
         Dim TextFormat As StringFormat
-        Dim ContentKind, CharCount, ContentSubKind As Short
+        Dim ContentKind, Digits, ContentVariant As Short
         Dim Width As Single
         Dim font As Font
         Dim forecolor As Color
@@ -910,25 +910,25 @@ Public Class GridControl
         Return rt
     End Function
     ''' <summary>
-    ''' Takes a snapshot of the sibling controls on pnn.ImagePanel for snapping. Width and Height
+    ''' Takes a snapshot of the sibling controls on ActiveCanvas.ImagePanel for snapping. Width and Height
     ''' here hold right and bottom coordinates (Left + Width, Top + Height), not sizes. The snapshot
     ''' is only refreshed on Enter, so items moved later are not seen until the next Enter.
     ''' </summary>
     Private Sub setxyw()
         Dim i As Short
 
-        ReDim LabelPositions(pnn.ImagePanel.Controls.Count - 1)
-        For i = 0 To pnn.ImagePanel.Controls.Count - 1 Step 1
+        ReDim LabelPositions(ActiveCanvas.ImagePanel.Controls.Count - 1)
+        For i = 0 To ActiveCanvas.ImagePanel.Controls.Count - 1 Step 1
             ' The slot for this control keeps its default values because Continue skips it. The
             ' array stays indexed like Controls.
-            If pnn.ImagePanel.Controls(i).Name = Me.Name Then
+            If ActiveCanvas.ImagePanel.Controls(i).Name = Me.Name Then
                 Continue For
             End If
-            LabelPositions(i).name = pnn.ImagePanel.Controls(i).Name
-            LabelPositions(i).X = pnn.ImagePanel.Controls(i).Left
-            LabelPositions(i).Y = pnn.ImagePanel.Controls(i).Top
-            LabelPositions(i).Width = pnn.ImagePanel.Controls(i).Width + pnn.ImagePanel.Controls(i).Left
-            LabelPositions(i).Height = pnn.ImagePanel.Controls(i).Height + pnn.ImagePanel.Controls(i).Top
+            LabelPositions(i).name = ActiveCanvas.ImagePanel.Controls(i).Name
+            LabelPositions(i).X = ActiveCanvas.ImagePanel.Controls(i).Left
+            LabelPositions(i).Y = ActiveCanvas.ImagePanel.Controls(i).Top
+            LabelPositions(i).Width = ActiveCanvas.ImagePanel.Controls(i).Width + ActiveCanvas.ImagePanel.Controls(i).Left
+            LabelPositions(i).Height = ActiveCanvas.ImagePanel.Controls(i).Height + ActiveCanvas.ImagePanel.Controls(i).Top
         Next
     End Sub
     ''' <summary>
@@ -1608,14 +1608,14 @@ Public Class GridControl
         End If
         ' VB string = treats Nothing as "", so these tests do not throw. An unbound cell shows its
         ' name.
-        If dz.BoundName = "无关联的列" Or dz.BoundName Is Nothing Or dz.BoundName = "" Then
+        If dz.ColumnLink = "无关联的列" Or dz.ColumnLink Is Nothing Or dz.ColumnLink = "" Then
             If dz.txt <> dz.name Then
                 dz.txt = dz.name
             End If
         Else
-            dz.txt = ReceiptData.ResolveSummaryText(dz.BoundName, dz.BoundSource, ki, rhs(), dz.name)
+            dz.txt = ReceiptData.ResolveSummaryText(dz.ColumnLink, dz.RowLink, ki, rhs(), dz.name)
         End If
-        ' ContentKind 0 is plain text, 1 number, 2 amount, 3 date, 4 yes/no. ContentSubKind picks
+        ' ContentKind 0 is plain text, 1 number, 2 amount, 3 date, 4 yes/no. ContentVariant picks
         ' the style within each kind.
         Select Case dz.ContentKind
             Case 0
@@ -1626,12 +1626,12 @@ Public Class GridControl
                 If Val(dz.txt) = 0 Then
                     Return
                 End If
-                g.DrawString(FormatRoundedDigits(dz.txt, dz.CharCount), dz.font, New SolidBrush(dz.forecolor), rf, dz.TextFormat)
+                g.DrawString(FormatRoundedDigits(dz.txt, dz.Digits), dz.font, New SolidBrush(dz.forecolor), rf, dz.TextFormat)
             Case 2
                 If Val(dz.txt) = 0 Then
                     Return
                 End If
-                Select Case dz.ContentSubKind
+                Select Case dz.ContentVariant
                     Case 0
                         g.DrawString(FormatAmount(dz.txt), dz.font, New SolidBrush(dz.forecolor), rf, dz.TextFormat)
                     Case 1
@@ -1643,13 +1643,13 @@ Public Class GridControl
                         Dim ts As RectangleF
                         Dim txs As String
                         x = rf.Left
-                        ' Splits the cell into CharCount + 6 equal slots with one character each.
-                        ' Example: CharCount 4 and width 100 give 10 slots of 10. Mid past the end
+                        ' Splits the cell into Digits + 6 equal slots with one character each.
+                        ' Example: Digits 4 and width 100 give 10 slots of 10. Mid past the end
                         ' yields "", so short strings leave the trailing slots empty.
-                        w = rf.Width / (dz.CharCount + 6)
+                        w = rf.Width / (dz.Digits + 6)
                         '------------------------
-                        txs = PadAmountWithYen(dz.txt, dz.CharCount)
-                        For i = 1 To dz.CharCount + 6 Step 1
+                        txs = PadAmountWithYen(dz.txt, dz.Digits)
+                        For i = 1 To dz.Digits + 6 Step 1
                             ts = New RectangleF(x, rf.Top, w, rf.Height)
                             g.DrawString(Mid(txs, i, 1), dz.font, New SolidBrush(dz.forecolor), ts, mdf)
                             x += w
@@ -1659,10 +1659,10 @@ Public Class GridControl
                         Dim ts As RectangleF
                         Dim txs As String
                         x = rf.Left
-                        w = rf.Width / (dz.CharCount + 6)
+                        w = rf.Width / (dz.Digits + 6)
                         '------------------------
-                        txs = ToChineseDigitsPadded(dz.txt, dz.CharCount)
-                        For i = 1 To dz.CharCount + 6 Step 1
+                        txs = ToChineseDigitsPadded(dz.txt, dz.Digits)
+                        For i = 1 To dz.Digits + 6 Step 1
                             ts = New RectangleF(x, rf.Top, w, rf.Height)
                             g.DrawString(Mid(txs, i, 1), dz.font, New SolidBrush(dz.forecolor), ts, mdf2)
                             x += w
@@ -1673,7 +1673,7 @@ Public Class GridControl
                 If dz.txt = "" Then
                     Return
                 End If '/年月日星期时分秒季度
-                Select Case dz.ContentSubKind
+                Select Case dz.ContentVariant
                     Case 0
                         g.DrawString(FormatDateChinese(dz.txt), dz.font, New SolidBrush(dz.forecolor), rf, dz.TextFormat)
                     Case 1
@@ -1748,7 +1748,7 @@ Public Class GridControl
 
                 End Select
             Case 4
-                Select Case dz.ContentSubKind
+                Select Case dz.ContentVariant
                     Case 0
                         g.DrawString(ToYesNo(dz.txt), dz.font, New SolidBrush(dz.forecolor), rf, dz.TextFormat)
                     Case 1

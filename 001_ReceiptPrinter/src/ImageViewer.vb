@@ -88,17 +88,17 @@ Public Class ImageViewer
         End Set
     End Property
 
-    Public Property BitmapName() As String
-    Public Property NewBitmapName() As String
+    Public Property TemplateName() As String
+    Public Property NewTemplateName() As String
     Public Property BitmapChanged() As Boolean
-    Public Property HasData() As Boolean
+    Public Property PrintHeader() As Boolean
     Public Property DataFileName() As String
     Public Property TextFont() As Font = New Font("宋体", 9)
     Public Property TextColor() As Color = Color.Black
-    Public Property FontSize() As Short
-    Public Property ShowFrame() As Boolean
-    Public Property ZeroOffset() As Single
-    Public Property ScrollOffset() As Single
+    Public Property TicketsPerSet() As Short
+    Public Property HorizontalStack() As Boolean
+    Public Property LeftMargin() As Single
+    Public Property TopMargin() As Single
 
     Private Sub SetPageSize()
         _page.Size = New Size(CInt(_ww * 10 * PixelsPerMmX * _pi), CInt(_hh * 10 * PixelsPerMmY * _pi))

@@ -12,13 +12,13 @@ Module Module1
     Public PrinterName As String
     Public PrintDate As Date
     Public IsAutoLayout As Boolean = False
-    Public IsButtonEnabled As Boolean
-    Public IsTestMode As Boolean
+    Public PrintTestEnabled As Boolean
+    Public IsModified As Boolean
     Public ScaleX As Single = 1
     Public ScaleY As Single = 1
-    Public pnn As ImageViewer
+    Public ActiveCanvas As ImageViewer
     Public LabelPositions() As LabelPosition
-    Public IsNewTemplate As Boolean = False
+    Public ShowSampleData As Boolean = False
     ''' <summary>
     ''' 96 / 25.4 gives pixels per millimetre at 96 DPI, so 10 mm is about 37.8 px.
     ''' </summary>

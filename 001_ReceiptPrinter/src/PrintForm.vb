@@ -170,17 +170,17 @@ Public Class PrintForm
             g.DrawImage(p1.BackgroundImage, rf)
         End If
 
-        If p1.ShowDate Then
+        If p1.PrintHeader Then
             g.DrawString("此票据由小菜鸟票据软件 www.receipt-software.example", New Font("宋体", 12), New SolidBrush(Color.Black), _
                         New Rectangle(0, 0, 200, 20))
 
 
         End If
-        If p1.lobm IsNot Nothing Then
-            rf = New RectangleF(p1.loleft, p1.lotop, p1.lowidth, p1.loheight)
+        If p1.LogoImage IsNot Nothing Then
+            rf = New RectangleF(p1.LogoLeft, p1.LogoTop, p1.LogoWidth, p1.LogoHeight)
             rfA(0) = rf
             rf = New RectangleF(rx(rf.Left), ry(rf.Top), rf.Width, rf.Height)
-            g.DrawImage(p1.lobm, rf)
+            g.DrawImage(p1.LogoImage, rf)
         End If
         Dim sf, sf1 As New StringFormat
         sf.Alignment = StringAlignment.Center
@@ -194,15 +194,15 @@ Public Class PrintForm
         For Each field In p1.Fields
             ' ym * rhs is the last row index of the current page. On page 2 with 5 rows per page
             ' it is 10.
-            field.txt = ReceiptData.ResolveSummaryText(field.GroupName, field.GroupHeader, ym * rhs, rhs, field.Caption)
+            field.txt = ReceiptData.ResolveSummaryText(field.ColumnLink, field.RowLink, ym * rhs, rhs, field.KeyName)
 
             rf = New RectangleF(rx(field.left), ry(field.top), field.width, field.height)
 
 
             rfA(0) = rf
-            ' Gap 1 draws a 0.1 mm box, 2 a 0.2 mm box and 3 only an underline. Any other value
+            ' BorderWidth 1 draws a 0.1 mm box, 2 a 0.2 mm box and 3 only an underline. Any other value
             ' draws no border.
-            Select Case field.Gap
+            Select Case field.BorderWidth
                 Case 1
                     g.DrawRectangles(New Pen(Color.Black, 0.1), rfA)
                 Case 2
@@ -211,19 +211,19 @@ Public Class PrintForm
                     Dim p As New Pen(Color.Black, 0.1)
                     g.DrawLine(p, rf.Left, rf.Top + rf.Height, rf.Width + rf.Left, rf.Top + rf.Height)
             End Select
-            ' LeftMargin plays the role that ContentKind plays in dgtxt: 0 text, 1 digits, 2
+            ' ContentKind picks the kind as it does in dgtxt: 0 text, 1 digits, 2
             ' amount, 3 date, 4 yes/no.
-            Select Case field.LeftMargin
+            Select Case field.ContentKind
                 Case 0
                     g.DrawString(field.txt, field.font, New SolidBrush(field.ForeColor), rf, field.TextFormat)
                 Case 1
                     ' Val gives 0 for blank, zero and non-numeric text, so those amounts print
                     ' nothing.
                     If Val(field.txt) = 0 Then Continue For
-                    g.DrawString(FormatRoundedDigits(field.txt, field.RightMargin), field.font, New SolidBrush(field.ForeColor), rf, field.TextFormat)
+                    g.DrawString(FormatRoundedDigits(field.txt, field.Digits), field.font, New SolidBrush(field.ForeColor), rf, field.TextFormat)
                 Case 2
                     If Val(field.txt) = 0 Then Continue For
-                    Select Case field.LineSpacing
+                    Select Case field.ContentVariant
                         Case 0
                             g.DrawString(FormatAmount(field.txt), field.font, New SolidBrush(field.ForeColor), rf, field.TextFormat)
                         Case 1
@@ -232,22 +232,22 @@ Public Class PrintForm
                             g.DrawString(ToChineseCapitalAmount(field.txt), field.font, New SolidBrush(field.ForeColor), rf, field.TextFormat)
                         Case 3
                             ha = rf.Left
-                            ' The box is split into RightMargin + 6 equal cells with one character
-                            ' each. With RightMargin 2 and width 40.1 that makes 8 cells of 5 mm.
+                            ' The box is split into Digits + 6 equal cells with one character
+                            ' each. With Digits 2 and width 40.1 that makes 8 cells of 5 mm.
                             ' Mid returns "" past the end of a shorter string, so the leftover
                             ' cells stay blank.
-                            wa = (rf.Width - 0.1) / (field.RightMargin + 6)
-                            Dim digits As String = PadAmountWithYen(field.txt, field.RightMargin)
-                            For i = 1 To field.RightMargin + 6
+                            wa = (rf.Width - 0.1) / (field.Digits + 6)
+                            Dim digits As String = PadAmountWithYen(field.txt, field.Digits)
+                            For i = 1 To field.Digits + 6
                                 rf = New RectangleF(ha, rf.Top, wa, rf.Height)
                                 g.DrawString(Mid(digits, i, 1), Me.Font, New SolidBrush(Me.ForeColor), rf, sf)
                                 ha += wa
                             Next
                         Case 4
                             ha = rf.Left
-                            wa = (rf.Width) / (field.RightMargin + 6)
-                            Dim digits As String = ToChineseDigitsPadded(field.txt, field.RightMargin)
-                            For i = 1 To field.RightMargin + 6
+                            wa = (rf.Width) / (field.Digits + 6)
+                            Dim digits As String = ToChineseDigitsPadded(field.txt, field.Digits)
+                            For i = 1 To field.Digits + 6
                                 rf = New RectangleF(ha, rf.Top, wa, rf.Height)
                                 g.DrawString(Mid(digits, i, 1), field.font, New SolidBrush(field.ForeColor), rf, sf1)
                                 ha += wa
@@ -255,7 +255,7 @@ Public Class PrintForm
                     End Select
                 Case 3
                     If Not field.txt = "" Then
-                        Select Case field.LineSpacing
+                        Select Case field.ContentVariant
                             Case 0
                                 g.DrawString(FormatDateChinese(field.txt), field.font, New SolidBrush(field.ForeColor), rf, field.TextFormat)
                             Case 1
@@ -333,7 +333,7 @@ Public Class PrintForm
 
                     End If
                 Case 4
-                    Select Case field.LineSpacing
+                    Select Case field.ContentVariant
                         Case 0
                             g.DrawString(ToYesNo(field.txt), field.font, New SolidBrush(field.ForeColor), rf, field.TextFormat)
                         Case 1
@@ -406,24 +406,24 @@ Public Class PrintForm
 
     Private Function rhs() As Short
         ' Without a table each page takes one row.
-        If p1.HeaderGrid.IsVisible = False Then Return 1
+        If p1.Table.IsVisible = False Then Return 1
 
         ' Rows per page is the grid rows minus the title and sub rows. 8 rows with a title and sub
         ' row 1 give 6.
-        rhs = p1.HeaderGrid.RowCount
-        If p1.HeaderGrid.HasTopLine = True Then rhs -= 1
-        If p1.HeaderGrid.HasLine2 = True Then rhs -= 1
-        If p1.HeaderGrid.HasLine1 = True Then rhs -= 1
+        rhs = p1.Table.RowCount
+        If p1.Table.HasTitleRow = True Then rhs -= 1
+        If p1.Table.HasSubRow2 = True Then rhs -= 1
+        If p1.Table.HasSubRow1 = True Then rhs -= 1
     End Function
     ''' <summary>
     ''' This is the height of one data row. Example: grid height 60, title 10 and sub row 1 of 8
     ''' leave 42; with 6 rows that is 7 mm.
     ''' </summary>
     Private Function rhh() As Single
-        rhh = p1.HeaderGrid.height
-        If p1.HeaderGrid.HasTopLine = True Then rhh -= p1.HeaderGrid.LineHeight
-        If p1.HeaderGrid.HasLine1 = True Then rhh -= p1.HeaderGrid.Line1Height
-        If p1.HeaderGrid.HasLine2 = True Then rhh -= p1.HeaderGrid.Line2Height
+        rhh = p1.Table.height
+        If p1.Table.HasTitleRow = True Then rhh -= p1.Table.TitleRowHeight
+        If p1.Table.HasSubRow1 = True Then rhh -= p1.Table.SubRow1Height
+        If p1.Table.HasSubRow2 = True Then rhh -= p1.Table.SubRow2Height
         rhh = rhh / rhs()
 
     End Function
@@ -433,13 +433,13 @@ Public Class PrintForm
     ''' </summary>
     Private Function rff(ByVal rf As RectangleF) As RectangleF
         Dim rf1 As RectangleF
-        rf1 = New RectangleF(rf.Left + p1.HeaderGrid.Left - axy.OffsetX, rf.Top + p1.HeaderGrid.Top - axy.OffsetY, rf.Width, rf.Height)
+        rf1 = New RectangleF(rf.Left + p1.Table.Left - axy.OffsetX, rf.Top + p1.Table.Top - axy.OffsetY, rf.Width, rf.Height)
         Return rf1
 
     End Function
     Private Function rff1(ByVal rf As Rectangle) As Rectangle
         Dim rf1 As Rectangle
-        rf1 = New Rectangle(rf.Left + p1.HeaderGrid.Left - axy.OffsetX, rf.Top + p1.HeaderGrid.Top - axy.OffsetY, rf.Width, rf.Height)
+        rf1 = New Rectangle(rf.Left + p1.Table.Left - axy.OffsetX, rf.Top + p1.Table.Top - axy.OffsetY, rf.Width, rf.Height)
         Return rf1
 
     End Function
@@ -448,13 +448,13 @@ Public Class PrintForm
         ' rff2 is used for lines, not boxes: callers pass x1, y1, x2, y2 in Left, Top, Width,
         ' Height and draw from (Left, Top) to (Width, Height). Both end points therefore get the
         ' grid origin and the offset.
-        rf1 = New RectangleF(rf.Left + p1.HeaderGrid.Left - axy.OffsetX, rf.Top + p1.HeaderGrid.Top - axy.OffsetY, rf.Width + p1.HeaderGrid.Left - axy.OffsetX, rf.Height + p1.HeaderGrid.Top - axy.OffsetY)
+        rf1 = New RectangleF(rf.Left + p1.Table.Left - axy.OffsetX, rf.Top + p1.Table.Top - axy.OffsetY, rf.Width + p1.Table.Left - axy.OffsetX, rf.Height + p1.Table.Top - axy.OffsetY)
         Return rf1
 
     End Function
 
     Private Sub prtxt(ByVal g As Graphics)
-        If p1.HeaderGrid.IsVisible = False Then Exit Sub
+        If p1.Table.IsVisible = False Then Exit Sub
 
         gbx(g)
         Dim zh As Short
@@ -463,8 +463,8 @@ Public Class PrintForm
         Dim width, height As Single
         Dim i2, i As Short
 
-        height = p1.HeaderGrid.LineHeight
-        If p1.HeaderGrid.HasTopLine = True Then
+        height = p1.Table.TitleRowHeight
+        If p1.Table.HasTitleRow = True Then
             For i = 0 To p1.TitleCells.Length - 1
                 rf = New RectangleF(left, top, p1.TitleCells(i).Width, height)
                 rf = rff(rf)
@@ -479,7 +479,7 @@ Public Class PrintForm
         i2 = rhs()
         height = rhh()
         top = 0
-        If p1.HeaderGrid.HasTopLine = True Then top = p1.HeaderGrid.LineHeight
+        If p1.Table.HasTitleRow = True Then top = p1.Table.TitleRowHeight
 
         For zh = 1 To i2
             left = 0
@@ -487,38 +487,38 @@ Public Class PrintForm
             For i = 0 To p1.TitleCells.Length - 1
                 rf = New RectangleF(left, top, p1.TitleCells(i).Width, height)
                 rf = rff(rf)
-                ' Column widths come from TitleCells, so ClientCells needs at least as many
+                ' Column widths come from TitleCells, so ContentCells needs at least as many
                 ' entries as TitleCells.
-                dgtxt(g, rf, p1.ClientCells(i), zh)
+                dgtxt(g, rf, p1.ContentCells(i), zh)
                 left += p1.TitleCells(i).Width
             Next
             top += height
         Next
-        If p1.HeaderGrid.HasLine1 = True Then
+        If p1.Table.HasSubRow1 = True Then
             left = 0
             ' Sub rows are placed from the bottom of the grid, with sub row 1 above sub row 2 when
             ' both exist.
-            top = p1.HeaderGrid.height - p1.HeaderGrid.Line1Height
-            height = p1.HeaderGrid.Line1Height
-            If p1.HeaderGrid.HasLine2 = True Then top = top - p1.HeaderGrid.Line2Height
-            For i = 0 To p1.Section1Cells.Length - 1
-                rf = New RectangleF(left, top, p1.Section1Cells(i).Width, height)
+            top = p1.Table.height - p1.Table.SubRow1Height
+            height = p1.Table.SubRow1Height
+            If p1.Table.HasSubRow2 = True Then top = top - p1.Table.SubRow2Height
+            For i = 0 To p1.SubRow1Cells.Length - 1
+                rf = New RectangleF(left, top, p1.SubRow1Cells(i).Width, height)
                 rf = rff(rf)
                 ' Summary cells pass rhs() as their row, so they resolve against the last row
                 ' position of the current page.
-                dgtxt(g, rf, p1.Section1Cells(i), rhs())
-                left += p1.Section1Cells(i).Width
+                dgtxt(g, rf, p1.SubRow1Cells(i), rhs())
+                left += p1.SubRow1Cells(i).Width
             Next
         End If
-        If p1.HeaderGrid.HasLine2 = True Then
+        If p1.Table.HasSubRow2 = True Then
             left = 0
-            top = p1.HeaderGrid.height - p1.HeaderGrid.Line2Height
-            height = p1.HeaderGrid.Line2Height
-            For i = 0 To p1.Section2Cells.Length - 1
-                rf = New RectangleF(left, top, p1.Section2Cells(i).Width, height)
+            top = p1.Table.height - p1.Table.SubRow2Height
+            height = p1.Table.SubRow2Height
+            For i = 0 To p1.SubRow2Cells.Length - 1
+                rf = New RectangleF(left, top, p1.SubRow2Cells(i).Width, height)
                 rf = rff(rf)
-                dgtxt(g, rf, p1.Section2Cells(i), rhs())
-                left += p1.Section2Cells(i).Width
+                dgtxt(g, rf, p1.SubRow2Cells(i), rhs())
+                left += p1.SubRow2Cells(i).Width
             Next
 
         End If
@@ -526,13 +526,13 @@ Public Class PrintForm
     End Sub
     Private Sub gbx(ByVal g As Graphics)
         Dim rf As RectangleF
-        rf = New RectangleF(0, 0, p1.HeaderGrid.Width, p1.HeaderGrid.height)
+        rf = New RectangleF(0, 0, p1.Table.Width, p1.Table.height)
         Dim rfA(0) As RectangleF
         rf = rff(rf)
         rfA(0) = rf
 
         Dim p As Pen
-        Select Case p1.HeaderGrid.BorderWidth
+        Select Case p1.Table.BorderWidth
             Case 1
                 p = New Pen(Color.Black, 0.1)
 
@@ -551,19 +551,19 @@ Public Class PrintForm
         Dim p As New Pen(Color.Black, 0.1)
         ' Vertical dividers are drawn only for LineStyle 1. gbsb draws the section lines for any
         ' nonzero style, but the data-row lines only for style 1.
-        If Not p1.HeaderGrid.InnerBorderWidth = 1 Then Exit Sub
+        If Not p1.Table.InnerBorderWidth = 1 Then Exit Sub
         Dim ps, pb As PointF
         Dim rf As RectangleF
 
         Dim i As Short
         Dim z As Single
         Dim lf As Single
-        z = p1.HeaderGrid.height
-        If p1.HeaderGrid.HasLine1 = True Then z = z - p1.HeaderGrid.Line1Height
-        If p1.HeaderGrid.HasLine2 = True Then z = z - p1.HeaderGrid.Line2Height
+        z = p1.Table.height
+        If p1.Table.HasSubRow1 = True Then z = z - p1.Table.SubRow1Height
+        If p1.Table.HasSubRow2 = True Then z = z - p1.Table.SubRow2Height
         lf = 0
         ' n columns have n − 1 inner dividers. The outer edges come from the box drawn in gbx.
-        For i = 0 To p1.HeaderGrid.ColumnCount - 2
+        For i = 0 To p1.Table.ColumnCount - 2
             lf = lf + p1.TitleCells(i).Width
 
             rf = New RectangleF(lf, 0, lf, z)
@@ -572,22 +572,22 @@ Public Class PrintForm
         Next
         Dim tp, xp As Single
         tp = z
-        If p1.HeaderGrid.HasLine1 = True Then
+        If p1.Table.HasSubRow1 = True Then
             lf = 0
-            tp = z + p1.HeaderGrid.Line1Height
-            For i = 0 To p1.HeaderGrid.Line1Cells - 2
-                lf = lf + p1.Section1Cells(i).Width
+            tp = z + p1.Table.SubRow1Height
+            For i = 0 To p1.Table.SubRow1Columns - 2
+                lf = lf + p1.SubRow1Cells(i).Width
                 rf = New RectangleF(lf, z, lf, tp)
                 rf = rff2(rf)
                 g.DrawLine(p, rf.Left, rf.Top, rf.Width, rf.Height)
             Next
         End If
-        If p1.HeaderGrid.HasLine2 = True Then
+        If p1.Table.HasSubRow2 = True Then
             lf = 0
             z = tp
-            tp = z + p1.HeaderGrid.Line2Height
-            For i = 0 To p1.HeaderGrid.Line2Cells - 2
-                lf = lf + p1.Section2Cells(i).Width
+            tp = z + p1.Table.SubRow2Height
+            For i = 0 To p1.Table.SubRow2Columns - 2
+                lf = lf + p1.SubRow2Cells(i).Width
                 rf = New RectangleF(lf, z, lf, tp)
                 rf = rff2(rf)
                 g.DrawLine(p, rf.Left, rf.Top, rf.Width, rf.Height)
@@ -595,15 +595,15 @@ Public Class PrintForm
         End If
     End Sub
     Private Sub gbsb(ByVal g As Graphics)
-        If p1.HeaderGrid.InnerBorderWidth = 0 Then Exit Sub
+        If p1.Table.InnerBorderWidth = 0 Then Exit Sub
         Dim p As New Pen(Color.Black, 0.1)
         Dim rf As RectangleF
         Dim z As Single
         Dim lzh As Short
         z = 0
-        If p1.HeaderGrid.HasTopLine = True Then
-            z = p1.HeaderGrid.LineHeight
-            rf = New RectangleF(0, z, p1.HeaderGrid.Width, z)
+        If p1.Table.HasTitleRow = True Then
+            z = p1.Table.TitleRowHeight
+            rf = New RectangleF(0, z, p1.Table.Width, z)
             rf = rff2(rf)
             g.DrawLine(p, rf.Left, rf.Top, rf.Width, rf.Height)
         End If
@@ -611,22 +611,22 @@ Public Class PrintForm
         lx = rhh()
         For i = 1 To rhs() - 1
             z = z + lx
-            rf = New RectangleF(0, z, p1.HeaderGrid.Width, z)
+            rf = New RectangleF(0, z, p1.Table.Width, z)
             rf = rff2(rf)
-            If p1.HeaderGrid.InnerBorderWidth = 1 Then g.DrawLine(p, rf.Left, rf.Top, rf.Width, rf.Height)
+            If p1.Table.InnerBorderWidth = 1 Then g.DrawLine(p, rf.Left, rf.Top, rf.Width, rf.Height)
         Next
-        If p1.HeaderGrid.HasLine1 = True Then
+        If p1.Table.HasSubRow1 = True Then
             ' After the loop, z is at the top of the last data row. Adding one row height reaches
             ' the top of sub row 1.
             z = z + lx
-            rf = New RectangleF(0, z, p1.HeaderGrid.Width, z)
+            rf = New RectangleF(0, z, p1.Table.Width, z)
             rf = rff2(rf)
             g.DrawLine(p, rf.Left, rf.Top, rf.Width, rf.Height)
 
         End If
-        If p1.HeaderGrid.HasLine2 = True Then
-            z = z + p1.HeaderGrid.Line1Height
-            rf = New RectangleF(0, z, p1.HeaderGrid.Width, z)
+        If p1.Table.HasSubRow2 = True Then
+            z = z + p1.Table.SubRow1Height
+            rf = New RectangleF(0, z, p1.Table.Width, z)
             rf = rff2(rf)
             g.DrawLine(p, rf.Left, rf.Top, rf.Width, rf.Height)
 
@@ -640,12 +640,12 @@ Public Class PrintForm
         sf1.Alignment = StringAlignment.Near
         sf1.LineAlignment = StringAlignment.Center
         ' Unbound cells always print their own name.
-        If dz.BoundName = "无关联的列" Or dz.BoundName Is Nothing Or dz.BoundName = "" Then
+        If dz.ColumnLink = "无关联的列" Or dz.ColumnLink Is Nothing Or dz.ColumnLink = "" Then
             If dz.txt <> dz.name Then dz.txt = dz.name
         Else
             ' The row index is the page-relative row plus the rows of earlier pages. With ki 3,
             ' page 2 and 5 rows per page this gives 8.
-            dz.txt = ReceiptData.ResolveSummaryText(dz.BoundName, dz.BoundSource, ki + ((ym - 1) * rhs), rhs, dz.name)
+            dz.txt = ReceiptData.ResolveSummaryText(dz.ColumnLink, dz.RowLink, ki + ((ym - 1) * rhs), rhs, dz.name)
 
         End If
         Select Case dz.ContentKind
@@ -653,10 +653,10 @@ Public Class PrintForm
                 g.DrawString(dz.txt, dz.font, New SolidBrush(dz.forecolor), rf, dz.TextFormat)
             Case 1
                 If Val(dz.txt) = 0 Then Exit Select
-                g.DrawString(FormatRoundedDigits(dz.txt, dz.CharCount), dz.font, New SolidBrush(dz.forecolor), rf, dz.TextFormat)
+                g.DrawString(FormatRoundedDigits(dz.txt, dz.Digits), dz.font, New SolidBrush(dz.forecolor), rf, dz.TextFormat)
             Case 2
                 If Val(dz.txt) = 0 Then Exit Select
-                Select Case dz.ContentSubKind
+                Select Case dz.ContentVariant
                     Case 0
                         g.DrawString(FormatAmount(dz.txt), dz.font, New SolidBrush(dz.forecolor), rf, dz.TextFormat)
                     Case 1
@@ -669,9 +669,9 @@ Public Class PrintForm
                         Dim rf1 As RectangleF
                         Dim i As Short
                         ha = rf.Left
-                        wa = rf.Width / (dz.CharCount + 6)
-                        Dim digits As String = PadAmountWithYen(dz.txt, dz.CharCount)
-                        For i = 1 To dz.CharCount + 6
+                        wa = rf.Width / (dz.Digits + 6)
+                        Dim digits As String = PadAmountWithYen(dz.txt, dz.Digits)
+                        For i = 1 To dz.Digits + 6
 
                             rf1 = New RectangleF(ha, rf.Top, wa, rf.Height)
                             g.DrawString(Mid(digits, i, 1), dz.font, New SolidBrush(dz.forecolor), rf1, sf)
@@ -682,9 +682,9 @@ Public Class PrintForm
                         Dim rf1 As RectangleF
                         Dim i As Short
                         ha = rf.Left
-                        wa = rf.Width / (dz.CharCount + 6)
-                        Dim digits As String = ToChineseDigitsPadded(dz.txt, dz.CharCount)
-                        For i = 1 To dz.CharCount + 6
+                        wa = rf.Width / (dz.Digits + 6)
+                        Dim digits As String = ToChineseDigitsPadded(dz.txt, dz.Digits)
+                        For i = 1 To dz.Digits + 6
 
                             rf1 = New RectangleF(ha, rf.Top, wa, rf.Height)
                             g.DrawString(Mid(digits, i, 1), dz.font, New SolidBrush(dz.forecolor), rf1, sf1)
@@ -693,7 +693,7 @@ Public Class PrintForm
                 End Select
             Case 3
                 If dz.txt = "" Then Exit Select
-                Select Case dz.ContentSubKind
+                Select Case dz.ContentVariant
                     Case 0
                         g.DrawString(FormatDateChinese(dz.txt), dz.font, New SolidBrush(dz.forecolor), rf, dz.TextFormat)
                     Case 1
@@ -765,7 +765,7 @@ Public Class PrintForm
 
                 End Select
             Case 4
-                Select Case dz.ContentSubKind
+                Select Case dz.ContentVariant
                     Case 0
                         g.DrawString(ToYesNo(dz.txt), dz.font, New SolidBrush(dz.forecolor), rf, dz.TextFormat)
                     Case 1

@@ -68,7 +68,7 @@ Public Class ResizableControl
             Me.Refresh()
         End Set
     End Property
-    Public Property GroupName() As String
+    Public Property ColumnLink() As String
         Get
             Return _gnm
         End Get
@@ -77,7 +77,7 @@ Public Class ResizableControl
             Me.Refresh()
         End Set
     End Property
-    Public Property GroupSpec() As String
+    Public Property RowLink() As String
         Get
             Return _ghs
         End Get
@@ -113,7 +113,7 @@ Public Class ResizableControl
             Me.Refresh()
         End Set
     End Property
-    Public Property DigitSpacing() As Short
+    Public Property Digits() As Short
         Get
             Return _xs
         End Get
@@ -218,7 +218,7 @@ Public Class ResizableControl
     End Sub
     Private Sub dgstr(ByVal g As Graphics)
         ' Otherwise the control's Name is shown centred instead of its value.
-        If Not IsNewTemplate Then
+        If Not ShowSampleData Then
             Dim rf As New RectangleF(0, 0, Me.Width, Me.Height)
             Dim sf As New StringFormat()
             sf.Alignment = StringAlignment.Center
@@ -238,7 +238,7 @@ Public Class ResizableControl
         sf1.LineAlignment = StringAlignment.Center
         ' DisplayText is recomputed from the group and key on every paint. A value set from
         ' outside lasts only until the next repaint.
-        DisplayText = ResolveSummaryText(GroupName, GroupSpec, DefaultPageSize, DefaultPageSize, KeyName)
+        DisplayText = ResolveSummaryText(ColumnLink, RowLink, DefaultPageSize, DefaultPageSize, KeyName)
         Select Case ContentKind
             Case 0
                 g.DrawString(DisplayText, Me.Font, New SolidBrush(Me.ForeColor), rf, TextFormat)
@@ -248,7 +248,7 @@ Public Class ResizableControl
                 If Val(DisplayText) = 0 Then
                     Return
                 End If
-                g.DrawString(FormatRoundedDigits(DisplayText, DigitSpacing), Me.Font, New SolidBrush(Me.ForeColor), rf, TextFormat)
+                g.DrawString(FormatRoundedDigits(DisplayText, Digits), Me.Font, New SolidBrush(Me.ForeColor), rf, TextFormat)
             Case 2
                 If Val(DisplayText) = 0 Then
                     Return
@@ -263,13 +263,13 @@ Public Class ResizableControl
                     Case 3
                         Dim rfm As RectangleF
                         Dim left As Single = 0
-                        ' Draws one character per equal cell, with DigitSpacing + 6 cells. Width
-                        ' 240 with DigitSpacing 6 gives twelve 20-pixel cells. Mid returns an
+                        ' Draws one character per equal cell, with Digits + 6 cells. Width
+                        ' 240 with Digits 6 gives twelve 20-pixel cells. Mid returns an
                         ' empty string past the end, so a short string leaves the trailing cells
                         ' blank.
-                        Dim wm As Single = rf.Width / (DigitSpacing + 6)
-                        Dim s1 As String = PadAmountWithYen(DisplayText, DigitSpacing)
-                        For i1 As Integer = 1 To DigitSpacing + 6
+                        Dim wm As Single = rf.Width / (Digits + 6)
+                        Dim s1 As String = PadAmountWithYen(DisplayText, Digits)
+                        For i1 As Integer = 1 To Digits + 6
                             rfm = New RectangleF(left, rf.Top, wm, rf.Height)
                             g.DrawString(Mid(s1, i1, 1), Me.Font, New SolidBrush(Me.ForeColor), rfm, sf)
                             left += wm
@@ -277,9 +277,9 @@ Public Class ResizableControl
                     Case 4
                         Dim rfm As RectangleF
                         Dim left As Single = 0
-                        Dim wm As Single = rf.Width / (DigitSpacing + 6)
-                        Dim s1 As String = ToChineseDigitsPadded(DisplayText, DigitSpacing)
-                        For i1 As Integer = 1 To DigitSpacing + 6
+                        Dim wm As Single = rf.Width / (Digits + 6)
+                        Dim s1 As String = ToChineseDigitsPadded(DisplayText, Digits)
+                        For i1 As Integer = 1 To Digits + 6
                             rfm = New RectangleF(left, rf.Top, wm, rf.Height)
                             ' Same grid as variant 3, but each character sits at the left of its
                             ' cell.
@@ -830,15 +830,15 @@ Public Class ResizableControl
     Private Sub setxyw()
         ' The array is sized for every control, including this one. The entry at this control's
         ' own index is not filled.
-        ReDim LabelPositions(pnn.ImagePanel.Controls.Count - 1)
-        For i As Short = 0 To pnn.ImagePanel.Controls.Count - 1
+        ReDim LabelPositions(ActiveCanvas.ImagePanel.Controls.Count - 1)
+        For i As Short = 0 To ActiveCanvas.ImagePanel.Controls.Count - 1
             ' Any control with the same Name as this one is skipped.
-            If pnn.ImagePanel.Controls(i).Name <> Me.Name Then
-                LabelPositions(i).name = pnn.ImagePanel.Controls(i).Name
-                LabelPositions(i).X = pnn.ImagePanel.Controls(i).Left
-                LabelPositions(i).Y = pnn.ImagePanel.Controls(i).Top
-                LabelPositions(i).Width = pnn.ImagePanel.Controls(i).Width + pnn.ImagePanel.Controls(i).Left
-                LabelPositions(i).Height = pnn.ImagePanel.Controls(i).Height + pnn.ImagePanel.Controls(i).Top
+            If ActiveCanvas.ImagePanel.Controls(i).Name <> Me.Name Then
+                LabelPositions(i).name = ActiveCanvas.ImagePanel.Controls(i).Name
+                LabelPositions(i).X = ActiveCanvas.ImagePanel.Controls(i).Left
+                LabelPositions(i).Y = ActiveCanvas.ImagePanel.Controls(i).Top
+                LabelPositions(i).Width = ActiveCanvas.ImagePanel.Controls(i).Width + ActiveCanvas.ImagePanel.Controls(i).Left
+                LabelPositions(i).Height = ActiveCanvas.ImagePanel.Controls(i).Height + ActiveCanvas.ImagePanel.Controls(i).Top
             End If
         Next
     End Sub

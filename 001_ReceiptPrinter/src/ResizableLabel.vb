@@ -193,9 +193,9 @@ Public Class ResizableLabel
     End Sub
 
     Private Sub dgstr(ByVal g As Graphics)
-        ' When IsNewTemplate is False, the text is always centered with a fresh format, and
+        ' When ShowSampleData is False, the text is always centered with a fresh format, and
         ' TextFormat, LeftMargin, RightMargin and LeftAnchor have no effect here.
-        If Module1.IsNewTemplate = False Then
+        If Module1.ShowSampleData = False Then
 
             Dim rectF As New RectangleF(0, 0, Me.Width, Me.Height)
             Dim lff As New StringFormat

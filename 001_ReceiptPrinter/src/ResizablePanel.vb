@@ -128,10 +128,10 @@ Public Class ResizablePanel
         b.Dispose()
     End Sub
     ''' <summary>
-    ''' The placeholder text shows only while IsNewTemplate is true and no BackgroundImage is set.
+    ''' The placeholder text shows only while ShowSampleData is true and no BackgroundImage is set.
     ''' </summary>
     Private Sub dgstr(ByVal g As Graphics)
-        If Not IsNewTemplate Then Exit Sub
+        If Not ShowSampleData Then Exit Sub
         dgtxt(g)
     End Sub
     Private Sub dgtxt(ByVal g As Graphics)
@@ -510,14 +510,14 @@ Public Class ResizablePanel
     ''' values.
     ''' </summary>
     Private Sub setxyw()
-        ReDim LabelPositions(pnn.ImagePanel.Controls.Count - 1)
-        For i As Short = 0 To pnn.ImagePanel.Controls.Count - 1
-            If pnn.ImagePanel.Controls(i).Name = Me.Name Then Continue For
-            LabelPositions(i).name = pnn.ImagePanel.Controls(i).Name
-            LabelPositions(i).X = pnn.ImagePanel.Controls(i).Left
-            LabelPositions(i).Y = pnn.ImagePanel.Controls(i).Top
-            LabelPositions(i).Width = pnn.ImagePanel.Controls(i).Width + pnn.ImagePanel.Controls(i).Left
-            LabelPositions(i).Height = pnn.ImagePanel.Controls(i).Height + pnn.ImagePanel.Controls(i).Top
+        ReDim LabelPositions(ActiveCanvas.ImagePanel.Controls.Count - 1)
+        For i As Short = 0 To ActiveCanvas.ImagePanel.Controls.Count - 1
+            If ActiveCanvas.ImagePanel.Controls(i).Name = Me.Name Then Continue For
+            LabelPositions(i).name = ActiveCanvas.ImagePanel.Controls(i).Name
+            LabelPositions(i).X = ActiveCanvas.ImagePanel.Controls(i).Left
+            LabelPositions(i).Y = ActiveCanvas.ImagePanel.Controls(i).Top
+            LabelPositions(i).Width = ActiveCanvas.ImagePanel.Controls(i).Width + ActiveCanvas.ImagePanel.Controls(i).Left
+            LabelPositions(i).Height = ActiveCanvas.ImagePanel.Controls(i).Height + ActiveCanvas.ImagePanel.Controls(i).Top
         Next
     End Sub
     Private Sub ltx_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Leave

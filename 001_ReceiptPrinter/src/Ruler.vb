@@ -1,5 +1,5 @@
 ''' <summary>
-''' A millimetre ruler beside the designer's page (Module1.pnn). The scale starts where the page
+''' A millimetre ruler beside the designer's page (Module1.ActiveCanvas). The scale starts where the page
 ''' starts, moved back by the scroll offset, and is drawn at Scale. Marker is the mouse position
 ''' and MarkerA to MarkerB the selected control's edges, all in page pixels.
 ''' </summary>
@@ -60,8 +60,8 @@ Public MustInherit Class Ruler
         MyBase.OnPaint(e)
         Dim g As Graphics = e.Graphics
         Dim zero As Single = -Offset
-        If pnn IsNot Nothing AndAlso Not pnn.IsDisposed Then
-            Dim p As Point = PointToClient(pnn.PointToScreen(Point.Empty))
+        If ActiveCanvas IsNot Nothing AndAlso Not ActiveCanvas.IsDisposed Then
+            Dim p As Point = PointToClient(ActiveCanvas.PointToScreen(Point.Empty))
             zero += If(Vertical, p.Y, p.X)
         End If
         Dim perMm As Single = If(Vertical, PixelsPerMmY, PixelsPerMmX) * _pi

@@ -447,25 +447,25 @@ Partial Class TemplateDesignerForm
         Me.Canvas.Picture = Nothing
         Me.Canvas.ShowBitmap = False
         Me.Canvas.BitmapChanged = False
-        Me.Canvas.BitmapName = Nothing
+        Me.Canvas.TemplateName = Nothing
         Me.Canvas.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.Canvas.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.Canvas.HasData = False
+        Me.Canvas.PrintHeader = False
         Me.Canvas.DataFileName = Nothing
         Me.Canvas.TextFont = New System.Drawing.Font("宋体", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
         Me.Canvas.TextColor = System.Drawing.SystemColors.ControlText
-        Me.Canvas.FontSize = 0
-        Me.Canvas.ShowFrame = True
+        Me.Canvas.TicketsPerSet = 0
+        Me.Canvas.HorizontalStack = True
         Me.Canvas.PageHeight = 8.0!
         Me.Canvas.Location = New System.Drawing.Point(25, 63)
         Me.Canvas.Name = "Canvas"
-        Me.Canvas.NewBitmapName = Nothing
+        Me.Canvas.NewTemplateName = Nothing
         Me.Canvas.Scale = 1.0!
-        Me.Canvas.ScrollOffset = 0.0!
+        Me.Canvas.TopMargin = 0.0!
         Me.Canvas.Size = New System.Drawing.Size(1218, 437)
         Me.Canvas.TabIndex = 5
         Me.Canvas.PageWidth = 8.0!
-        Me.Canvas.ZeroOffset = 0.0!
+        Me.Canvas.LeftMargin = 0.0!
         '
         'VerticalRuler
         '

@@ -53,7 +53,7 @@ Public Class TemplateDesignerForm
         PixelsPerMmY = g.DpiY / 25.4#
         g.Dispose()
 
-        IsNewTemplate = True
+        ShowSampleData = True
         Me.KeyPreview = True
 
         bmst = ""
@@ -63,21 +63,21 @@ Public Class TemplateDesignerForm
             Canvas.PageHeight = 8
             bjnew = True
             _templateName = nm()
-            Canvas.BitmapName = _templateName
-            Canvas.NewBitmapName = _templateName
+            Canvas.TemplateName = _templateName
+            Canvas.NewTemplateName = _templateName
             adt = "新增票据模板—"
-            Me.Text = adt + Canvas.NewBitmapName
+            Me.Text = adt + Canvas.NewTemplateName
         Else
 
-            Canvas.BitmapName = _templateName
-            Canvas.NewBitmapName = _templateName
+            Canvas.TemplateName = _templateName
+            Canvas.NewTemplateName = _templateName
             adt = "修改票据模板—"
-            Me.Text = adt + Canvas.NewBitmapName
+            Me.Text = adt + Canvas.NewTemplateName
             LoadTemplateXml(ReceiptData.ReadReceiptData(_templateName)) ''重新恢复票据
             Canvas.Refresh()
         End If
 
-        pnn = Canvas
+        ActiveCanvas = Canvas
     End Sub
     Private Function nm() As String
         Dim st() As String = ReceiptData.ListReceiptNames()
@@ -135,7 +135,7 @@ Public Class TemplateDesignerForm
 
     Private Sub ToolStripButton7_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton7.Click
         ''添加打印
-        IsTestMode = True ''设置文档已修改
+        IsModified = True ''设置文档已修改
         Dim ltx1 As New ResizableControl
         ltx1.Name = relnm()
         ltx1.DisplayText = ltx1.Name
@@ -164,14 +164,14 @@ Public Class TemplateDesignerForm
     Private Sub copylt()
         tg = True
 
-        IsTestMode = True ''设置文档已修改
+        IsModified = True ''设置文档已修改
         Dim ltx1 As New ResizableControl
         ltx1.Name = relnm()
         ltx1.ScaleFactor = ScaleY
         ltx1.BorderWidth = lt.BorderWidth
         ltx1.DisplayText = lt.DisplayText
         ltx1.Mode = lt.Mode
-        ltx1.GroupName = lt.GroupName
+        ltx1.ColumnLink = lt.ColumnLink
 
         ltx1.KeyName = ltx1.Name
         Dim stf As New StringFormat
@@ -179,11 +179,11 @@ Public Class TemplateDesignerForm
         stf.LineAlignment = lt.TextFormat.LineAlignment
         stf.FormatFlags = lt.TextFormat.FormatFlags
         ltx1.ContentKind = lt.ContentKind
-        ltx1.DigitSpacing = lt.DigitSpacing
+        ltx1.Digits = lt.Digits
         ltx1.ContentVariant = lt.ContentVariant
-        ltx1.GroupSpec = lt.GroupSpec
+        ltx1.RowLink = lt.RowLink
         Try
-            ltx1.GroupSpec = RowLinkBox.Items(RowLinkBox.SelectedIndex + 1)
+            ltx1.RowLink = RowLinkBox.Items(RowLinkBox.SelectedIndex + 1)
         Catch ex As Exception
 
         End Try
@@ -255,7 +255,7 @@ Public Class TemplateDesignerForm
         tms = 0
         setgnm()
         NameBox.Text = lt.KeyName
-        ColumnLinkBox.SelectedIndex = rgnmi(lt.GroupName)
+        ColumnLinkBox.SelectedIndex = rgnmi(lt.ColumnLink)
         Dim n As Single = PixelsPerMmX * 10
         LeftBox.Text = lt.Left * MmPerPixelX / 10 / ScaleY
         TopBox.Text = lt.Top * MmPerPixelY / 10 / ScaleY
@@ -263,7 +263,7 @@ Public Class TemplateDesignerForm
         HeightBox.Text = lt.Height * MmPerPixelY / 10 / ScaleY
 
         BorderTypeBox.SelectedIndex = lt.BorderWidth
-        RowLinkBox.SelectedIndex = rghsi(lt.GroupSpec)
+        RowLinkBox.SelectedIndex = rghsi(lt.RowLink)
     End Sub
 
     Private Function rghsi(ByVal st As String) As Short
@@ -373,16 +373,16 @@ Public Class TemplateDesignerForm
                 NameBox.Text = dz.name
             Case 1
                 NameBox.Text = ""
-                ColumnLinkBox.SelectedIndex = rgnmi(dz.BoundName)
-                RowLinkBox.SelectedIndex = rghsi(dz.BoundSource)
+                ColumnLinkBox.SelectedIndex = rgnmi(dz.ColumnLink)
+                RowLinkBox.SelectedIndex = rghsi(dz.RowLink)
             Case 2
                 NameBox.Text = dz.name
-                ColumnLinkBox.SelectedIndex = rgnmi(dz.BoundName)
-                RowLinkBox.SelectedIndex = rghsi(dz.BoundSource)
+                ColumnLinkBox.SelectedIndex = rgnmi(dz.ColumnLink)
+                RowLinkBox.SelectedIndex = rghsi(dz.RowLink)
             Case 3
                 NameBox.Text = dz.name
-                ColumnLinkBox.SelectedIndex = rgnmi(dz.BoundName)
-                RowLinkBox.SelectedIndex = rghsi(dz.BoundSource)
+                ColumnLinkBox.SelectedIndex = rgnmi(dz.ColumnLink)
+                RowLinkBox.SelectedIndex = rghsi(dz.RowLink)
         End Select
         tg = False
 
@@ -391,7 +391,7 @@ Public Class TemplateDesignerForm
     Private Sub Form1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If TypeOf Me.ActiveControl Is TextBoxBase Then Exit Sub ''keys typed in a text box edit its text
         If e.KeyValue = 46 Then ''delete
-            IsTestMode = True
+            IsModified = True
             Canvas.ImagePanel.Controls.Remove(Me.lt)
             Me.lt.Dispose()
         End If
@@ -401,7 +401,7 @@ Public Class TemplateDesignerForm
     End Sub
     Private Sub Lan5_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteButton.Click
         ''删除此控件
-        IsTestMode = True
+        IsModified = True
         Canvas.ImagePanel.Controls.Remove(Me.lt)
     End Sub
     Private Sub bg_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BorderTypeBox.SelectedIndexChanged
@@ -409,7 +409,7 @@ Public Class TemplateDesignerForm
         If tg Then
             Exit Sub
         End If
-        IsTestMode = True ''设置文档已修改
+        IsModified = True ''设置文档已修改
         If lt.BorderWidth = BorderTypeBox.SelectedIndex Then
             Exit Sub
         End If
@@ -422,7 +422,7 @@ Public Class TemplateDesignerForm
         If tg Then
             Exit Sub
         End If
-        IsTestMode = True ''设置文档已修改
+        IsModified = True ''设置文档已修改
         Select Case tms
             Case 0
                 Try
@@ -444,12 +444,12 @@ Public Class TemplateDesignerForm
         If tg Then
             Exit Sub
         End If
-        IsTestMode = True ''设置文档已修改
+        IsModified = True ''设置文档已修改
         Select Case tms
             Case 0
                 Try
                     If ColumnLinkBox.SelectedIndex > -1 Then
-                        lt.GroupName = ColumnLinkBox.Items(ColumnLinkBox.SelectedIndex)
+                        lt.ColumnLink = ColumnLinkBox.Items(ColumnLinkBox.SelectedIndex)
                         lt.Refresh()
                     End If
                 Catch ex As Exception
@@ -458,9 +458,9 @@ Public Class TemplateDesignerForm
             Case 1 ''表格
                 Try
                     Dim a As GridControl.GridCell = bgk.SelectedCell
-                    a.BoundName = ColumnLinkBox.Items(ColumnLinkBox.SelectedIndex)
+                    a.ColumnLink = ColumnLinkBox.Items(ColumnLinkBox.SelectedIndex)
                     If bgk.SelectedGroup = 1 Then
-                        a.BoundSource = "表格行填充 在表格内容中行数递增填充"
+                        a.RowLink = "表格行填充 在表格内容中行数递增填充"
                     End If
                     bgk.SelectedCell = a
                 Catch ex As Exception
@@ -472,18 +472,18 @@ Public Class TemplateDesignerForm
         Select Case tms
             Case 0
                 If RowLinkBox.Enabled Then
-                    lt.GroupSpec = RowLinkBox.Items(RowLinkBox.SelectedIndex)
+                    lt.RowLink = RowLinkBox.Items(RowLinkBox.SelectedIndex)
                 Else
-                    lt.GroupSpec = ""
+                    lt.RowLink = ""
                 End If
             Case 1
                 If RowLinkBox.Enabled Then
                     Dim a As GridControl.GridCell = bgk.SelectedCell
-                    a.BoundSource = RowLinkBox.Items(RowLinkBox.SelectedIndex)
+                    a.RowLink = RowLinkBox.Items(RowLinkBox.SelectedIndex)
                     bgk.SelectedCell = a
                 Else
                     Dim a As GridControl.GridCell = bgk.SelectedCell
-                    a.BoundSource = ""
+                    a.RowLink = ""
                     bgk.SelectedCell = a
                 End If
         End Select
@@ -491,7 +491,7 @@ Public Class TemplateDesignerForm
 
     ''修改左边界
     Private Sub Lt2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LeftBox.TextChanged
-        IsTestMode = True ''设置文档已修改
+        IsModified = True ''设置文档已修改
 
         Try
 
@@ -505,7 +505,7 @@ Public Class TemplateDesignerForm
 
     ''修改上边界
     Private Sub Lt5_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TopBox.TextChanged
-        IsTestMode = True ''设置文档已修改
+        IsModified = True ''设置文档已修改
 
         Try
 
@@ -518,7 +518,7 @@ Public Class TemplateDesignerForm
     End Sub
     ''修改宽度
     Private Sub Lt3_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WidthBox.TextChanged
-        IsTestMode = True ''设置文档已修改
+        IsModified = True ''设置文档已修改
 
         Try
 
@@ -531,7 +531,7 @@ Public Class TemplateDesignerForm
     End Sub
     ''修改高度
     Private Sub Lt4_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HeightBox.TextChanged
-        IsTestMode = True ''设置文档已修改
+        IsModified = True ''设置文档已修改
 
         Try
 
@@ -551,7 +551,7 @@ Public Class TemplateDesignerForm
                 nf.TextFormat = d1
                 nf.ShowDialog()
                 If nf.Text = "ok" Then
-                    IsTestMode = True ''设置文档已修改
+                    IsModified = True ''设置文档已修改
                     d1 = nf.TextFormat
                     lt.TextFormat = d1
                 End If
@@ -582,7 +582,7 @@ Public Class TemplateDesignerForm
                 Dim p1 As Point = lt.Location
                 Dim s1 As Size = lt.Size
                 If nf.ShowDialog() = DialogResult.OK Then
-                    IsTestMode = True ''设置文档已修改
+                    IsModified = True ''设置文档已修改
 
                     lt.Font = New Font(nf.Font.FontFamily, nf.Font.Size * ScaleY, nf.Font.Style)
                     lt.ForeColor = nf.Color
@@ -614,28 +614,28 @@ Public Class TemplateDesignerForm
             Case 0
 
                 Dim nf As New Form9
-                nf._selectedTypeIndex = lt.ContentKind
-                nf._savedFormatIndex = lt.ContentVariant
-                nf._savedSecondaryIndex = lt.DigitSpacing
+                nf.ContentKind = lt.ContentKind
+                nf.ContentVariant = lt.ContentVariant
+                nf.Digits = lt.Digits
                 nf.ShowDialog()
                 If nf.Text = "ok" Then
-                    IsTestMode = True ''设置文档已修改
+                    IsModified = True ''设置文档已修改
 
-                    lt.ContentKind = nf._selectedTypeIndex
-                    lt.ContentVariant = nf._savedFormatIndex
-                    lt.DigitSpacing = nf._savedSecondaryIndex
+                    lt.ContentKind = nf.ContentKind
+                    lt.ContentVariant = nf.ContentVariant
+                    lt.Digits = nf.Digits
                 End If
             Case 1
                 Dim nf As New Form9
-                nf._selectedTypeIndex = bgk.SelectedCell.ContentKind
-                nf._savedFormatIndex = bgk.SelectedCell.ContentSubKind
-                nf._savedSecondaryIndex = bgk.SelectedCell.CharCount
+                nf.ContentKind = bgk.SelectedCell.ContentKind
+                nf.ContentVariant = bgk.SelectedCell.ContentVariant
+                nf.Digits = bgk.SelectedCell.Digits
                 nf.ShowDialog()
                 If nf.Text = "ok" Then
                     Dim a As GridControl.GridCell = bgk.SelectedCell
-                    a.ContentKind = nf._selectedTypeIndex
-                    a.ContentSubKind = nf._savedFormatIndex
-                    a.CharCount = nf._savedSecondaryIndex
+                    a.ContentKind = nf.ContentKind
+                    a.ContentVariant = nf.ContentVariant
+                    a.Digits = nf.Digits
                     bgk.SelectedCell = a
                 End If
         End Select
@@ -648,13 +648,13 @@ Public Class TemplateDesignerForm
 
         nf.SavedWidth = Canvas.PageWidth
         nf.SavedHeight = Canvas.PageHeight
-        nf.SavedTicketsPerSet = Canvas.FontSize
-        nf.SavedPrintHeader = Canvas.HasData
-        nf.SavedHorizontalStack = Canvas.ShowFrame
+        nf.SavedTicketsPerSet = Canvas.TicketsPerSet
+        nf.SavedPrintHeader = Canvas.PrintHeader
+        nf.SavedHorizontalStack = Canvas.HorizontalStack
         nf.BackgroundFileName = Canvas.DataFileName
         nf.DefaultFontLabel.Font = Canvas.TextFont
         nf.DefaultFontLabel.ForeColor = Canvas.TextColor
-        nf.SavedTemplateName = Canvas.NewBitmapName
+        nf.SavedTemplateName = Canvas.NewTemplateName
         nf.ShowDialog()
         If nf.Text = "ok" Then
 
@@ -666,18 +666,18 @@ Public Class TemplateDesignerForm
             End If
             Canvas.PageWidth = nf.SavedWidth
             Canvas.PageHeight = nf.SavedHeight
-            Canvas.FontSize = nf.SavedTicketsPerSet
-            Canvas.HasData = nf.SavedPrintHeader
-            Canvas.ShowFrame = nf.SavedHorizontalStack
+            Canvas.TicketsPerSet = nf.SavedTicketsPerSet
+            Canvas.PrintHeader = nf.SavedPrintHeader
+            Canvas.HorizontalStack = nf.SavedHorizontalStack
             If nf.BackgroundFileName <> "" Then
                 Canvas.BitmapChanged = True
             End If
             Canvas.TextFont = nf.DefaultFontLabel.Font
             Canvas.TextColor = nf.DefaultFontLabel.ForeColor
-            Canvas.NewBitmapName = nf.SavedTemplateName
+            Canvas.NewTemplateName = nf.SavedTemplateName
             Canvas.Refresh()
             Canvas.ImagePanel.Refresh()
-            Me.Text = adt + Canvas.NewBitmapName
+            Me.Text = adt + Canvas.NewTemplateName
         End If
 
     End Sub
@@ -691,12 +691,12 @@ Public Class TemplateDesignerForm
             setbmsa()
             setbmsb()
             If bjnew Then ''不是修改
-                ReceiptData.shsanew(Canvas.NewBitmapName, saxml())
+                ReceiptData.shsanew(Canvas.NewTemplateName, saxml())
                 bjnew = False
             Else
-                ReceiptData.shsaed(Canvas.NewBitmapName, Canvas.BitmapName, saxml())
+                ReceiptData.shsaed(Canvas.NewTemplateName, Canvas.TemplateName, saxml())
             End If
-            Canvas.BitmapName = Canvas.NewBitmapName ''以前时的名称
+            Canvas.TemplateName = Canvas.NewTemplateName ''以前时的名称
         Catch ex As Exception
             MsgBox("错误：保存票据模板时出现错误。" + vbCrLf + "详情：" + ex.ToString + vbCrLf + "错误号：0X80001", MsgBoxStyle.Critical, "小菜鸟票据软件")
             Exit Sub
@@ -787,10 +787,10 @@ Public Class TemplateDesignerForm
             xmlnode.AppendChild(elem)
 
             elem = xmlDoc.CreateElement("bj") ''保存背景信息
-            elem.SetAttribute("bnm", Canvas.NewBitmapName) '背景名 
+            elem.SetAttribute("bnm", Canvas.NewTemplateName) '背景名 
             elem.SetAttribute("ww", Canvas.PageWidth.ToString) '背景宽
             elem.SetAttribute("hh", Canvas.PageHeight.ToString) '背景高
-            elem.SetAttribute("fs", BoolToFlag(Canvas.FontSize)) '是否分栏
+            elem.SetAttribute("fs", BoolToFlag(Canvas.TicketsPerSet)) '是否分栏
             Dim node0 As XmlElement
             Dim ncvt As New FontConverter
             Dim snctr As String = ncvt.ConvertToString(Canvas.TextFont) '字体
@@ -798,14 +798,14 @@ Public Class TemplateDesignerForm
 
 
             elem.SetAttribute("fntc", Canvas.TextColor.ToArgb.ToString)
-            elem.SetAttribute("ft", BoolToFlag(Canvas.ShowFrame)) ''是否在打印前显示打印属性
+            elem.SetAttribute("ft", BoolToFlag(Canvas.HorizontalStack)) ''是否在打印前显示打印属性
             elem.SetAttribute("bmtf", BoolToFlag(Canvas.ShowBitmap)) ''是否有背景图片
-            elem.SetAttribute("zbj", Canvas.ZeroOffset.ToString) ''整体左边界
-            elem.SetAttribute("sbj", Canvas.ScrollOffset.ToString) ''整体上边界
+            elem.SetAttribute("zbj", Canvas.LeftMargin.ToString) ''整体左边界
+            elem.SetAttribute("sbj", Canvas.TopMargin.ToString) ''整体上边界
 
             If Canvas.ShowBitmap Then
                 elem.SetAttribute("bm", Canvas.DataFileName) ''背景工作表中的图片名称
-                elem.SetAttribute("dt", BoolToFlag(Canvas.HasData)) '是否打印背景图片
+                elem.SetAttribute("dt", BoolToFlag(Canvas.PrintHeader)) '是否打印背景图片
             Else
                 elem.SetAttribute("bm", "") ''背景工作表中的图片名称
             End If
@@ -831,11 +831,11 @@ Public Class TemplateDesignerForm
                         node0.SetAttribute("txt", lt0.DisplayText)
                         node0.SetAttribute("ms", lt0.Mode.ToString)
                         node0.SetAttribute("nm", lt0.KeyName)
-                        node0.SetAttribute("gnm", lt0.GroupName)
-                        node0.SetAttribute("ghs", lt0.GroupSpec.ToString)
+                        node0.SetAttribute("gnm", lt0.ColumnLink)
+                        node0.SetAttribute("ghs", lt0.RowLink.ToString)
                         node0.SetAttribute("df", StringFormatToCode(lt0.TextFormat))
                         node0.SetAttribute("ls", lt0.ContentKind.ToString)
-                        node0.SetAttribute("xs", lt0.DigitSpacing.ToString)
+                        node0.SetAttribute("xs", lt0.Digits.ToString)
                         node0.SetAttribute("lsa", lt0.ContentVariant.ToString)
                         node0.SetAttribute("top", lt0.Top * MmPerPixelX / Module1.ScaleY.ToString) ''顶部
                         node0.SetAttribute("left", lt0.Left * MmPerPixelX / Module1.ScaleY.ToString) ''左部
@@ -887,16 +887,16 @@ Public Class TemplateDesignerForm
                 node0.SetAttribute("name", rst(dz1.name))
                 node0.SetAttribute("txt", rst(dz1.txt))
                 node0.SetAttribute("nm", rst(dz1.KeyName))
-                node0.SetAttribute("gnm", rst(dz1.BoundName))
+                node0.SetAttribute("gnm", rst(dz1.ColumnLink))
                 node0.SetAttribute("gh", rst(dz1.BoundIndex))
-                node0.SetAttribute("ghs", rst(dz1.BoundSource))
+                node0.SetAttribute("ghs", rst(dz1.RowLink))
                 If dz1.TextFormat Is Nothing Then
                     dz1.TextFormat = mdf
                 End If
                 node0.SetAttribute("df", StringFormatToCode(dz1.TextFormat))
                 node0.SetAttribute("ls", dz1.ContentKind.ToString)
-                node0.SetAttribute("xs", dz1.CharCount.ToString)
-                node0.SetAttribute("lsa", dz1.ContentSubKind.ToString)
+                node0.SetAttribute("xs", dz1.Digits.ToString)
+                node0.SetAttribute("lsa", dz1.ContentVariant.ToString)
                 node0.SetAttribute("ww", dz1.Width * MmPerPixelX / Module1.ScaleY.ToString)
                 If Not dz1.font Is Nothing Then
                     ncvt = New FontConverter
@@ -915,16 +915,16 @@ Public Class TemplateDesignerForm
                 node0.SetAttribute("name", rst(dz1.name))
                 node0.SetAttribute("txt", rst(dz1.txt))
                 node0.SetAttribute("nm", rst(dz1.KeyName))
-                node0.SetAttribute("gnm", rst(dz1.BoundName))
+                node0.SetAttribute("gnm", rst(dz1.ColumnLink))
                 node0.SetAttribute("gh", rst(dz1.BoundIndex))
-                node0.SetAttribute("ghs", rst(dz1.BoundSource))
+                node0.SetAttribute("ghs", rst(dz1.RowLink))
                 If dz1.TextFormat Is Nothing Then
                     dz1.TextFormat = mdf
                 End If
                 node0.SetAttribute("df", StringFormatToCode(dz1.TextFormat))
                 node0.SetAttribute("ls", dz1.ContentKind.ToString)
-                node0.SetAttribute("xs", dz1.CharCount.ToString)
-                node0.SetAttribute("lsa", dz1.ContentSubKind.ToString)
+                node0.SetAttribute("xs", dz1.Digits.ToString)
+                node0.SetAttribute("lsa", dz1.ContentVariant.ToString)
                 node0.SetAttribute("ww", dz1.Width * MmPerPixelX / Module1.ScaleY.ToString)
                 If dz1.font Is Nothing Then
                     dz1.font = mfont
@@ -944,16 +944,16 @@ Public Class TemplateDesignerForm
                 node0.SetAttribute("name", rst(dz1.name))
                 node0.SetAttribute("txt", rst(dz1.txt))
                 node0.SetAttribute("nm", rst(dz1.KeyName))
-                node0.SetAttribute("gnm", rst(dz1.BoundName))
+                node0.SetAttribute("gnm", rst(dz1.ColumnLink))
                 node0.SetAttribute("gh", rst(dz1.BoundIndex))
-                node0.SetAttribute("ghs", rst(dz1.BoundSource))
+                node0.SetAttribute("ghs", rst(dz1.RowLink))
                 If dz1.TextFormat Is Nothing Then
                     dz1.TextFormat = mdf
                 End If
                 node0.SetAttribute("df", StringFormatToCode(dz1.TextFormat))
                 node0.SetAttribute("ls", dz1.ContentKind.ToString)
-                node0.SetAttribute("xs", dz1.CharCount.ToString)
-                node0.SetAttribute("lsa", dz1.ContentSubKind.ToString)
+                node0.SetAttribute("xs", dz1.Digits.ToString)
+                node0.SetAttribute("lsa", dz1.ContentVariant.ToString)
                 node0.SetAttribute("ww", dz1.Width * MmPerPixelX / Module1.ScaleY.ToString)
                 If dz1.font Is Nothing Then
                     dz1.font = mfont
@@ -973,16 +973,16 @@ Public Class TemplateDesignerForm
                 node0.SetAttribute("name", rst(dz1.name))
                 node0.SetAttribute("txt", rst(dz1.txt))
                 node0.SetAttribute("nm", rst(dz1.KeyName))
-                node0.SetAttribute("gnm", rst(dz1.BoundName))
+                node0.SetAttribute("gnm", rst(dz1.ColumnLink))
                 node0.SetAttribute("gh", rst(dz1.BoundIndex))
-                node0.SetAttribute("ghs", rst(dz1.BoundSource))
+                node0.SetAttribute("ghs", rst(dz1.RowLink))
                 If dz1.TextFormat Is Nothing Then
                     dz1.TextFormat = mdf
                 End If
                 node0.SetAttribute("df", StringFormatToCode(dz1.TextFormat))
                 node0.SetAttribute("ls", dz1.ContentKind.ToString)
-                node0.SetAttribute("xs", dz1.CharCount.ToString)
-                node0.SetAttribute("lsa", dz1.ContentSubKind.ToString)
+                node0.SetAttribute("xs", dz1.Digits.ToString)
+                node0.SetAttribute("lsa", dz1.ContentVariant.ToString)
                 node0.SetAttribute("ww", dz1.Width * MmPerPixelX / Module1.ScaleY.ToString)
                 If dz1.font Is Nothing Then
                     dz1.font = mfont
@@ -1034,28 +1034,28 @@ Public Class TemplateDesignerForm
             sh = elem.GetAttribute("dh")
             nodec = xmlnode.SelectSingleNode("bj") ''背景信息
             elem = nodec
-            Canvas.BitmapName = elem.GetAttribute("bnm")
-            Canvas.NewBitmapName = elem.GetAttribute("bnm")
+            Canvas.TemplateName = elem.GetAttribute("bnm")
+            Canvas.NewTemplateName = elem.GetAttribute("bnm")
             Canvas.PageWidth = Val(elem.GetAttribute("ww")) ''背景宽
             Canvas.PageHeight = Val(elem.GetAttribute("hh")) ''背景高
-            Canvas.FontSize = FlagToBool(elem.GetAttribute("fs")) ''是否分栏
+            Canvas.TicketsPerSet = FlagToBool(elem.GetAttribute("fs")) ''是否分栏
             Dim tmp As Single = 0
             Dim ncvt As New FontConverter
             Dim nf As Font = ncvt.ConvertFromString(elem.GetAttribute("fnt")) '字体
             Canvas.TextFont = nf
             Canvas.TextColor = Color.FromArgb(Val(elem.GetAttribute("fntc")))
 
-            Canvas.ShowFrame = FlagToBool(elem.GetAttribute("ft")) ''是否在打印前显示打印属性
+            Canvas.HorizontalStack = FlagToBool(elem.GetAttribute("ft")) ''是否在打印前显示打印属性
             Canvas.ShowBitmap = FlagToBool(elem.GetAttribute("bmtf"))
 
-            Canvas.ZeroOffset = Val(elem.GetAttribute("zbj")) ''整体左边界
-            Canvas.ScrollOffset = Val(elem.GetAttribute("sbj")) ''整体上边界
+            Canvas.LeftMargin = Val(elem.GetAttribute("zbj")) ''整体左边界
+            Canvas.TopMargin = Val(elem.GetAttribute("sbj")) ''整体上边界
 
             If Canvas.ShowBitmap Then '与纸张模式和背景图片有关。
                 bmst = elem.GetAttribute("bm") ''背景工作表中的图片名称
                 Canvas.Picture = ReceiptData.LoadBackgroundImage(bmst)
                 Canvas.DataFileName = bmst
-                Canvas.HasData = FlagToBool(elem.GetAttribute("dt")) '是否打印背景图片
+                Canvas.PrintHeader = FlagToBool(elem.GetAttribute("dt")) '是否打印背景图片
             Else
             End If
 
@@ -1089,11 +1089,11 @@ Public Class TemplateDesignerForm
                 lt2.DisplayText = elem.GetAttribute("txt")
                 lt2.Mode = Val(elem.GetAttribute("ms"))
                 lt2.KeyName = elem.GetAttribute("nm")
-                lt2.GroupName = elem.GetAttribute("gnm")
+                lt2.ColumnLink = elem.GetAttribute("gnm")
                 lt2.GroupHeight = Val(elem.GetAttribute("gh"))
-                lt2.GroupSpec = elem.GetAttribute("ghs")
+                lt2.RowLink = elem.GetAttribute("ghs")
                 lt2.ContentKind = Val(elem.GetAttribute("ls"))
-                lt2.DigitSpacing = Val(elem.GetAttribute("xs"))
+                lt2.Digits = Val(elem.GetAttribute("xs"))
                 lt2.ContentVariant = Val(elem.GetAttribute("lsa"))
                 lt2.Top = Val(elem.GetAttribute("top")) / MmPerPixelX * ScaleY
                 lt2.Left = Val(elem.GetAttribute("left")) / MmPerPixelX * ScaleY
@@ -1145,13 +1145,13 @@ Public Class TemplateDesignerForm
                 btt(kz).name = elem.GetAttribute("name")
                 btt(kz).txt = elem.GetAttribute("txt")
                 btt(kz).KeyName = elem.GetAttribute("nm")
-                btt(kz).BoundName = elem.GetAttribute("gnm")
+                btt(kz).ColumnLink = elem.GetAttribute("gnm")
                 btt(kz).BoundIndex = elem.GetAttribute("gh")
-                btt(kz).BoundSource = elem.GetAttribute("ghs")
+                btt(kz).RowLink = elem.GetAttribute("ghs")
                 btt(kz).TextFormat = ToStringFormat(elem.GetAttribute("df"))
                 btt(kz).ContentKind = Val(elem.GetAttribute("ls"))
-                btt(kz).CharCount = Val(elem.GetAttribute("xs"))
-                btt(kz).ContentSubKind = Val(elem.GetAttribute("lsa"))
+                btt(kz).Digits = Val(elem.GetAttribute("xs"))
+                btt(kz).ContentVariant = Val(elem.GetAttribute("lsa"))
                 btt(kz).Width = Val(elem.GetAttribute("ww")) / MmPerPixelX * ScaleY
                 ncvt = New FontConverter
                 Dim cellFont As Font = ncvt.ConvertFromString(elem.GetAttribute("font")) '字体
@@ -1168,13 +1168,13 @@ Public Class TemplateDesignerForm
                 clt(kz).name = elem.GetAttribute("name")
                 clt(kz).txt = elem.GetAttribute("txt")
                 clt(kz).KeyName = elem.GetAttribute("nm")
-                clt(kz).BoundName = elem.GetAttribute("gnm")
+                clt(kz).ColumnLink = elem.GetAttribute("gnm")
                 clt(kz).BoundIndex = elem.GetAttribute("gh")
-                clt(kz).BoundSource = elem.GetAttribute("ghs")
+                clt(kz).RowLink = elem.GetAttribute("ghs")
                 clt(kz).TextFormat = ToStringFormat(elem.GetAttribute("df"))
                 clt(kz).ContentKind = Val(elem.GetAttribute("ls"))
-                clt(kz).CharCount = Val(elem.GetAttribute("xs"))
-                clt(kz).ContentSubKind = Val(elem.GetAttribute("lsa"))
+                clt(kz).Digits = Val(elem.GetAttribute("xs"))
+                clt(kz).ContentVariant = Val(elem.GetAttribute("lsa"))
                 clt(kz).Width = Val(elem.GetAttribute("ww")) / MmPerPixelX * ScaleY
                 ncvt = New FontConverter
                 Dim cellFont As Font = ncvt.ConvertFromString(elem.GetAttribute("font")) '字体
@@ -1189,13 +1189,13 @@ Public Class TemplateDesignerForm
                 sj1t(kz).name = elem.GetAttribute("name")
                 sj1t(kz).txt = elem.GetAttribute("txt")
                 sj1t(kz).KeyName = elem.GetAttribute("nm")
-                sj1t(kz).BoundName = elem.GetAttribute("gnm")
+                sj1t(kz).ColumnLink = elem.GetAttribute("gnm")
                 sj1t(kz).BoundIndex = elem.GetAttribute("gh")
-                sj1t(kz).BoundSource = elem.GetAttribute("ghs")
+                sj1t(kz).RowLink = elem.GetAttribute("ghs")
                 sj1t(kz).TextFormat = ToStringFormat(elem.GetAttribute("df"))
                 sj1t(kz).ContentKind = Val(elem.GetAttribute("ls"))
-                sj1t(kz).CharCount = Val(elem.GetAttribute("xs"))
-                sj1t(kz).ContentSubKind = Val(elem.GetAttribute("lsa"))
+                sj1t(kz).Digits = Val(elem.GetAttribute("xs"))
+                sj1t(kz).ContentVariant = Val(elem.GetAttribute("lsa"))
                 sj1t(kz).Width = Val(elem.GetAttribute("ww")) / MmPerPixelX * ScaleY
                 ncvt = New FontConverter
                 Dim cellFont As Font = ncvt.ConvertFromString(elem.GetAttribute("font")) '字体
@@ -1211,13 +1211,13 @@ Public Class TemplateDesignerForm
                 sj2t(kz).name = elem.GetAttribute("name")
                 sj2t(kz).txt = elem.GetAttribute("txt")
                 sj2t(kz).KeyName = elem.GetAttribute("nm")
-                sj2t(kz).BoundName = elem.GetAttribute("gnm")
+                sj2t(kz).ColumnLink = elem.GetAttribute("gnm")
                 sj2t(kz).BoundIndex = elem.GetAttribute("gh")
-                sj2t(kz).BoundSource = elem.GetAttribute("ghs")
+                sj2t(kz).RowLink = elem.GetAttribute("ghs")
                 sj2t(kz).TextFormat = ToStringFormat(elem.GetAttribute("df"))
                 sj2t(kz).ContentKind = Val(elem.GetAttribute("ls"))
-                sj2t(kz).CharCount = Val(elem.GetAttribute("xs"))
-                sj2t(kz).ContentSubKind = Val(elem.GetAttribute("lsa"))
+                sj2t(kz).Digits = Val(elem.GetAttribute("xs"))
+                sj2t(kz).ContentVariant = Val(elem.GetAttribute("lsa"))
                 sj2t(kz).Width = Val(elem.GetAttribute("ww")) / MmPerPixelX * ScaleY
                 ncvt = New FontConverter
                 Dim cellFont As Font = ncvt.ConvertFromString(elem.GetAttribute("font")) '字体
@@ -1258,16 +1258,16 @@ Public Class TemplateDesignerForm
     End Function
 
     Private Sub 按控件名称显示ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 按控件名称显示ToolStripMenuItem.Click
-        If Module1.IsNewTemplate = False Then Exit Sub
+        If Module1.ShowSampleData = False Then Exit Sub
         DisplayModeButton.Text = "按打印名称显示"
-        Module1.IsNewTemplate = False
+        Module1.ShowSampleData = False
         Canvas.Refresh()
     End Sub
 
     Private Sub 按例子数据显示ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 按例子数据显示ToolStripMenuItem.Click
-        If Module1.IsNewTemplate Then Exit Sub
+        If Module1.ShowSampleData Then Exit Sub
         DisplayModeButton.Text = "按实际打印显示"
-        Module1.IsNewTemplate = True
+        Module1.ShowSampleData = True
         Canvas.Refresh()
     End Sub
 
@@ -1278,14 +1278,14 @@ Public Class TemplateDesignerForm
     Private Sub ToolStripButton6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton6.Click
         sa() ''保存
         Dim nf As New PrintForm
-        nf.BillName = Canvas.BitmapName
+        nf.BillName = Canvas.TemplateName
         nf.ShowDialog()
 
         ''启用打印测试
-        IsButtonEnabled = True
+        PrintTestEnabled = True
         If nf.BillPrinted Then
-            Canvas.ZeroOffset = nf.LeftMarginBox.Value
-            Canvas.ScrollOffset = nf.TopMarginBox.Value
+            Canvas.LeftMargin = nf.LeftMarginBox.Value
+            Canvas.TopMargin = nf.TopMarginBox.Value
         End If
 
     End Sub

@@ -7,37 +7,37 @@ Module prmenu
         Public TemplateName As String
         Public PageWidth As Single
         Public PageHeight As Single
-        Public ScaleToFit As Short
-        Public ShowHeader As Boolean
-        Public ShowDate As Boolean
-        Public DateImageName As String
+        Public TicketsPerSet As Short
+        Public HorizontalStack As Boolean
+        Public PrintHeader As Boolean
+        Public BackgroundImageName As String
         Public HasBackground As Boolean
         Public BackgroundImage As Bitmap '打印说明图片
-        Public ZoomRatio As Single
-        Public Spacing As Single  '页面顶部位置/每页之间的空白
-        Public lodt As Boolean
-        Public lotop As Single
-        Public loleft As Single
-        Public lowidth As Single
-        Public loheight As Single
+        Public LeftMargin As Single
+        Public TopMargin As Single  '页面顶部位置/每页之间的空白
+        Public ShowLogo As Boolean
+        Public LogoTop As Single
+        Public LogoLeft As Single
+        Public LogoWidth As Single
+        Public LogoHeight As Single
         Public LogoFileName As String
-        Public lobm As Bitmap
-        Public HeaderGrid As GridLayout
+        Public LogoImage As Bitmap
+        Public Table As GridLayout
         Public TitleCells() As GridControl.GridCell
-        Public ClientCells() As GridControl.GridCell
-        Public Section1Cells() As GridControl.GridCell
-        Public Section2Cells() As GridControl.GridCell
+        Public ContentCells() As GridControl.GridCell
+        Public SubRow1Cells() As GridControl.GridCell
+        Public SubRow2Cells() As GridControl.GridCell
 
     End Structure
     Public Structure FieldDefinition
         Public name As String
         Public txt As String
-        Public GroupName As String
-        Public GroupHeader As String
+        Public ColumnLink As String
+        Public RowLink As String
         Public GroupHeight As Integer
-        Public LeftMargin As Short
-        Public RightMargin As Short
-        Public LineSpacing As Short
+        Public ContentKind As Short
+        Public Digits As Short
+        Public ContentVariant As Short
         Public font As Font
         Public TextFormat As StringFormat
         Public ForeColor As System.Drawing.Color
@@ -45,9 +45,9 @@ Module prmenu
         Public left As Single
         Public width As Single
         Public height As Single
-        Public Gap As Single
-        Public MaxLines As Short
-        Public Caption As String
+        Public BorderWidth As Single
+        Public Mode As Short
+        Public KeyName As String
     End Structure
     Public Structure GridLayout
         Public IsVisible As Boolean
@@ -55,18 +55,18 @@ Module prmenu
         Public InnerBorderWidth As Short
         Public RowCount As Short
         Public ColumnCount As Short
-        Public HasTopLine As Boolean
-        Public LineHeight As Single
+        Public HasTitleRow As Boolean
+        Public TitleRowHeight As Single
 
         '第一段说明
-        Public HasLine1 As Boolean
-        Public Line1Height As Single
-        Public Line1Cells As Short
+        Public HasSubRow1 As Boolean
+        Public SubRow1Height As Single
+        Public SubRow1Columns As Short
 
         '第二段说明
-        Public HasLine2 As Boolean
-        Public Line2Height As Single
-        Public Line2Cells As Short
+        Public HasSubRow2 As Boolean
+        Public SubRow2Height As Single
+        Public SubRow2Columns As Short
 
         '表格位置信息
         Public Top As Single
@@ -163,29 +163,29 @@ Module prmenu
             pabh.TemplateName = xeleme.GetAttribute("bnm")
             pabh.PageWidth = Val(xeleme.GetAttribute("ww"))
             pabh.PageHeight = Val(xeleme.GetAttribute("hh"))
-            pabh.ScaleToFit = FlagToBool(xeleme.GetAttribute("fs"))
-            pabh.ShowHeader = FlagToBool(xeleme.GetAttribute("ft"))
+            pabh.TicketsPerSet = FlagToBool(xeleme.GetAttribute("fs"))
+            pabh.HorizontalStack = FlagToBool(xeleme.GetAttribute("ft"))
             pabh.HasBackground = FlagToBool(xeleme.GetAttribute("bmtf"))
-            pabh.ZoomRatio = Val(xeleme.GetAttribute("zbj"))
-            pabh.Spacing = Val(xeleme.GetAttribute("sbj"))
+            pabh.LeftMargin = Val(xeleme.GetAttribute("zbj"))
+            pabh.TopMargin = Val(xeleme.GetAttribute("sbj"))
 
 
             '获取页面打印说明相关信息
             If pabh.HasBackground Then
                 pabh.BackgroundImage = LoadBackgroundImage(xeleme.GetAttribute("bm"))
-                pabh.DateImageName = xeleme.GetAttribute("bm")
-                pabh.ShowDate = FlagToBool(xeleme.GetAttribute("dt"))
+                pabh.BackgroundImageName = xeleme.GetAttribute("bm")
+                pabh.PrintHeader = FlagToBool(xeleme.GetAttribute("dt"))
             End If
 
             '读取LOGO信息
-            pabh.lodt = FlagToBool(xeleme.GetAttribute("lodt"))
-            pabh.lotop = Val(xeleme.GetAttribute("lotop"))
-            pabh.loleft = Val(xeleme.GetAttribute("loleft"))
-            pabh.lowidth = Val(xeleme.GetAttribute("lowidth"))
-            pabh.loheight = Val(xeleme.GetAttribute("loheight"))
+            pabh.ShowLogo = FlagToBool(xeleme.GetAttribute("lodt"))
+            pabh.LogoTop = Val(xeleme.GetAttribute("lotop"))
+            pabh.LogoLeft = Val(xeleme.GetAttribute("loleft"))
+            pabh.LogoWidth = Val(xeleme.GetAttribute("lowidth"))
+            pabh.LogoHeight = Val(xeleme.GetAttribute("loheight"))
             pabh.LogoFileName = xeleme.GetAttribute("lobm")
-            If Not pabh.LogoFileName = "" And pabh.lodt = True Then
-                pabh.lobm = LoadBackgroundImage(pabh.LogoFileName)
+            If Not pabh.LogoFileName = "" And pabh.ShowLogo = True Then
+                pabh.LogoImage = LoadBackgroundImage(pabh.LogoFileName)
             End If
 
 
@@ -200,16 +200,16 @@ Module prmenu
                 Dim a As Font = New FontConverter().ConvertFromString(xeleme.GetAttribute("font"))
                 phm.font = a
                 phm.ForeColor = Color.FromArgb(Val(xeleme.GetAttribute("color")))
-                phm.Gap = Val(xeleme.GetAttribute("bg"))
+                phm.BorderWidth = Val(xeleme.GetAttribute("bg"))
                 phm.txt = xeleme.GetAttribute("txt")
-                phm.MaxLines = Val(xeleme.GetAttribute("ms"))
-                phm.Caption = xeleme.GetAttribute("nm")
-                phm.GroupName = xeleme.GetAttribute("gnm")
-                phm.GroupHeader = xeleme.GetAttribute("ghs")
+                phm.Mode = Val(xeleme.GetAttribute("ms"))
+                phm.KeyName = xeleme.GetAttribute("nm")
+                phm.ColumnLink = xeleme.GetAttribute("gnm")
+                phm.RowLink = xeleme.GetAttribute("ghs")
                 phm.GroupHeight = Val(xeleme.GetAttribute("gh"))
-                phm.LeftMargin = Val(xeleme.GetAttribute("ls"))
-                phm.RightMargin = Val(xeleme.GetAttribute("xs"))
-                phm.LineSpacing = Val(xeleme.GetAttribute("lsa"))
+                phm.ContentKind = Val(xeleme.GetAttribute("ls"))
+                phm.Digits = Val(xeleme.GetAttribute("xs"))
+                phm.ContentVariant = Val(xeleme.GetAttribute("lsa"))
                 phm.top = Val(xeleme.GetAttribute("top"))
                 phm.left = Val(xeleme.GetAttribute("left"))
                 phm.width = Val(xeleme.GetAttribute("width"))
@@ -224,35 +224,35 @@ Module prmenu
             xeleme = xnode1
             Dim tf As Boolean = FlagToBool(xeleme.GetAttribute("tf"))
 
-            pabh.HeaderGrid.BorderWidth = Val(xeleme.GetAttribute("bg"))
-            pabh.HeaderGrid.InnerBorderWidth = Val(xeleme.GetAttribute("bgi"))
-            pabh.HeaderGrid.RowCount = Val(xeleme.GetAttribute("zh"))
-            pabh.HeaderGrid.ColumnCount = Val(xeleme.GetAttribute("zl"))
-            pabh.HeaderGrid.HasTopLine = FlagToBool(xeleme.GetAttribute("tsl"))
-            pabh.HeaderGrid.LineHeight = Val(xeleme.GetAttribute("slh"))
+            pabh.Table.BorderWidth = Val(xeleme.GetAttribute("bg"))
+            pabh.Table.InnerBorderWidth = Val(xeleme.GetAttribute("bgi"))
+            pabh.Table.RowCount = Val(xeleme.GetAttribute("zh"))
+            pabh.Table.ColumnCount = Val(xeleme.GetAttribute("zl"))
+            pabh.Table.HasTitleRow = FlagToBool(xeleme.GetAttribute("tsl"))
+            pabh.Table.TitleRowHeight = Val(xeleme.GetAttribute("slh"))
             '第一段说明参数
-            pabh.HeaderGrid.HasLine1 = FlagToBool(xeleme.GetAttribute("tsj1"))
-            pabh.HeaderGrid.Line1Height = Val(xeleme.GetAttribute("sth1"))
-            pabh.HeaderGrid.Line1Cells = Val(xeleme.GetAttribute("sths1"))
+            pabh.Table.HasSubRow1 = FlagToBool(xeleme.GetAttribute("tsj1"))
+            pabh.Table.SubRow1Height = Val(xeleme.GetAttribute("sth1"))
+            pabh.Table.SubRow1Columns = Val(xeleme.GetAttribute("sths1"))
 
 
             '第二段说明参数
-            pabh.HeaderGrid.HasLine2 = FlagToBool(xeleme.GetAttribute("tsj2"))
-            pabh.HeaderGrid.Line2Height = Val(xeleme.GetAttribute("sth2"))
-            pabh.HeaderGrid.Line2Cells = Val(xeleme.GetAttribute("sths2"))
+            pabh.Table.HasSubRow2 = FlagToBool(xeleme.GetAttribute("tsj2"))
+            pabh.Table.SubRow2Height = Val(xeleme.GetAttribute("sth2"))
+            pabh.Table.SubRow2Columns = Val(xeleme.GetAttribute("sths2"))
 
             '表格位置信息
-            pabh.HeaderGrid.Top = Val(xeleme.GetAttribute("top"))
-            pabh.HeaderGrid.Left = Val(xeleme.GetAttribute("left"))
-            pabh.HeaderGrid.Width = Val(xeleme.GetAttribute("width"))
-            pabh.HeaderGrid.height = Val(xeleme.GetAttribute("height"))
+            pabh.Table.Top = Val(xeleme.GetAttribute("top"))
+            pabh.Table.Left = Val(xeleme.GetAttribute("left"))
+            pabh.Table.Width = Val(xeleme.GetAttribute("width"))
+            pabh.Table.height = Val(xeleme.GetAttribute("height"))
 
-            pabh.HeaderGrid.IsVisible = tf
+            pabh.Table.IsVisible = tf
 
-            Dim btte(pabh.HeaderGrid.ColumnCount - 1) As GridControl.GridCell
-            Dim ctte(pabh.HeaderGrid.ColumnCount - 1) As GridControl.GridCell
-            Dim s1tte(pabh.HeaderGrid.Line1Cells - 1) As GridControl.GridCell
-            Dim s2tte(pabh.HeaderGrid.Line2Cells - 1) As GridControl.GridCell
+            Dim btte(pabh.Table.ColumnCount - 1) As GridControl.GridCell
+            Dim ctte(pabh.Table.ColumnCount - 1) As GridControl.GridCell
+            Dim s1tte(pabh.Table.SubRow1Columns - 1) As GridControl.GridCell
+            Dim s2tte(pabh.Table.SubRow2Columns - 1) As GridControl.GridCell
 
 
             '获取标题的先关描述信息
@@ -265,13 +265,13 @@ Module prmenu
                 btte(bgint).txt = xeleme.GetAttribute("txt")
 
                 btte(bgint).KeyName = xeleme.GetAttribute("nm")
-                btte(bgint).BoundName = xeleme.GetAttribute("gnm")
+                btte(bgint).ColumnLink = xeleme.GetAttribute("gnm")
                 btte(bgint).BoundIndex = xeleme.GetAttribute("gh")
-                btte(bgint).BoundSource = xeleme.GetAttribute("ghs")
+                btte(bgint).RowLink = xeleme.GetAttribute("ghs")
                 btte(bgint).TextFormat = ToStringFormat(xeleme.GetAttribute("df"))
                 btte(bgint).ContentKind = Val(xeleme.GetAttribute("ls"))
-                btte(bgint).CharCount = Val(xeleme.GetAttribute("xs"))
-                btte(bgint).ContentSubKind = Val(xeleme.GetAttribute("lsa"))
+                btte(bgint).Digits = Val(xeleme.GetAttribute("xs"))
+                btte(bgint).ContentVariant = Val(xeleme.GetAttribute("lsa"))
                 btte(bgint).Width = Val(xeleme.GetAttribute("ww"))
 
                 Dim a As Font = New FontConverter().ConvertFromString(xeleme.GetAttribute("font"))
@@ -290,13 +290,13 @@ Module prmenu
                 ctte(bgint).name = xeleme.GetAttribute("name")
                 ctte(bgint).txt = xeleme.GetAttribute("txt")
                 ctte(bgint).KeyName = xeleme.GetAttribute("nm")
-                ctte(bgint).BoundName = xeleme.GetAttribute("gnm")
+                ctte(bgint).ColumnLink = xeleme.GetAttribute("gnm")
                 ctte(bgint).BoundIndex = xeleme.GetAttribute("gh")
-                ctte(bgint).BoundSource = xeleme.GetAttribute("ghs")
+                ctte(bgint).RowLink = xeleme.GetAttribute("ghs")
                 ctte(bgint).TextFormat = ToStringFormat(xeleme.GetAttribute("df"))
                 ctte(bgint).ContentKind = Val(xeleme.GetAttribute("ls"))
-                ctte(bgint).CharCount = Val(xeleme.GetAttribute("xs"))
-                ctte(bgint).ContentSubKind = Val(xeleme.GetAttribute("lsa"))
+                ctte(bgint).Digits = Val(xeleme.GetAttribute("xs"))
+                ctte(bgint).ContentVariant = Val(xeleme.GetAttribute("lsa"))
                 ctte(bgint).Width = Val(xeleme.GetAttribute("ww"))
 
                 Dim a As Font = New FontConverter().ConvertFromString(xeleme.GetAttribute("font"))
@@ -313,13 +313,13 @@ Module prmenu
                 s1tte(bgint).name = xeleme.GetAttribute("name")
                 s1tte(bgint).txt = xeleme.GetAttribute("txt")
                 s1tte(bgint).KeyName = xeleme.GetAttribute("nm")
-                s1tte(bgint).BoundName = xeleme.GetAttribute("gnm")
+                s1tte(bgint).ColumnLink = xeleme.GetAttribute("gnm")
                 s1tte(bgint).BoundIndex = xeleme.GetAttribute("gh")
-                s1tte(bgint).BoundSource = xeleme.GetAttribute("ghs")
+                s1tte(bgint).RowLink = xeleme.GetAttribute("ghs")
                 s1tte(bgint).TextFormat = ToStringFormat(xeleme.GetAttribute("df"))
                 s1tte(bgint).ContentKind = Val(xeleme.GetAttribute("ls"))
-                s1tte(bgint).CharCount = Val(xeleme.GetAttribute("xs"))
-                s1tte(bgint).ContentSubKind = Val(xeleme.GetAttribute("lsa"))
+                s1tte(bgint).Digits = Val(xeleme.GetAttribute("xs"))
+                s1tte(bgint).ContentVariant = Val(xeleme.GetAttribute("lsa"))
                 s1tte(bgint).Width = Val(xeleme.GetAttribute("ww"))
 
                 Dim a As Font = New FontConverter().ConvertFromString(xeleme.GetAttribute("font"))
@@ -336,13 +336,13 @@ Module prmenu
                 s2tte(bgint).name = xeleme.GetAttribute("name")
                 s2tte(bgint).txt = xeleme.GetAttribute("txt")
                 s2tte(bgint).KeyName = xeleme.GetAttribute("nm")
-                s2tte(bgint).BoundName = xeleme.GetAttribute("gnm")
+                s2tte(bgint).ColumnLink = xeleme.GetAttribute("gnm")
                 s2tte(bgint).BoundIndex = xeleme.GetAttribute("gh")
-                s2tte(bgint).BoundSource = xeleme.GetAttribute("ghs")
+                s2tte(bgint).RowLink = xeleme.GetAttribute("ghs")
                 s2tte(bgint).TextFormat = ToStringFormat(xeleme.GetAttribute("df"))
                 s2tte(bgint).ContentKind = Val(xeleme.GetAttribute("ls"))
-                s2tte(bgint).CharCount = Val(xeleme.GetAttribute("xs"))
-                s2tte(bgint).ContentSubKind = Val(xeleme.GetAttribute("lsa"))
+                s2tte(bgint).Digits = Val(xeleme.GetAttribute("xs"))
+                s2tte(bgint).ContentVariant = Val(xeleme.GetAttribute("lsa"))
                 s2tte(bgint).Width = Val(xeleme.GetAttribute("ww"))
 
                 Dim a As Font = New FontConverter().ConvertFromString(xeleme.GetAttribute("font"))
@@ -352,9 +352,9 @@ Module prmenu
             Next
 
             pabh.TitleCells = btte
-            pabh.ClientCells = ctte
-            pabh.Section1Cells = s1tte
-            pabh.Section2Cells = s2tte
+            pabh.ContentCells = ctte
+            pabh.SubRow1Cells = s1tte
+            pabh.SubRow2Cells = s2tte
 
             xnode1 = xnode.SelectSingleNode("bgs")
             For Each xchild In xnode.ChildNodes

@@ -15,12 +15,12 @@ Public Class PrintTests
         d.Show()
         d.ToolStripButton7.PerformClick()
         Dim page = d.Canvas.ImagePanel.Controls.OfType(Of ResizableControl)().Single()
-        page.GroupName = "页码       如打印第1页共几页"
+        page.ColumnLink = "页码       如打印第1页共几页"
         page.Bounds = New Rectangle(400, 10, 200, 30)
         Dim grid = d.Canvas.ImagePanel.Controls.OfType(Of GridControl)().Single()
         Dim cells = grid.ContentCells
-        cells(0).BoundName = "A列"
-        cells(0).BoundSource = "表格行填充 在表格内容中行数递增填充"
+        cells(0).ColumnLink = "A列"
+        cells(0).RowLink = "表格行填充 在表格内容中行数递增填充"
         grid.ContentCells = cells
         Application.DoEvents() 'the grid fills in its cells' colours as it paints
         d.ToolStripButton1.PerformClick()
@@ -59,8 +59,8 @@ Public Class PrintTests
         Assert.Equal(2, shots.Length)
         Dim numbers = shots.Select(Function(s) Band(s.Image, pageField.top, pageField.top + pageField.height)).ToList()
         'the first table row, under the title row (4 rows a page); its text is centred in it
-        Dim rowTop = t.HeaderGrid.Top + t.HeaderGrid.LineHeight
-        Dim firstRows = shots.Select(Function(s) Band(s.Image, rowTop, rowTop + (t.HeaderGrid.height - t.HeaderGrid.LineHeight) / 4)).ToList()
+        Dim rowTop = t.Table.Top + t.Table.TitleRowHeight
+        Dim firstRows = shots.Select(Function(s) Band(s.Image, rowTop, rowTop + (t.Table.height - t.Table.TitleRowHeight) / 4)).ToList()
         Assert.Contains("#", numbers(0))
         Assert.NotEqual(numbers(0), numbers(1))
         Assert.Contains("#", firstRows(1))
@@ -107,7 +107,7 @@ Public Class PrintTests
         Answering(AddressOf d.Close)
         Dim pages = Print("票据2", 2, asked)
         Assert.Equal({7, 2}, {pages.Length, asked})
-        Dim printed = prmenu.Templates.Single(Function(t) t.TemplateName = "票据2").Fields.Single(Function(x) x.Caption = "2024-01-05")
+        Dim printed = prmenu.Templates.Single(Function(t) t.TemplateName = "票据2").Fields.Single(Function(x) x.KeyName = "2024-01-05")
         Assert.Contains("#", Band(pages(0).Image, printed.top + 1, printed.top + printed.height - 1))
     End Sub
 
@@ -126,7 +126,7 @@ Public Class PrintTests
                       p.PrintDocument.PrintController = New PreviewPrintController
                       Click(p.PrintButton)
                   End Sub)
-        Assert.Equal({2.0!, 1.5!}, {d.Canvas.ZeroOffset, d.Canvas.ScrollOffset})
+        Assert.Equal({2.0!, 1.5!}, {d.Canvas.LeftMargin, d.Canvas.TopMargin})
         Assert.Equal({"票据1"}, prmenu.rtmenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
         d.Dispose()
     End Sub

@@ -15,8 +15,8 @@ Public Class TemplateTests
         f.ToolStripButton7.PerformClick()
         Dim a = Fields(f)(0)
         a.KeyName = "合计"
-        a.GroupName = "C列"
-        a.GroupSpec = "列总求和   打印总合计"
+        a.ColumnLink = "C列"
+        a.RowLink = "列总求和   打印总合计"
         a.ContentKind = 2
         a.ContentVariant = 1
         a.BorderWidth = 1
@@ -32,7 +32,7 @@ Public Class TemplateTests
         Assert.Equal("修改票据模板—票据1", g.Text)
         Dim b = Fields(g)
         Assert.Equal({"打印1", "打印2"}, b.Select(Function(c) c.Name))
-        Assert.Equal({"合计", "C列", "列总求和   打印总合计"}, {b(0).KeyName, b(0).GroupName, b(0).GroupSpec})
+        Assert.Equal({"合计", "C列", "列总求和   打印总合计"}, {b(0).KeyName, b(0).ColumnLink, b(0).RowLink})
         Assert.Equal({2, 1, 1}, {CInt(b(0).ContentKind), CInt(b(0).ContentVariant), CInt(b(0).BorderWidth)})
         Assert.Equal(New Rectangle(40, 30, 150, 28), b(0).Bounds)
         Assert.Equal(12.0!, b(0).Font.Size)
@@ -45,7 +45,7 @@ Public Class TemplateTests
         Assert.Equal("票据1", t.TemplateName)
         Assert.Equal(18.0!, t.PageWidth)
         Dim sum = t.Fields.Single(Function(x) x.name = "打印1")
-        Assert.Equal({"合计", "C列", "列总求和   打印总合计"}, {sum.Caption, sum.GroupName, sum.GroupHeader})
+        Assert.Equal({"合计", "C列", "列总求和   打印总合计"}, {sum.KeyName, sum.ColumnLink, sum.RowLink})
         Assert.Equal(40 * MmPerPixelX, sum.left, 2)
         Assert.Equal(150 * MmPerPixelX, sum.width, 2)
     End Sub
@@ -138,7 +138,7 @@ Public Class TemplateSettingsTests
         g.Show()
         Assert.Equal({20.0!, 10.0!}, {g.Canvas.PageWidth, g.Canvas.PageHeight})
         Assert.True(g.Canvas.ShowBitmap)
-        Assert.True(g.Canvas.HasData)
+        Assert.True(g.Canvas.PrintHeader)
         Assert.Equal(Color.Red.ToArgb, DirectCast(g.Canvas.Picture, Bitmap).GetPixel(5, 5).ToArgb)
         Dim grid = g.Canvas.ImagePanel.Controls.OfType(Of GridControl).Single()
         Assert.Equal({5, 7, 1, 2}, {CInt(grid.ColumnCount), CInt(grid.RowCount), CInt(grid.LineStyle), CInt(grid.SubRow1Columns)})
@@ -157,9 +157,9 @@ Public Class TemplateSettingsTests
 
         Dim t = prmenu.Templates(0)
         Assert.True(t.HasBackground)
-        Assert.True(t.lodt)
-        Assert.NotNull(t.lobm)
-        Assert.True(t.HeaderGrid.IsVisible)
-        Assert.Equal({7, 1}, {CInt(t.HeaderGrid.RowCount), CInt(t.HeaderGrid.InnerBorderWidth)})
+        Assert.True(t.ShowLogo)
+        Assert.NotNull(t.LogoImage)
+        Assert.True(t.Table.IsVisible)
+        Assert.Equal({7, 1}, {CInt(t.Table.RowCount), CInt(t.Table.InnerBorderWidth)})
     End Sub
 End Class
