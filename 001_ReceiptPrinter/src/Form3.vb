@@ -37,10 +37,10 @@ Public Class Form3
             Exit Sub
         End If
         Dim s As String = CType(ListBox1.Items(ListBox1.SelectedIndex), String)
-        ' The entry leaves the list only after shdel returns, so if shdel throws, the name stays
+        ' The entry leaves the list only after DeleteReceiptData returns, so if DeleteReceiptData throws, the name stays
         ' listed.
-        Call shdel(s)
+        Call DeleteReceiptData(s)
         ListBox1.Items.RemoveAt(ListBox1.SelectedIndex)
-        Call setbjmenu()
+        Call BuildTemplateMenu()
     End Sub
 End Class

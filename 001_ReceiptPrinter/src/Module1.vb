@@ -215,11 +215,11 @@ Module Module1
     End Function
     '年月日转换大写中文字符串
     Public Function ToChineseDate(ByVal st As String) As String
-        Dim washAccount = ""
+        Dim result = ""
         Dim dt As Date
         dt = Nothing
         Try
-            ' If parsing fails, the Catch leaves washAccount empty, so this returns "" rather than
+            ' If parsing fails, the Catch leaves result empty, so this returns "" rather than
             ' today's date.
             dt = CType(st, Date)
             Dim digit(10) As String
@@ -239,9 +239,9 @@ Module Module1
             dd = dt.Day
             ' Each year digit is written on its own, not as a number with units.
             For Each a As Char In yy
-                washAccount = washAccount & digit(Val(a))
+                result = result & digit(Val(a))
             Next
-            washAccount = washAccount & "年"
+            result = result & "年"
             ' Month and day lookup in which 1 to 10, 20 and 30 get a leading 零. Month 10 gives 零壹拾
             ' and day 15 gives 壹拾伍.
             Dim dy(31) As String
@@ -277,11 +277,11 @@ Module Module1
             dy(29) = "贰拾玖"
             dy(30) = "零叁拾"
             dy(31) = "叁拾壹"
-            washAccount = washAccount & dy(mm) & "月" & dy(dd) & "日"
+            result = result & dy(mm) & "月" & dy(dd) & "日"
         Catch ex As Exception
             dt = Date.Now
         End Try
-        Return washAccount
+        Return result
     End Function
     '年月日转换大写中文字符串
     Public Structure ChineseDate

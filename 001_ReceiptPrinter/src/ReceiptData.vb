@@ -15,91 +15,91 @@ Module ReceiptData
 
 #Region "调用Excel"
     '返回信息
-    '   gnm:函数名称
-    '   ghs：函数值
-    '   h  :行号
-    '   hs :票据联行数
-    '   nm :名称
-    Public Function ResolveSummaryText(ByVal gnm As String, ByVal ghs As String, ByVal h As Long, ByVal hs As Long, ByVal nm As String) As String
+    '   columnLink:函数名称
+    '   rowLink：函数值
+    '   row  :行号
+    '   rowsPerPage :票据联行数
+    '   text :名称
+    Public Function ResolveSummaryText(ByVal columnLink As String, ByVal rowLink As String, ByVal row As Long, ByVal rowsPerPage As Long, ByVal text As String) As String
         ResolveSummaryText = ""
-        Dim x As CellRange = GetSelectionRange()         '调用的行列
-        If gnm Is Nothing Then      '没有动态数据 返回原文本
-            Return nm
+        Dim selection As CellRange = GetSelectionRange()         '调用的行列
+        If columnLink Is Nothing Then      '没有动态数据 返回原文本
+            Return text
         End If
 
-        Select Case gnm     '先判断的特殊的名称
+        Select Case columnLink     '先判断的特殊的名称
             Case ""         '未选择
-                Return nm
+                Return text
             Case "无关联列   直接打印名称"
-                Return nm
+                Return text
             Case "行统计     打印选择的行数"
-                Dim hz As Integer = x.EndRow - x.StartRow + 1 '总行数
-                Return hz.ToString
+                Dim rowTotal As Integer = selection.EndRow - selection.StartRow + 1 '总行数
+                Return rowTotal.ToString
             Case "行分页统计 打印分页行数"
-                If h \ hs = h / hs Then     '整除
-                    Return hs.ToString
+                If row \ rowsPerPage = row / rowsPerPage Then     '整除
+                    Return rowsPerPage.ToString
                 Else
-                    Return (h - (h \ hs) * hs).ToString
+                    Return (row - (row \ rowsPerPage) * rowsPerPage).ToString
                 End If
 
             Case "页码       如打印第1页共几页"
-                Dim yz As Integer = x.EndRow - x.StartRow + 1     '总行数
-                Dim ys1 As Integer = Nothing          '总页数
-                If yz \ hs = yz / hs Then
-                    ys1 = yz \ hs
+                Dim rowTotal As Integer = selection.EndRow - selection.StartRow + 1     '总行数
+                Dim pageCount As Integer = Nothing          '总页数
+                If rowTotal \ rowsPerPage = rowTotal / rowsPerPage Then
+                    pageCount = rowTotal \ rowsPerPage
                 Else
-                    ys1 = yz \ hs + 1
+                    pageCount = rowTotal \ rowsPerPage + 1
                 End If
-                Dim ys2 As Integer = Nothing
-                If h \ hs = h / hs Then      '当前页数
-                    ys2 = h \ hs
+                Dim page As Integer = Nothing
+                If row \ rowsPerPage = row / rowsPerPage Then      '当前页数
+                    page = row \ rowsPerPage
                 Else
-                    ys2 = h \ hs + 1
+                    page = row \ rowsPerPage + 1
                 End If
-                Return "第" & ys2.ToString & "页 共" & ys1.ToString & "页"
+                Return "第" & page.ToString & "页 共" & pageCount.ToString & "页"
 
             Case "序号填充1  如在表格中打印 1 2 3"
-                If h > x.EndRow - x.StartRow + 1 Then     '总行数
+                If row > selection.EndRow - selection.StartRow + 1 Then     '总行数
                     Return ""
                 Else
-                    Return h.ToString
+                    Return row.ToString
                 End If
             Case "序号填充2  如在表格中打印 1. 2. 3."
-                If h > x.EndRow - x.StartRow + 1 Then     '总行数
+                If row > selection.EndRow - selection.StartRow + 1 Then     '总行数
                     Return ""
                 Else
-                    Return h.ToString & "."
+                    Return row.ToString & "."
                 End If
             Case Else       '其它函数 先进行单元格判断 再判断是否是一般取值
-                Dim lh As Long = ParseColumnIndex(gnm)  '列号
-                If lh = 0 Then      '无合法列号
+                Dim column As Long = ParseColumnIndex(columnLink)  '列号
+                If column = 0 Then      '无合法列号
                     Return ""
                 End If
-                Select Case ghs
+                Select Case rowLink
                     Case "列总求和   打印总合计"
-                        Dim z As Double
-                        For i As Long = x.StartRow To x.EndRow
-                            z += Val(ReadCell(i, lh))
+                        Dim sum As Double
+                        For i As Long = selection.StartRow To selection.EndRow
+                            sum += Val(ReadCell(i, column))
                         Next
-                        Return z.ToString
+                        Return sum.ToString
                     Case "列分页求和 打印分页合计"   '区分是如 1 2 3 4 1 2 3 分页合计和 1 2 3 4 5 6 7 合计
-                        Dim z As Double
-                        For i As Long = 0 To hs - 1
-                            If x.EndRow >= x.StartRow + h - hs + i Then
-                                z += Val(ReadCell(x.StartRow + h - hs + i, lh))
+                        Dim sum As Double
+                        For i As Long = 0 To rowsPerPage - 1
+                            If selection.EndRow >= selection.StartRow + row - rowsPerPage + i Then
+                                sum += Val(ReadCell(selection.StartRow + row - rowsPerPage + i, column))
                             End If
                         Next
-                        Return z.ToString
+                        Return sum.ToString
                     Case "表格行填充 在表格内容中行数递增填充"
-                        If x.EndRow + 1 < x.StartRow + h Then
+                        If selection.EndRow + 1 < selection.StartRow + row Then
                             Return ""
                         Else
-                            Return ReadCell(x.StartRow + h - 1, lh).ToString
+                            Return ReadCell(selection.StartRow + row - 1, column).ToString
                         End If
                     Case Else       '一般函数 按选择打印
-                        Dim ghls As Long = ParseRowSelector(ghs)
-                        If ghls > 0 And x.EndRow >= x.StartRow - 1 + ghls Then '函数行或列不为0 ，始终有返回
-                            Return ReadCell(x.StartRow - 1 + ghls, lh)
+                        Dim rowIndex As Long = ParseRowSelector(rowLink)
+                        If rowIndex > 0 And selection.EndRow >= selection.StartRow - 1 + rowIndex Then '函数行或列不为0 ，始终有返回
+                            Return ReadCell(selection.StartRow - 1 + rowIndex, column)
                         End If
                         Return ""
                 End Select
@@ -107,25 +107,25 @@ Module ReceiptData
     End Function
 
     ' 返回值
-    '   x:行号 为0时返回列合计
-    '   y:列名称
-    Public Function ResolveCellValue(ByVal x As Integer, ByVal y As String) As String
+    '   row:行号 为0时返回列合计
+    '   columnName:列名称
+    Public Function ResolveCellValue(ByVal row As Integer, ByVal columnName As String) As String
         ResolveCellValue = ""
-        Dim xx As CellRange = GetSelectionRange()        '调用的行列
-        If xx.EndRow < xx.StartRow + x - 1 Then
+        Dim selection As CellRange = GetSelectionRange()        '调用的行列
+        If selection.EndRow < selection.StartRow + row - 1 Then
             Return ""               '行数在excel中不存在 返回空
         End If
-        Dim ix As Integer = xx.StartRow                     '起始行
-        Dim iy As Integer = ParseColumnIndex(y)             '起始列
-        If x = 0 Then                   '行数为0
-            Dim z As Double             '和
-            For i As Long = xx.StartRow To xx.EndRow
-                z += Val(ReadCell(i, iy))
+        Dim firstRow As Integer = selection.StartRow                     '起始行
+        Dim column As Integer = ParseColumnIndex(columnName)             '起始列
+        If row = 0 Then                   '行数为0
+            Dim sum As Double             '和
+            For i As Long = selection.StartRow To selection.EndRow
+                sum += Val(ReadCell(i, column))
             Next
-            ResolveCellValue = z.ToString
+            ResolveCellValue = sum.ToString
             Return ResolveCellValue
         Else                            '行数不为0
-            ResolveCellValue = ReadCell(ix + x - 1, iy)
+            ResolveCellValue = ReadCell(firstRow + row - 1, column)
             Return ResolveCellValue
         End If
     End Function
@@ -279,60 +279,60 @@ Module ReceiptData
         End Select
     End Function
 
-    Public Function ReadCell(ByVal x As Object, ByVal y As Object) As String    '从excel中读取数据
+    Public Function ReadCell(ByVal row As Object, ByVal column As Object) As String    '从excel中读取数据
         Try
-            Dim rg As Excel.Range = app.Cells(x, y)
-            Return rg.Value.ToString
+            Dim cell As Excel.Range = app.Cells(row, column)
+            Return cell.Value.ToString
         Catch ex As Exception
         End Try
         Return ""
     End Function
 
     Public Function GetSelectionRange() As CellRange                '返回句柄的行列
-        Dim x As New CellRange
-        x.StartRow = 0
-        Dim tx As Excel.Range = CType(app.Selection, Excel.Range)  '选择的区域
-        Dim txt As String                   '读取的选择区域地址
-        If tx Is Nothing Then
-            txt = app.ActiveCell.Address.ToString   '一个单元格的判断 没有选择区域
+        Dim range As New CellRange
+        range.StartRow = 0
+        Dim selected As Excel.Range = CType(app.Selection, Excel.Range)  '选择的区域
+        Dim address As String                   '读取的选择区域地址
+        If selected Is Nothing Then
+            address = app.ActiveCell.Address.ToString   '一个单元格的判断 没有选择区域
         Else
-            txt = tx.Address()              '选择了区域
+            address = selected.Address()              '选择了区域
         End If
-        Dim s As Short = InStr(txt, ":")
-        Dim s1 As String                   '冒号前面
-        Dim s2 As String                   '冒号后面
-        If s > 0 Then
-            s1 = Mid(txt, 1, s - 1)
-            s2 = Mid(txt, s + 1, txt.Length)
-            x.StartRow = rx(s1)
-            x.EndRow = rx(s2)
+        Dim colon As Short = InStr(address, ":")
+        Dim firstCell As String                   '冒号前面
+        Dim lastCell As String                   '冒号后面
+        If colon > 0 Then
+            firstCell = Mid(address, 1, colon - 1)
+            lastCell = Mid(address, colon + 1, address.Length)
+            range.StartRow = RowOfAddress(firstCell)
+            range.EndRow = RowOfAddress(lastCell)
         Else
-            x.StartRow = rx(txt)                               '起始行=结束行
-            x.EndRow = x.StartRow
+            range.StartRow = RowOfAddress(address)                               '起始行=结束行
+            range.EndRow = range.StartRow
         End If
-        Return x
+        Return range
     End Function
 
     Public Function GetSelectionRowCount() As Integer          '返回所选择的行数
-        Dim xx As CellRange = GetSelectionRange()
-        GetSelectionRowCount = xx.EndRow - xx.StartRow + 1
+        Dim selection As CellRange = GetSelectionRange()
+        GetSelectionRowCount = selection.EndRow - selection.StartRow + 1
     End Function
 
-    Private Function rx(ByVal st As String) As Integer      '返回X的行数 st-选择的区域 & :- 行
-        Dim s2 As Short
-        For i As Short = st.Length To 1 Step -1
+    Private Function RowOfAddress(ByVal address As String) As Integer      '返回X的行数 address-选择的区域 & :- 行
+        Dim dollar As Short
+        For i As Short = address.Length To 1 Step -1
             '这种写法的指针定位是柜定左列在定位第几行
-            s2 = InStr(i, st, "$")                  's2开始找"$"位置
-            If s2 > 0 Then                          '首次找到非0时
+            dollar = InStr(i, address, "$")                  'dollar开始找"$"位置
+            If dollar > 0 Then                          '首次找到非0时
                 Exit For                            '只找一次 退出找"$"
             End If
         Next
-        Return Val(Mid(st, s2 + 1, st.Length))  '返回s2后面的数字
+        Return Val(Mid(address, dollar + 1, address.Length))  '返回dollar后面的数字
     End Function
 
-    Private Function rxa(ByVal st As String) As Integer      '返回X的列数
-        Dim s2 As Short = InStr(2, st, "$")
-        Return Val(Mid(st, s2 + 1, st.Length))
+    Private Function ColumnOfAddress(ByVal address As String) As Integer      '返回X的列数
+        Dim dollar As Short = InStr(2, address, "$")
+        Return Val(Mid(address, dollar + 1, address.Length))
     End Function
 
 #End Region
@@ -341,9 +341,9 @@ Module ReceiptData
 
     '返回小菜鸟票据软件保存数据的Sheet表
     Public Function FindOrCreateDataSheet() As Excel.Worksheet              '小菜鸟票据软件存储数据 返回存储表
-        For Each i As Excel.Worksheet In app.Worksheets
-            If i.Name = DataSheetName Then
-                Return i
+        For Each sheet As Excel.Worksheet In app.Worksheets
+            If sheet.Name = DataSheetName Then
+                Return sheet
             End If
         Next
         Dim sh As Excel.Worksheet
@@ -357,8 +357,8 @@ Module ReceiptData
 
     '返回是否建立小菜鸟票据软件保存数据的Sheet表 不建立
     Public Function DataSheetExists() As Boolean
-        For Each i As Excel.Worksheet In app.Worksheets
-            If i.Name = DataSheetName Then
+        For Each sheet As Excel.Worksheet In app.Worksheets
+            If sheet.Name = DataSheetName Then
                 Return True
             End If
         Next
@@ -389,7 +389,7 @@ Module ReceiptData
 
 
     '保存数据
-    Public Function shsaed(ByVal nbjnm As String, ByVal bjnm As String, ByVal xml As String) As Boolean
+    Public Function SaveReceiptData(ByVal newName As String, ByVal name As String, ByVal xml As String) As Boolean
         xml = encrypt(xml)
         Dim sh As Excel.Worksheet               '数据保存表
         Try
@@ -401,26 +401,26 @@ Module ReceiptData
         sh.Unprotect(SheetPassword)                         '解密
         Try
             '查找票据总数
-            Dim iz As Integer = Val(ReadSheetCell(sh, 2, 2).ToString)        '总数量
-            Dim isf As Boolean                                      '是否需要修改数据
-            For i As Integer = 1 To iz
-                If ReadSheetCell(sh, i + 2, 1) = bjnm Then
-                    sh.Cells(i + 2, 1) = nbjnm
+            Dim count As Integer = Val(ReadSheetCell(sh, 2, 2).ToString)        '总数量
+            Dim found As Boolean                                      '是否需要修改数据
+            For i As Integer = 1 To count
+                If ReadSheetCell(sh, i + 2, 1) = name Then
+                    sh.Cells(i + 2, 1) = newName
                     '保存数据
-                    Dim k As Integer = 1
+                    Dim start As Integer = 1
                     For j As Integer = 2 To 10000
-                        sh.Cells(i + 2, j) = Mid(xml, k, 32000)
-                        If k > xml.Length Then
+                        sh.Cells(i + 2, j) = Mid(xml, start, 32000)
+                        If start > xml.Length Then
                             Exit For
                         Else
-                            k = k + 32000
+                            start = start + 32000
                         End If
                     Next
-                    isf = True
+                    found = True
                     Exit For                        '完成 退出循环
                 End If
             Next
-            If Not isf Then                         '没有找到相同的票据
+            If Not found Then                         '没有找到相同的票据
                 err.ErrorMessage = "保存票据数据时出现错误：错误号0x00603。" & vbCr & "找不到原有的票据。"
                 sh.Protect(SheetPassword)
                 Return False
@@ -436,7 +436,7 @@ Module ReceiptData
     End Function
 
     '保存新数据
-    Public Function shsanew(ByVal bjnm As String, ByVal xml As String) As Boolean
+    Public Function SaveNewReceiptData(ByVal name As String, ByVal xml As String) As Boolean
         xml = encrypt(xml)
         Dim sh As Excel.Worksheet
         If Not DataSheetExists() Then      '没有小菜鸟票据软件数据表 建立
@@ -464,17 +464,17 @@ Module ReceiptData
         '查找票据总数 没有返回0
         sh.Unprotect(SheetPassword)                         '解密
         Try
-            Dim i As Integer = Val(ReadSheetCell(sh, 2, 2)) + 1      '总数量
-            sh.Cells(2, 2) = i              '总数量保存
-            sh.Cells(i + 2, 1) = bjnm       '票据名称保存
+            Dim count As Integer = Val(ReadSheetCell(sh, 2, 2)) + 1      '总数量
+            sh.Cells(2, 2) = count              '总数量保存
+            sh.Cells(count + 2, 1) = name       '票据名称保存
             '保存数据
-            Dim k As Long = 1
+            Dim start As Long = 1
             For j As Integer = 2 To 10000
-                sh.Cells(i + 2, j) = Mid(xml, k, 32000)
-                If k > xml.Length Then
+                sh.Cells(count + 2, j) = Mid(xml, start, 32000)
+                If start > xml.Length Then
                     Exit For
                 Else
-                    k = k + 32000
+                    start = start + 32000
                 End If
             Next
         Catch ex As Exception
@@ -487,15 +487,15 @@ Module ReceiptData
     End Function
 
     '删除数据
-    Public Function shdel(bjnm As String) As Boolean        '删除数据
+    Public Function DeleteReceiptData(name As String) As Boolean        '删除数据
         Try
             Dim sh As Excel.Worksheet               '数据保存表
             sh = app.Worksheets(DataSheetName)
             sh.Unprotect(SheetPassword)                         '解密
             '查找票据总数 没有返回0
-            Dim iz As Integer = Val(ReadSheetCell(sh, 2, 2).ToString)        '总数量
-            For i As Integer = 1 To iz
-                If ReadSheetCell(sh, i + 2, 1) = bjnm Then
+            Dim count As Integer = Val(ReadSheetCell(sh, 2, 2).ToString)        '总数量
+            For i As Integer = 1 To count
+                If ReadSheetCell(sh, i + 2, 1) = name Then
                     sh.Rows(i + 2).Delete
                     sh.Cells(2, 2) = Val(ReadSheetCell(sh, 2, 2).ToString) - 1       '总数 -1
                 End If
@@ -508,15 +508,15 @@ Module ReceiptData
     End Function
 
     '读取数据
-    Public Function ReadReceiptData(bjnm As String) As String              '读取数据
+    Public Function ReadReceiptData(name As String) As String              '读取数据
         Dim xml As String = ""
         Try
             Dim sh As Excel.Worksheet               '数据保存表
             sh = app.Worksheets(DataSheetName)
             '查找票据总数 没有返回0
-            Dim iz As Integer = Val(ReadSheetCell(sh, 2, 2).ToString)        '总数量
-            For i As Integer = 1 To iz
-                If ReadSheetCell(sh, i + 2, 1) = bjnm Then
+            Dim count As Integer = Val(ReadSheetCell(sh, 2, 2).ToString)        '总数量
+            For i As Integer = 1 To count
+                If ReadSheetCell(sh, i + 2, 1) = name Then
                     For j As Integer = 2 To 10000
                         If ReadSheetCell(sh, i + 2, j).ToString = "" Then
                             Exit For
@@ -544,15 +544,15 @@ Module ReceiptData
             sh = app.Worksheets(DataSheetName)
             sh.Visible = Excel.XlSheetVisibility.xlSheetHidden
             '查找票据总数 没有返回0
-            Dim iz As Integer = Val(ReadSheetCell(sh, 2, 2).ToString)        '总数量
-            If iz = 0 Then      '没有数据
+            Dim count As Integer = Val(ReadSheetCell(sh, 2, 2).ToString)        '总数量
+            If count = 0 Then      '没有数据
                 Return Nothing
             End If
-            Dim ns(iz - 1) As String       '定义一个返回字符串
-            For i As Integer = 1 To iz
-                ns(i - 1) = ReadSheetCell(sh, i + 2, 1)
+            Dim names(count - 1) As String       '定义一个返回字符串
+            For i As Integer = 1 To count
+                names(i - 1) = ReadSheetCell(sh, i + 2, 1)
             Next
-            Return ns
+            Return names
         Catch ex As Exception
             err.ErrorMessage = "读取票据数据时出现错误：错误号0x00610。" & vbCr & ex.ToString
         End Try
@@ -560,10 +560,10 @@ Module ReceiptData
     End Function
 
     '不超时读取数据
-    Public Function ReadSheetCell(ByVal sh As Excel.Worksheet, ByVal x As Integer, ByVal y As Integer) As String              '读取数据
+    Public Function ReadSheetCell(ByVal sh As Excel.Worksheet, ByVal row As Integer, ByVal column As Integer) As String              '读取数据
         Try
-            Dim rg As Excel.Range = sh.Cells(x, y)
-            Return rg.Value.ToString
+            Dim cell As Excel.Range = sh.Cells(row, column)
+            Return cell.Value.ToString
         Catch ex As Exception
         End Try
         Return ""
@@ -571,17 +571,17 @@ Module ReceiptData
 
 
     '读取票据图片
-    Public Function LoadBackgroundImage(ByVal fn As String) As Drawing.Bitmap   '返回图像
+    Public Function LoadBackgroundImage(ByVal shapeName As String) As Drawing.Bitmap   '返回图像
         Try
             Dim sh As Excel.Worksheet
             sh = app.Worksheets(DataSheetName)
-            For Each i As Excel.Shape In sh.Shapes
-                If i.Name = fn Then
-                    i.Copy()
-                    Dim bm As Bitmap
-                    bm = Windows.Forms.Clipboard.GetImage()
+            For Each shape As Excel.Shape In sh.Shapes
+                If shape.Name = shapeName Then
+                    shape.Copy()
+                    Dim picture As Bitmap
+                    picture = Windows.Forms.Clipboard.GetImage()
                     Windows.Forms.Clipboard.Clear()
-                    Return bm
+                    Return picture
                 End If
             Next
         Catch ex As Exception

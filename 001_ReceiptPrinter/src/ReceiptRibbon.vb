@@ -42,7 +42,7 @@ Public Class ReceiptRibbon
             Exit Sub
         End If
         ' The menu opens at the mouse's screen position at the time of the click.
-        prmenu.rtmenu.Show(System.Windows.Forms.Cursor.Position.X, System.Windows.Forms.Cursor.Position.Y)
+        prmenu.TemplateMenu.Show(System.Windows.Forms.Cursor.Position.X, System.Windows.Forms.Cursor.Position.Y)
 
 
     End Sub

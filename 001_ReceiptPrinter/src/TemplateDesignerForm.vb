@@ -691,10 +691,10 @@ Public Class TemplateDesignerForm
             setbmsa()
             setbmsb()
             If bjnew Then ''不是修改
-                ReceiptData.shsanew(Canvas.NewTemplateName, saxml())
+                ReceiptData.SaveNewReceiptData(Canvas.NewTemplateName, saxml())
                 bjnew = False
             Else
-                ReceiptData.shsaed(Canvas.NewTemplateName, Canvas.TemplateName, saxml())
+                ReceiptData.SaveReceiptData(Canvas.NewTemplateName, Canvas.TemplateName, saxml())
             End If
             Canvas.TemplateName = Canvas.NewTemplateName ''以前时的名称
         Catch ex As Exception
@@ -702,7 +702,7 @@ Public Class TemplateDesignerForm
             Exit Sub
         End Try
 
-        prmenu.setbjmenu()
+        prmenu.BuildTemplateMenu()
     End Sub
     Private Sub setbmsa()
         Try

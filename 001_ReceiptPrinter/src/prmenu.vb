@@ -74,51 +74,51 @@ Module prmenu
         Public Width As Single
         Public height As Single
     End Structure
-    Public rtmenu As New ContextMenuStrip
-    Public Sub setbjmenu()
-        Dim bjntemp() As String
+    Public TemplateMenu As New ContextMenuStrip
+    Public Sub BuildTemplateMenu()
+        Dim names() As String
         If DataSheetExists() = False Then
             Erase Templates
-            rtmenu.Items.Clear()
+            TemplateMenu.Items.Clear()
             Exit Sub
         End If
 
-        bjntemp = ListReceiptNames() '获取标签名称
-        rtmenu.Items.Clear()
-        Templates = bjxml()
+        names = ListReceiptNames() '获取标签名称
+        TemplateMenu.Items.Clear()
+        Templates = ReadTemplates()
 
         If Templates Is Nothing Then Exit Sub
 
-        For Each tmep In bjntemp
-            rtmenu.Items.Add(tmep)
-            AddHandler rtmenu.Items(rtmenu.Items.Count - 1).Click, AddressOf ComMouseClickedk '增加事件
+        For Each name In names
+            TemplateMenu.Items.Add(name)
+            AddHandler TemplateMenu.Items(TemplateMenu.Items.Count - 1).Click, AddressOf TemplateMenuItem_Click '增加事件
         Next
     End Sub
-    Private Sub ComMouseClickedk(sender As Object, e As EventArgs)
-        Dim s As PrintForm = New PrintForm
-        s.BillName = CType(sender, System.Windows.Forms.ToolStripMenuItem).Text
-        s.ShowDialog()
-        s.Dispose()
+    Private Sub TemplateMenuItem_Click(sender As Object, e As EventArgs)
+        Dim form As PrintForm = New PrintForm
+        form.BillName = CType(sender, System.Windows.Forms.ToolStripMenuItem).Text
+        form.ShowDialog()
+        form.Dispose()
     End Sub
-    Private Function bjxml() As BillTemplate()
+    Private Function ReadTemplates() As BillTemplate()
         ReDim Templates(0)
         Try
-            Dim wstemp As Microsoft.Office.Interop.Excel.Worksheet = app.Worksheets("#$小菜鸟票据打印数据<请不要修改和删除它>#$")
+            Dim sheet As Microsoft.Office.Interop.Excel.Worksheet = app.Worksheets("#$小菜鸟票据打印数据<请不要修改和删除它>#$")
             Dim i As Integer
-            Dim tj As Integer = Val(ReadSheetCell(wstemp, 2, 2).ToString) - 1
+            Dim lastIndex As Integer = Val(ReadSheetCell(sheet, 2, 2).ToString) - 1
 
-            If tj < 0 Then Return Nothing
+            If lastIndex < 0 Then Return Nothing
 
-            ReDim Templates(tj)
+            ReDim Templates(lastIndex)
 
-            Dim bjtemp As String
-            For i = 1 To tj + 1
-                bjtemp = ""
+            Dim xml As String
+            For i = 1 To lastIndex + 1
+                xml = ""
                 For j = 2 To 10000
-                    If ReadSheetCell(wstemp, i + 2, j).ToString = "" Then Exit For
-                    bjtemp &= ReadSheetCell(wstemp, i + 2, j).ToString
+                    If ReadSheetCell(sheet, i + 2, j).ToString = "" Then Exit For
+                    xml &= ReadSheetCell(sheet, i + 2, j).ToString
                 Next
-                Templates(i - 1) = rexmlbh(decrypt(bjtemp))
+                Templates(i - 1) = ParseTemplate(decrypt(xml))
             Next
 
         Catch ex As Exception
@@ -128,242 +128,242 @@ Module prmenu
         Return Templates
     End Function
 
-    Private Function rebha(ByVal xml As String) As String
+    Private Function ReadTemplateName(ByVal xml As String) As String
         Try
-            Dim xml1 As XmlDocument = New XmlDocument
-            xml1.Load(New System.IO.StringReader(xml))
+            Dim document As XmlDocument = New XmlDocument
+            document.Load(New System.IO.StringReader(xml))
 
-            Dim xnode As XmlNode = xml1.SelectSingleNode("pbzpr")
-            Dim xnode1 As XmlNode = xnode.SelectSingleNode("bj")
-            Dim xeleme As XmlElement = xnode1
-            Return xeleme.GetAttribute("bnm")
+            Dim root As XmlNode = document.SelectSingleNode("pbzpr")
+            Dim node As XmlNode = root.SelectSingleNode("bj")
+            Dim element As XmlElement = node
+            Return element.GetAttribute("bnm")
         Catch ex As Exception
             Return ""
         End Try
     End Function
 
-    Private Function rexmlbh(ByVal xml As String) As BillTemplate
-        Dim pabh As BillTemplate = New BillTemplate
+    Private Function ParseTemplate(ByVal xml As String) As BillTemplate
+        Dim template As BillTemplate = New BillTemplate
         Try
-            Dim bjbh As String
-            Dim xml1 As XmlDocument = New XmlDocument
-            xml1.Load(New System.IO.StringReader(xml))
-            Dim xnode As XmlNode = xml1.SelectSingleNode("pbzpr")
-            Dim xchild As XmlNode
-            Dim xeleme As XmlElement
+            Dim version As String
+            Dim document As XmlDocument = New XmlDocument
+            document.Load(New System.IO.StringReader(xml))
+            Dim root As XmlNode = document.SelectSingleNode("pbzpr")
+            Dim child As XmlNode
+            Dim element As XmlElement
 
-            Dim xnode1 As XmlNode = xnode.SelectSingleNode("bh")
-            xeleme = xnode1
-            bjbh = xeleme.GetAttribute("var")
-            bjbh = xeleme.GetAttribute("dh")
+            Dim node As XmlNode = root.SelectSingleNode("bh")
+            element = node
+            version = element.GetAttribute("var")
+            version = element.GetAttribute("dh")
 
-            xnode1 = xnode.SelectSingleNode("bj")
+            node = root.SelectSingleNode("bj")
 
-            xeleme = xnode1
-            pabh.TemplateName = xeleme.GetAttribute("bnm")
-            pabh.PageWidth = Val(xeleme.GetAttribute("ww"))
-            pabh.PageHeight = Val(xeleme.GetAttribute("hh"))
-            pabh.TicketsPerSet = FlagToBool(xeleme.GetAttribute("fs"))
-            pabh.HorizontalStack = FlagToBool(xeleme.GetAttribute("ft"))
-            pabh.HasBackground = FlagToBool(xeleme.GetAttribute("bmtf"))
-            pabh.LeftMargin = Val(xeleme.GetAttribute("zbj"))
-            pabh.TopMargin = Val(xeleme.GetAttribute("sbj"))
+            element = node
+            template.TemplateName = element.GetAttribute("bnm")
+            template.PageWidth = Val(element.GetAttribute("ww"))
+            template.PageHeight = Val(element.GetAttribute("hh"))
+            template.TicketsPerSet = FlagToBool(element.GetAttribute("fs"))
+            template.HorizontalStack = FlagToBool(element.GetAttribute("ft"))
+            template.HasBackground = FlagToBool(element.GetAttribute("bmtf"))
+            template.LeftMargin = Val(element.GetAttribute("zbj"))
+            template.TopMargin = Val(element.GetAttribute("sbj"))
 
 
             '获取页面打印说明相关信息
-            If pabh.HasBackground Then
-                pabh.BackgroundImage = LoadBackgroundImage(xeleme.GetAttribute("bm"))
-                pabh.BackgroundImageName = xeleme.GetAttribute("bm")
-                pabh.PrintHeader = FlagToBool(xeleme.GetAttribute("dt"))
+            If template.HasBackground Then
+                template.BackgroundImage = LoadBackgroundImage(element.GetAttribute("bm"))
+                template.BackgroundImageName = element.GetAttribute("bm")
+                template.PrintHeader = FlagToBool(element.GetAttribute("dt"))
             End If
 
             '读取LOGO信息
-            pabh.ShowLogo = FlagToBool(xeleme.GetAttribute("lodt"))
-            pabh.LogoTop = Val(xeleme.GetAttribute("lotop"))
-            pabh.LogoLeft = Val(xeleme.GetAttribute("loleft"))
-            pabh.LogoWidth = Val(xeleme.GetAttribute("lowidth"))
-            pabh.LogoHeight = Val(xeleme.GetAttribute("loheight"))
-            pabh.LogoFileName = xeleme.GetAttribute("lobm")
-            If Not pabh.LogoFileName = "" And pabh.ShowLogo = True Then
-                pabh.LogoImage = LoadBackgroundImage(pabh.LogoFileName)
+            template.ShowLogo = FlagToBool(element.GetAttribute("lodt"))
+            template.LogoTop = Val(element.GetAttribute("lotop"))
+            template.LogoLeft = Val(element.GetAttribute("loleft"))
+            template.LogoWidth = Val(element.GetAttribute("lowidth"))
+            template.LogoHeight = Val(element.GetAttribute("loheight"))
+            template.LogoFileName = element.GetAttribute("lobm")
+            If Not template.LogoFileName = "" And template.ShowLogo = True Then
+                template.LogoImage = LoadBackgroundImage(template.LogoFileName)
             End If
 
 
-            xnode1 = xnode.SelectSingleNode("kjs")
-            Dim xint As Short = -1
+            node = root.SelectSingleNode("kjs")
+            Dim fieldIndex As Short = -1
 
-            For Each xchild In xnode1.ChildNodes
-                xint += 1
-                xeleme = xchild
-                Dim phm As FieldDefinition = New FieldDefinition
-                phm.name = xeleme.GetAttribute("name")
-                Dim a As Font = New FontConverter().ConvertFromString(xeleme.GetAttribute("font"))
-                phm.font = a
-                phm.ForeColor = Color.FromArgb(Val(xeleme.GetAttribute("color")))
-                phm.BorderWidth = Val(xeleme.GetAttribute("bg"))
-                phm.txt = xeleme.GetAttribute("txt")
-                phm.Mode = Val(xeleme.GetAttribute("ms"))
-                phm.KeyName = xeleme.GetAttribute("nm")
-                phm.ColumnLink = xeleme.GetAttribute("gnm")
-                phm.RowLink = xeleme.GetAttribute("ghs")
-                phm.GroupHeight = Val(xeleme.GetAttribute("gh"))
-                phm.ContentKind = Val(xeleme.GetAttribute("ls"))
-                phm.Digits = Val(xeleme.GetAttribute("xs"))
-                phm.ContentVariant = Val(xeleme.GetAttribute("lsa"))
-                phm.top = Val(xeleme.GetAttribute("top"))
-                phm.left = Val(xeleme.GetAttribute("left"))
-                phm.width = Val(xeleme.GetAttribute("width"))
-                phm.height = Val(xeleme.GetAttribute("height"))
-                phm.TextFormat = ToStringFormat(xeleme.GetAttribute("df"))
-                ReDim Preserve pabh.Fields(xint)
-                pabh.Fields(xint) = phm
+            For Each child In node.ChildNodes
+                fieldIndex += 1
+                element = child
+                Dim field As FieldDefinition = New FieldDefinition
+                field.name = element.GetAttribute("name")
+                Dim parsedFont As Font = New FontConverter().ConvertFromString(element.GetAttribute("font"))
+                field.font = parsedFont
+                field.ForeColor = Color.FromArgb(Val(element.GetAttribute("color")))
+                field.BorderWidth = Val(element.GetAttribute("bg"))
+                field.txt = element.GetAttribute("txt")
+                field.Mode = Val(element.GetAttribute("ms"))
+                field.KeyName = element.GetAttribute("nm")
+                field.ColumnLink = element.GetAttribute("gnm")
+                field.RowLink = element.GetAttribute("ghs")
+                field.GroupHeight = Val(element.GetAttribute("gh"))
+                field.ContentKind = Val(element.GetAttribute("ls"))
+                field.Digits = Val(element.GetAttribute("xs"))
+                field.ContentVariant = Val(element.GetAttribute("lsa"))
+                field.top = Val(element.GetAttribute("top"))
+                field.left = Val(element.GetAttribute("left"))
+                field.width = Val(element.GetAttribute("width"))
+                field.height = Val(element.GetAttribute("height"))
+                field.TextFormat = ToStringFormat(element.GetAttribute("df"))
+                ReDim Preserve template.Fields(fieldIndex)
+                template.Fields(fieldIndex) = field
             Next
 
             '读取表格相关属性
-            xnode1 = xnode.SelectSingleNode("tab")
-            xeleme = xnode1
-            Dim tf As Boolean = FlagToBool(xeleme.GetAttribute("tf"))
+            node = root.SelectSingleNode("tab")
+            element = node
+            Dim tableVisible As Boolean = FlagToBool(element.GetAttribute("tf"))
 
-            pabh.Table.BorderWidth = Val(xeleme.GetAttribute("bg"))
-            pabh.Table.InnerBorderWidth = Val(xeleme.GetAttribute("bgi"))
-            pabh.Table.RowCount = Val(xeleme.GetAttribute("zh"))
-            pabh.Table.ColumnCount = Val(xeleme.GetAttribute("zl"))
-            pabh.Table.HasTitleRow = FlagToBool(xeleme.GetAttribute("tsl"))
-            pabh.Table.TitleRowHeight = Val(xeleme.GetAttribute("slh"))
+            template.Table.BorderWidth = Val(element.GetAttribute("bg"))
+            template.Table.InnerBorderWidth = Val(element.GetAttribute("bgi"))
+            template.Table.RowCount = Val(element.GetAttribute("zh"))
+            template.Table.ColumnCount = Val(element.GetAttribute("zl"))
+            template.Table.HasTitleRow = FlagToBool(element.GetAttribute("tsl"))
+            template.Table.TitleRowHeight = Val(element.GetAttribute("slh"))
             '第一段说明参数
-            pabh.Table.HasSubRow1 = FlagToBool(xeleme.GetAttribute("tsj1"))
-            pabh.Table.SubRow1Height = Val(xeleme.GetAttribute("sth1"))
-            pabh.Table.SubRow1Columns = Val(xeleme.GetAttribute("sths1"))
+            template.Table.HasSubRow1 = FlagToBool(element.GetAttribute("tsj1"))
+            template.Table.SubRow1Height = Val(element.GetAttribute("sth1"))
+            template.Table.SubRow1Columns = Val(element.GetAttribute("sths1"))
 
 
             '第二段说明参数
-            pabh.Table.HasSubRow2 = FlagToBool(xeleme.GetAttribute("tsj2"))
-            pabh.Table.SubRow2Height = Val(xeleme.GetAttribute("sth2"))
-            pabh.Table.SubRow2Columns = Val(xeleme.GetAttribute("sths2"))
+            template.Table.HasSubRow2 = FlagToBool(element.GetAttribute("tsj2"))
+            template.Table.SubRow2Height = Val(element.GetAttribute("sth2"))
+            template.Table.SubRow2Columns = Val(element.GetAttribute("sths2"))
 
             '表格位置信息
-            pabh.Table.Top = Val(xeleme.GetAttribute("top"))
-            pabh.Table.Left = Val(xeleme.GetAttribute("left"))
-            pabh.Table.Width = Val(xeleme.GetAttribute("width"))
-            pabh.Table.height = Val(xeleme.GetAttribute("height"))
+            template.Table.Top = Val(element.GetAttribute("top"))
+            template.Table.Left = Val(element.GetAttribute("left"))
+            template.Table.Width = Val(element.GetAttribute("width"))
+            template.Table.height = Val(element.GetAttribute("height"))
 
-            pabh.Table.IsVisible = tf
+            template.Table.IsVisible = tableVisible
 
-            Dim btte(pabh.Table.ColumnCount - 1) As GridControl.GridCell
-            Dim ctte(pabh.Table.ColumnCount - 1) As GridControl.GridCell
-            Dim s1tte(pabh.Table.SubRow1Columns - 1) As GridControl.GridCell
-            Dim s2tte(pabh.Table.SubRow2Columns - 1) As GridControl.GridCell
+            Dim titleCells(template.Table.ColumnCount - 1) As GridControl.GridCell
+            Dim contentCells(template.Table.ColumnCount - 1) As GridControl.GridCell
+            Dim subRow1Cells(template.Table.SubRow1Columns - 1) As GridControl.GridCell
+            Dim subRow2Cells(template.Table.SubRow2Columns - 1) As GridControl.GridCell
 
 
             '获取标题的先关描述信息
-            xnode1 = xnode.SelectSingleNode("bq")
+            node = root.SelectSingleNode("bq")
 
-            Dim bgint As Short = 0
-            For Each xchild In xnode1.ChildNodes
-                xeleme = xchild
-                btte(bgint).name = xeleme.GetAttribute("name")
-                btte(bgint).txt = xeleme.GetAttribute("txt")
+            Dim cellIndex As Short = 0
+            For Each child In node.ChildNodes
+                element = child
+                titleCells(cellIndex).name = element.GetAttribute("name")
+                titleCells(cellIndex).txt = element.GetAttribute("txt")
 
-                btte(bgint).KeyName = xeleme.GetAttribute("nm")
-                btte(bgint).ColumnLink = xeleme.GetAttribute("gnm")
-                btte(bgint).BoundIndex = xeleme.GetAttribute("gh")
-                btte(bgint).RowLink = xeleme.GetAttribute("ghs")
-                btte(bgint).TextFormat = ToStringFormat(xeleme.GetAttribute("df"))
-                btte(bgint).ContentKind = Val(xeleme.GetAttribute("ls"))
-                btte(bgint).Digits = Val(xeleme.GetAttribute("xs"))
-                btte(bgint).ContentVariant = Val(xeleme.GetAttribute("lsa"))
-                btte(bgint).Width = Val(xeleme.GetAttribute("ww"))
+                titleCells(cellIndex).KeyName = element.GetAttribute("nm")
+                titleCells(cellIndex).ColumnLink = element.GetAttribute("gnm")
+                titleCells(cellIndex).BoundIndex = element.GetAttribute("gh")
+                titleCells(cellIndex).RowLink = element.GetAttribute("ghs")
+                titleCells(cellIndex).TextFormat = ToStringFormat(element.GetAttribute("df"))
+                titleCells(cellIndex).ContentKind = Val(element.GetAttribute("ls"))
+                titleCells(cellIndex).Digits = Val(element.GetAttribute("xs"))
+                titleCells(cellIndex).ContentVariant = Val(element.GetAttribute("lsa"))
+                titleCells(cellIndex).Width = Val(element.GetAttribute("ww"))
 
-                Dim a As Font = New FontConverter().ConvertFromString(xeleme.GetAttribute("font"))
-                btte(bgint).font = a
-                btte(bgint).forecolor = Color.FromArgb(Val(xeleme.GetAttribute("color")))
-                bgint = bgint + 1
+                Dim parsedFont As Font = New FontConverter().ConvertFromString(element.GetAttribute("font"))
+                titleCells(cellIndex).font = parsedFont
+                titleCells(cellIndex).forecolor = Color.FromArgb(Val(element.GetAttribute("color")))
+                cellIndex = cellIndex + 1
 
             Next
 
 
-            xnode1 = xnode.SelectSingleNode("cl")
+            node = root.SelectSingleNode("cl")
 
-            bgint = 0
-            For Each xchild In xnode1.ChildNodes
-                xeleme = xchild
-                ctte(bgint).name = xeleme.GetAttribute("name")
-                ctte(bgint).txt = xeleme.GetAttribute("txt")
-                ctte(bgint).KeyName = xeleme.GetAttribute("nm")
-                ctte(bgint).ColumnLink = xeleme.GetAttribute("gnm")
-                ctte(bgint).BoundIndex = xeleme.GetAttribute("gh")
-                ctte(bgint).RowLink = xeleme.GetAttribute("ghs")
-                ctte(bgint).TextFormat = ToStringFormat(xeleme.GetAttribute("df"))
-                ctte(bgint).ContentKind = Val(xeleme.GetAttribute("ls"))
-                ctte(bgint).Digits = Val(xeleme.GetAttribute("xs"))
-                ctte(bgint).ContentVariant = Val(xeleme.GetAttribute("lsa"))
-                ctte(bgint).Width = Val(xeleme.GetAttribute("ww"))
+            cellIndex = 0
+            For Each child In node.ChildNodes
+                element = child
+                contentCells(cellIndex).name = element.GetAttribute("name")
+                contentCells(cellIndex).txt = element.GetAttribute("txt")
+                contentCells(cellIndex).KeyName = element.GetAttribute("nm")
+                contentCells(cellIndex).ColumnLink = element.GetAttribute("gnm")
+                contentCells(cellIndex).BoundIndex = element.GetAttribute("gh")
+                contentCells(cellIndex).RowLink = element.GetAttribute("ghs")
+                contentCells(cellIndex).TextFormat = ToStringFormat(element.GetAttribute("df"))
+                contentCells(cellIndex).ContentKind = Val(element.GetAttribute("ls"))
+                contentCells(cellIndex).Digits = Val(element.GetAttribute("xs"))
+                contentCells(cellIndex).ContentVariant = Val(element.GetAttribute("lsa"))
+                contentCells(cellIndex).Width = Val(element.GetAttribute("ww"))
 
-                Dim a As Font = New FontConverter().ConvertFromString(xeleme.GetAttribute("font"))
-                ctte(bgint).font = a
-                ctte(bgint).forecolor = Color.FromArgb(Val(xeleme.GetAttribute("color")))
-                bgint = bgint + 1
+                Dim parsedFont As Font = New FontConverter().ConvertFromString(element.GetAttribute("font"))
+                contentCells(cellIndex).font = parsedFont
+                contentCells(cellIndex).forecolor = Color.FromArgb(Val(element.GetAttribute("color")))
+                cellIndex = cellIndex + 1
             Next
 
-            xnode1 = xnode.SelectSingleNode("sj1")
+            node = root.SelectSingleNode("sj1")
 
-            bgint = 0
-            For Each xchild In xnode1.ChildNodes
-                xeleme = xchild
-                s1tte(bgint).name = xeleme.GetAttribute("name")
-                s1tte(bgint).txt = xeleme.GetAttribute("txt")
-                s1tte(bgint).KeyName = xeleme.GetAttribute("nm")
-                s1tte(bgint).ColumnLink = xeleme.GetAttribute("gnm")
-                s1tte(bgint).BoundIndex = xeleme.GetAttribute("gh")
-                s1tte(bgint).RowLink = xeleme.GetAttribute("ghs")
-                s1tte(bgint).TextFormat = ToStringFormat(xeleme.GetAttribute("df"))
-                s1tte(bgint).ContentKind = Val(xeleme.GetAttribute("ls"))
-                s1tte(bgint).Digits = Val(xeleme.GetAttribute("xs"))
-                s1tte(bgint).ContentVariant = Val(xeleme.GetAttribute("lsa"))
-                s1tte(bgint).Width = Val(xeleme.GetAttribute("ww"))
+            cellIndex = 0
+            For Each child In node.ChildNodes
+                element = child
+                subRow1Cells(cellIndex).name = element.GetAttribute("name")
+                subRow1Cells(cellIndex).txt = element.GetAttribute("txt")
+                subRow1Cells(cellIndex).KeyName = element.GetAttribute("nm")
+                subRow1Cells(cellIndex).ColumnLink = element.GetAttribute("gnm")
+                subRow1Cells(cellIndex).BoundIndex = element.GetAttribute("gh")
+                subRow1Cells(cellIndex).RowLink = element.GetAttribute("ghs")
+                subRow1Cells(cellIndex).TextFormat = ToStringFormat(element.GetAttribute("df"))
+                subRow1Cells(cellIndex).ContentKind = Val(element.GetAttribute("ls"))
+                subRow1Cells(cellIndex).Digits = Val(element.GetAttribute("xs"))
+                subRow1Cells(cellIndex).ContentVariant = Val(element.GetAttribute("lsa"))
+                subRow1Cells(cellIndex).Width = Val(element.GetAttribute("ww"))
 
-                Dim a As Font = New FontConverter().ConvertFromString(xeleme.GetAttribute("font"))
-                s1tte(bgint).font = a
-                s1tte(bgint).forecolor = Color.FromArgb(Val(xeleme.GetAttribute("color")))
-                bgint = bgint + 1
+                Dim parsedFont As Font = New FontConverter().ConvertFromString(element.GetAttribute("font"))
+                subRow1Cells(cellIndex).font = parsedFont
+                subRow1Cells(cellIndex).forecolor = Color.FromArgb(Val(element.GetAttribute("color")))
+                cellIndex = cellIndex + 1
             Next
 
-            xnode1 = xnode.SelectSingleNode("sj2")
+            node = root.SelectSingleNode("sj2")
 
-            bgint = 0
-            For Each xchild In xnode1.ChildNodes
-                xeleme = xchild
-                s2tte(bgint).name = xeleme.GetAttribute("name")
-                s2tte(bgint).txt = xeleme.GetAttribute("txt")
-                s2tte(bgint).KeyName = xeleme.GetAttribute("nm")
-                s2tte(bgint).ColumnLink = xeleme.GetAttribute("gnm")
-                s2tte(bgint).BoundIndex = xeleme.GetAttribute("gh")
-                s2tte(bgint).RowLink = xeleme.GetAttribute("ghs")
-                s2tte(bgint).TextFormat = ToStringFormat(xeleme.GetAttribute("df"))
-                s2tte(bgint).ContentKind = Val(xeleme.GetAttribute("ls"))
-                s2tte(bgint).Digits = Val(xeleme.GetAttribute("xs"))
-                s2tte(bgint).ContentVariant = Val(xeleme.GetAttribute("lsa"))
-                s2tte(bgint).Width = Val(xeleme.GetAttribute("ww"))
+            cellIndex = 0
+            For Each child In node.ChildNodes
+                element = child
+                subRow2Cells(cellIndex).name = element.GetAttribute("name")
+                subRow2Cells(cellIndex).txt = element.GetAttribute("txt")
+                subRow2Cells(cellIndex).KeyName = element.GetAttribute("nm")
+                subRow2Cells(cellIndex).ColumnLink = element.GetAttribute("gnm")
+                subRow2Cells(cellIndex).BoundIndex = element.GetAttribute("gh")
+                subRow2Cells(cellIndex).RowLink = element.GetAttribute("ghs")
+                subRow2Cells(cellIndex).TextFormat = ToStringFormat(element.GetAttribute("df"))
+                subRow2Cells(cellIndex).ContentKind = Val(element.GetAttribute("ls"))
+                subRow2Cells(cellIndex).Digits = Val(element.GetAttribute("xs"))
+                subRow2Cells(cellIndex).ContentVariant = Val(element.GetAttribute("lsa"))
+                subRow2Cells(cellIndex).Width = Val(element.GetAttribute("ww"))
 
-                Dim a As Font = New FontConverter().ConvertFromString(xeleme.GetAttribute("font"))
-                s2tte(bgint).font = a
-                s2tte(bgint).forecolor = Color.FromArgb(Val(xeleme.GetAttribute("color")))
-                bgint = bgint + 1
+                Dim parsedFont As Font = New FontConverter().ConvertFromString(element.GetAttribute("font"))
+                subRow2Cells(cellIndex).font = parsedFont
+                subRow2Cells(cellIndex).forecolor = Color.FromArgb(Val(element.GetAttribute("color")))
+                cellIndex = cellIndex + 1
             Next
 
-            pabh.TitleCells = btte
-            pabh.ContentCells = ctte
-            pabh.SubRow1Cells = s1tte
-            pabh.SubRow2Cells = s2tte
+            template.TitleCells = titleCells
+            template.ContentCells = contentCells
+            template.SubRow1Cells = subRow1Cells
+            template.SubRow2Cells = subRow2Cells
 
-            xnode1 = xnode.SelectSingleNode("bgs")
-            For Each xchild In xnode.ChildNodes
-                xeleme = xchild
+            node = root.SelectSingleNode("bgs")
+            For Each child In root.ChildNodes
+                element = child
             Next
 
-            Return pabh
+            Return template
         Catch ex As Exception
-            Return pabh
+            Return template
         End Try
 
     End Function

@@ -289,10 +289,10 @@ Module ExcelReceiptHelper
         If os > 0 Then
             Dim r1 As String = Mid(adr, 1, os - 1)
             Dim r2 As String = Mid(adr, os + 1, adr.Length)
-            nxn.FirstRow = rx(r1)
-            nxn.LastRow = rx(r2)
+            nxn.FirstRow = RowOfAddress(r1)
+            nxn.LastRow = RowOfAddress(r2)
         Else
-            nxn.FirstRow = rx(adr)
+            nxn.FirstRow = RowOfAddress(adr)
             nxn.LastRow = nxn.FirstRow
         End If
         Return nxn
@@ -304,7 +304,7 @@ Module ExcelReceiptHelper
         Return nxn.LastRow - nxn.FirstRow + 1
     End Function
 
-    Private Function rx(ByVal st As String) As Integer
+    Private Function RowOfAddress(ByVal st As String) As Integer
         Dim kos As Short
         For k As Short = st.Length To 1 Step -1
             kos = InStr(k, st, "$")
@@ -313,7 +313,7 @@ Module ExcelReceiptHelper
         Return Val(Mid(st, kos + 1, st.Length))
     End Function
 
-    Private Function rxa(ByVal st As String) As Integer
+    Private Function ColumnOfAddress(ByVal st As String) As Integer
         Dim kos As Short
         kos = InStr(2, st, "$")
         Return Val(Mid(st, kos + 1, st.Length))
@@ -359,7 +359,7 @@ Module ExcelReceiptHelper
         End Try
     End Function
 
-    Public Function shsaed(ByVal nbjnm As String, ByVal bjnm As String, ByVal xml As String) As Boolean
+    Public Function SaveReceiptData(ByVal nbjnm As String, ByVal bjnm As String, ByVal xml As String) As Boolean
         xml = encrypt(xml)
         Dim xsh As Excel.Worksheet
         Try
@@ -400,7 +400,7 @@ Module ExcelReceiptHelper
         Return True
     End Function
 
-    Public Function shsanew(ByVal bjnm As String, ByVal xml As String) As Boolean
+    Public Function SaveNewReceiptData(ByVal bjnm As String, ByVal xml As String) As Boolean
         xml = encrypt(xml)
         Dim xsh As Excel.Worksheet
         If ReceiptSheetExists() = False Then
@@ -445,7 +445,7 @@ Module ExcelReceiptHelper
     End Function
 
     '删除票据
-    Public Function shdel(ByVal bjnm As String) As Boolean
+    Public Function DeleteReceiptData(ByVal bjnm As String) As Boolean
         Try
             Dim xsh As Excel.Worksheet = app.Worksheets(SheetName)
             xsh.Unprotect(SheetPassword)

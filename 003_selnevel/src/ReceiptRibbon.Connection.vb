@@ -16,7 +16,7 @@ Partial Public Class ReceiptRibbon
         AddHandler app.WindowActivate, AddressOf Application_WindowActivate
         AddHandler app.SheetSelectionChange, AddressOf Application_SheetSelectionChange
         setmenu1()
-        prmenu.setbjmenu()
+        prmenu.BuildTemplateMenu()
         setad()
         Dim background As New Threading.Thread(AddressOf BackgroundProcess)
         background.IsBackground = True

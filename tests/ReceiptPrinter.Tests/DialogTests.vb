@@ -9,8 +9,8 @@ Public Class DialogTests
     <Fact>
     Sub PageSettingsNeedAUniqueNameAndASize()
         Fresh()
-        ReceiptData.shsanew("票据1", "<a/>")
-        ReceiptData.shsanew("票据2", "<a/>")
+        ReceiptData.SaveNewReceiptData("票据1", "<a/>")
+        ReceiptData.SaveNewReceiptData("票据2", "<a/>")
         Dim f As New Form1 With {.SavedTemplateName = "票据2", .SavedWidth = 18, .SavedHeight = 8}
         Dim said = Answering(Sub()
                                  f.Show()
@@ -79,8 +79,8 @@ Public Class DialogTests
     <Fact>
     Sub NewTemplatesTakeTheFirstFreeNumber()
         Fresh()
-        ReceiptData.shsanew("票据1", "<a/>")
-        ReceiptData.shsanew("票据3", "<a/>")
+        ReceiptData.SaveNewReceiptData("票据1", "<a/>")
+        ReceiptData.SaveNewReceiptData("票据3", "<a/>")
         Dim f As New TemplateDesignerForm
         f.Show()
         Assert.Equal("新增票据模板—票据2", f.Text)
@@ -94,7 +94,7 @@ Public Class DialogTests
         Dim buttons = ribbon.Tabs(0).Groups.SelectMany(Function(g) g.Items).OfType(Of RibbonButton).ToDictionary(Function(b) b.Label)
         Answering(AddressOf buttons("新增模板").PerformClick)
         Answering(AddressOf buttons("新增模板").PerformClick)
-        Assert.Equal({"票据1", "票据2"}, prmenu.rtmenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
+        Assert.Equal({"票据1", "票据2"}, prmenu.TemplateMenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
 
         Dim opened As String = Nothing
         Dim said = Answering(AddressOf buttons("修改模板").PerformClick,
@@ -115,7 +115,7 @@ Public Class DialogTests
         Assert.Equal({"请选择要修改的票据", "请选择要删除的票据"}, said)
         Assert.Equal("修改票据模板—票据1", opened)
         Assert.Equal({"票据1"}, ReceiptData.ListReceiptNames())
-        Assert.Equal({"票据1"}, prmenu.rtmenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
+        Assert.Equal({"票据1"}, prmenu.TemplateMenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
     End Sub
 End Class
 

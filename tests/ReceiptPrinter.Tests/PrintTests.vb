@@ -127,7 +127,7 @@ Public Class PrintTests
                       Click(p.PrintButton)
                   End Sub)
         Assert.Equal({2.0!, 1.5!}, {d.Canvas.LeftMargin, d.Canvas.TopMargin})
-        Assert.Equal({"票据1"}, prmenu.rtmenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
+        Assert.Equal({"票据1"}, prmenu.TemplateMenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
         d.Dispose()
     End Sub
 

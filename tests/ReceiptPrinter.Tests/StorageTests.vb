@@ -5,16 +5,16 @@ Public Class StorageTests
     Sub TemplatesAreStoredRenamedAndDeletedInTheDataSheet()
         Fresh()
         Assert.Null(ReceiptData.ListReceiptNames())
-        Assert.True(ReceiptData.shsanew("票据1", "<a>甲</a>"))
-        Assert.True(ReceiptData.shsanew("票据2", New String("x"c, 70000)))
+        Assert.True(ReceiptData.SaveNewReceiptData("票据1", "<a>甲</a>"))
+        Assert.True(ReceiptData.SaveNewReceiptData("票据2", New String("x"c, 70000)))
         Assert.Equal({"票据1", "票据2"}, ReceiptData.ListReceiptNames())
         Assert.Equal(New String("x"c, 70000), ReceiptData.ReadReceiptData("票据2"))
 
-        Assert.True(ReceiptData.shsaed("收据", "票据1", "<b/>"))
+        Assert.True(ReceiptData.SaveReceiptData("收据", "票据1", "<b/>"))
         Assert.Equal({"收据", "票据2"}, ReceiptData.ListReceiptNames())
         Assert.Equal("<b/>", ReceiptData.ReadReceiptData("收据"))
 
-        Assert.True(ReceiptData.shdel("收据"))
+        Assert.True(ReceiptData.DeleteReceiptData("收据"))
         Assert.Equal({"票据2"}, ReceiptData.ListReceiptNames())
         Assert.Equal(New String("x"c, 70000), ReceiptData.ReadReceiptData("票据2"))
     End Sub
@@ -23,7 +23,7 @@ Public Class StorageTests
     Sub TheDataSheetIsHiddenProtectedAndLeavesTheActiveSheet()
         Dim app = Fresh()
         Dim first = app.ActiveSheet
-        ReceiptData.shsanew("票据1", "<a/>")
+        ReceiptData.SaveNewReceiptData("票据1", "<a/>")
         Dim sh = app.Worksheets(ReceiptData.DataSheetName)
         Assert.Equal(Microsoft.Office.Interop.Excel.XlSheetVisibility.xlSheetHidden, sh.Visible)
         Assert.True(sh.ProtectContents)

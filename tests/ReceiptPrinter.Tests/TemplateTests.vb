@@ -132,7 +132,7 @@ Public Class TemplateSettingsTests
                       l.Button3.PerformClick()
                   End Sub)
         Assert.Empty(Answering(AddressOf f.Close))
-        Assert.Equal({"收据"}, prmenu.rtmenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
+        Assert.Equal({"收据"}, prmenu.TemplateMenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
 
         Dim g As New TemplateDesignerForm With {._templateName = "收据"}
         g.Show()
