@@ -61,18 +61,18 @@ Partial Class Form2
         Me.Cj1.TextFormat = StringFormat1
         Me.Cj1.Font = New System.Drawing.Font("宋体", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
         Me.Cj1.ForeColor = System.Drawing.Color.Red
-        Me.Cj1.GroupName = Nothing
+        Me.Cj1.ColumnLink = Nothing
         Me.Cj1.Location = New System.Drawing.Point(69, 107)
-        Me.Cj1.LeftMargin = CType(0, Short)
-        Me.Cj1.LeftAnchor = CType(0, Long)
+        Me.Cj1.ContentKind = CType(0, Short)
+        Me.Cj1.ContentVariant = CType(0, Long)
         Me.Cj1.Margin = New System.Windows.Forms.Padding(4, 4, 4, 4)
         Me.Cj1.SelectState = CType(0, Short)
         Me.Cj1.Name = "Cj1"
-        Me.Cj1.ItemName = Nothing
+        Me.Cj1.KeyName = Nothing
         Me.Cj1.Size = New System.Drawing.Size(447, 249)
         Me.Cj1.TabIndex = 1
         Me.Cj1.DisplayText = "请裁剪合适的图片大小"
-        Me.Cj1.RightMargin = CType(0, Short)
+        Me.Cj1.Digits = CType(0, Short)
         '
         'PictureBox1
         '

@@ -1,161 +1,161 @@
 Imports System.Drawing.Drawing2D
 Public Class ResizableControl
-    Private minsize As Single = 10.0#
+    Private minimumSide As Single = 10.0#
     ''' <summary>
-    ''' Handle square size in pixels, shared by drawing (prsb) and hit-testing (settms).
+    ''' Handle square size in pixels, shared by drawing (DrawHandles) and hit-testing (FindHandle).
     ''' </summary>
-    Private sbsize As Single = 5.0#
-    Private PIBK As Single
+    Private handleSize As Single = 5.0#
+    Private startScale As Single
     ''' <summary>
-    ''' Current handle set by settms: 0 is the body, 1 is top-left, then clockwise to 8 at
-    ''' left-middle. It stays -1 until the pointer first hits the control, and rsize ignores -1.
+    ''' Current handle set by FindHandle: 0 is the body, 1 is top-left, then clockwise to 8 at
+    ''' left-middle. It stays -1 until the pointer first hits the control, and DragBy ignores -1.
     ''' </summary>
-    Private tms As Short = -1
+    Private activeHandle As Short = -1
     ''' <summary>
     ''' Mode values: 0 idle, 2 hovered, 1 selected with handles, 3 border only.
     ''' </summary>
-    Private _ms As Short = 0
-    Private _bg As Short = 0
-    Private _txt As String = "控件"
-    Private _nm As String = ""
-    Private _gnm As String
-    Private _ghs As String
-    Private _gh As Integer
-    Private _df As New StringFormat()
-    Private _ls As Short
-    Private _xs As Short
-    Private _lsa As Short
-    Private _pibk As Single = 1.0
-    Private _pi As Single = 1.0
+    Private _mode As Short = 0
+    Private _borderWidth As Short = 0
+    Private _displayText As String = "控件"
+    Private _keyName As String = ""
+    Private _columnLink As String
+    Private _rowLink As String
+    Private _groupHeight As Integer
+    Private _textFormat As New StringFormat()
+    Private _contentKind As Short
+    Private _digits As Short
+    Private _contentVariant As Short
+    Private _appliedScale As Single = 1.0
+    Private _scale As Single = 1.0
 
     Public Sub New()
         InitializeComponent()
-        PIBK = ScaleFactor
+        startScale = ScaleFactor
     End Sub
 
     Public Property Mode() As Short
         Get
-            Return _ms
+            Return _mode
         End Get
         Set(ByVal value As Short)
-            _ms = value
+            _mode = value
             Me.Refresh()
         End Set
     End Property
     Public Property BorderWidth() As Short
         Get
-            Return _bg
+            Return _borderWidth
         End Get
         Set(ByVal value As Short)
-            _bg = value
+            _borderWidth = value
             Me.Refresh()
         End Set
     End Property
     Public Property DisplayText() As String
         Get
-            Return _txt
+            Return _displayText
         End Get
         Set(ByVal value As String)
-            _txt = value
+            _displayText = value
         End Set
     End Property
     Public Property KeyName() As String
         Get
-            Return _nm
+            Return _keyName
         End Get
         Set(ByVal value As String)
-            _nm = value
+            _keyName = value
             Me.Refresh()
         End Set
     End Property
     Public Property ColumnLink() As String
         Get
-            Return _gnm
+            Return _columnLink
         End Get
         Set(ByVal value As String)
-            _gnm = value
+            _columnLink = value
             Me.Refresh()
         End Set
     End Property
     Public Property RowLink() As String
         Get
-            Return _ghs
+            Return _rowLink
         End Get
         Set(ByVal value As String)
-            _ghs = value
+            _rowLink = value
             Me.Refresh()
         End Set
     End Property
     Public Property GroupHeight() As Integer
         Get
-            Return _gh
+            Return _groupHeight
         End Get
         Set(ByVal value As Integer)
-            _gh = value
+            _groupHeight = value
             Me.Refresh()
         End Set
     End Property
     Public Property TextFormat() As StringFormat
         Get
-            Return _df
+            Return _textFormat
         End Get
         Set(ByVal value As StringFormat)
-            _df = value
+            _textFormat = value
             Me.Refresh()
         End Set
     End Property
     Public Property ContentKind() As Short
         Get
-            Return _ls
+            Return _contentKind
         End Get
         Set(ByVal value As Short)
-            _ls = value
+            _contentKind = value
             Me.Refresh()
         End Set
     End Property
     Public Property Digits() As Short
         Get
-            Return _xs
+            Return _digits
         End Get
         Set(ByVal value As Short)
-            _xs = value
+            _digits = value
             Me.Refresh()
         End Set
     End Property
     Public Property ContentVariant() As Short
         Get
-            Return _lsa
+            Return _contentVariant
         End Get
         Set(ByVal value As Short)
-            _lsa = value
+            _contentVariant = value
             Me.Refresh()
         End Set
     End Property
 
     ''' <summary>
-    ''' Rescales font and bounds from the last applied factor (_pibk) to the new one, so repeated
-    ''' changes do not compound. Example: going from 1.0 to 1.5 turns Left 100 into 150 and a 9 pt
-    ''' font into 13.5 pt.
+    ''' Rescales font and bounds from the last applied factor (_appliedScale) to the new one, so repeated
+    ''' changes do not compound. Example: going from 1.0 to 1.5 turns Left 100 into 150 and a 9 dragging
+    ''' font into 13.5 dragging.
     ''' </summary>
     Public Property ScaleFactor() As Single
         Get
-            Return _pi
+            Return _scale
         End Get
         Set(ByVal value As Single)
-            _pi = value
+            _scale = value
             ' Setting the same factor again does nothing.
-            If _pi <> _pibk Then
+            If _scale <> _appliedScale Then
                 Dim rx As New Rectangle()
                 ' The bounds are captured before the font changes, so they scale from the
                 ' pre-change rectangle.
                 rx = Me.Bounds
-                Me.Font = New Font(Me.Font.FontFamily, (Me.Font.Size / _pibk) * _pi, Me.Font.Style)
+                Me.Font = New Font(Me.Font.FontFamily, (Me.Font.Size / _appliedScale) * _scale, Me.Font.Style)
                 ' Each result is rounded to an Integer, so scaling down and back up can drift by a
                 ' pixel.
-                Me.Bounds = New Rectangle((rx.Left / _pibk) * _pi, (rx.Top / _pibk) * _pi, (rx.Width / _pibk) * _pi, (rx.Height / _pibk) * _pi)
+                Me.Bounds = New Rectangle((rx.Left / _appliedScale) * _scale, (rx.Top / _appliedScale) * _scale, (rx.Width / _appliedScale) * _scale, (rx.Height / _appliedScale) * _scale)
                 ' This must be updated last, because the lines above divide by the previous
                 ' factor.
-                _pibk = _pi
+                _appliedScale = _scale
             End If
         End Set
     End Property
@@ -167,16 +167,16 @@ Public Class ResizableControl
         Dim g As Graphics = e.Graphics
         Select Case Mode
             Case 0
-                mspr0(g)
+                PaintNormal(g)
             Case 1
-                mspr1(g)
+                PaintSelected(g)
             Case 2
-                mspr0(g)
+                PaintNormal(g)
             Case 3
-                mspr3(g)
+                PaintBorderOnly(g)
         End Select
     End Sub
-    Private Sub prbx(ByVal g As Graphics)
+    Private Sub DrawBorder(ByVal g As Graphics)
         ' One pixel less than the size, because DrawRectangle covers width + 1 pixels. This keeps
         ' the right and bottom lines inside the control.
         Dim rect As Rectangle = New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
@@ -190,10 +190,10 @@ Public Class ResizableControl
                 g.DrawRectangle(p, rect)
             Case 1
                 p = New Pen(Color.Black, 1)
-                prf(g, rect)
+                FillBorder(g, rect)
             Case 2
                 p = New Pen(Color.Black, 2)
-                prf(g, rect)
+                FillBorder(g, rect)
             Case 3
                 p = New Pen(Color.Black, 1)
                 ' rect.Height is the last pixel row, so this draws the bottom line.
@@ -205,7 +205,7 @@ Public Class ResizableControl
     ''' <summary>
     ''' Fills four strips BorderWidth pixels thick, so the border grows inward into the text area.
     ''' </summary>
-    Private Sub prf(ByVal g As Graphics, ByVal rc As Rectangle)
+    Private Sub FillBorder(ByVal g As Graphics, ByVal rc As Rectangle)
         Dim b As New SolidBrush(Color.Black)
         Dim rf As New Rectangle(0, 0, rc.Width, Me.BorderWidth)
         g.FillRectangle(b, rf)
@@ -216,7 +216,7 @@ Public Class ResizableControl
         rf = New Rectangle(rc.Width - Me.BorderWidth, 0, Me.BorderWidth, rc.Height)
         g.FillRectangle(b, rf)
     End Sub
-    Private Sub dgstr(ByVal g As Graphics)
+    Private Sub DrawContent(ByVal g As Graphics)
         ' Otherwise the control's Name is shown centred instead of its value.
         If Not ShowSampleData Then
             Dim rf As New RectangleF(0, 0, Me.Width, Me.Height)
@@ -225,10 +225,10 @@ Public Class ResizableControl
             sf.LineAlignment = StringAlignment.Center
             g.DrawString(Me.Name, Me.Font, New SolidBrush(Me.ForeColor), rf, sf)
         Else
-            dgtxt(g)
+            DrawValue(g)
         End If
     End Sub
-    Private Sub dgtxt(ByVal g As Graphics)
+    Private Sub DrawValue(ByVal g As Graphics)
         Dim rf As New RectangleF(0, 0, Me.Width, Me.Height)
         Dim sf As New StringFormat()
         Dim sf1 As New StringFormat()
@@ -402,53 +402,53 @@ Public Class ResizableControl
                 End Select
         End Select
     End Sub
-    Private Sub mspr0(ByVal g As Graphics)
-        prbx(g)
-        dgstr(g)
+    Private Sub PaintNormal(ByVal g As Graphics)
+        DrawBorder(g)
+        DrawContent(g)
     End Sub
-    Private Sub mspr3(ByVal g As Graphics)
+    Private Sub PaintBorderOnly(ByVal g As Graphics)
         ' Border-only mode draws the solid border without the dotted guide or handles; 3 is the
         ' bottom rule alone.
         If Me.BorderWidth <> 0 Then
             Dim rc As Rectangle = New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
-            If Me.BorderWidth = 3 Then g.DrawLine(Pens.Black, rc.Left, rc.Height, rc.Width, rc.Height) Else prf(g, rc)
+            If Me.BorderWidth = 3 Then g.DrawLine(Pens.Black, rc.Left, rc.Height, rc.Width, rc.Height) Else FillBorder(g, rc)
         End If
-        dgstr(g)
+        DrawContent(g)
     End Sub
-    Private Sub mspr1(ByVal g As Graphics)
+    Private Sub PaintSelected(ByVal g As Graphics)
         ' Text is drawn first so the handles and outline stay on top.
-        dgstr(g)
-        prsb(g)
-        prbx(g)
+        DrawContent(g)
+        DrawHandles(g)
+        DrawBorder(g)
     End Sub
     ''' <summary>
-    ''' Draws eight handles at the corners and edge midpoints, matching the areas tested in settms.
+    ''' Draws eight handles at the corners and edge midpoints, matching the areas tested in FindHandle.
     ''' </summary>
-    Private Sub prsb(ByVal g As Graphics)
+    Private Sub DrawHandles(ByVal g As Graphics)
         Dim w As Single = Me.Width - 1
         Dim h As Single = Me.Height - 1
         Dim b As New SolidBrush(Color.Black)
         Dim rf As RectangleF
-        rf = New RectangleF(0.0, 0.0, sbsize, sbsize)
+        rf = New RectangleF(0.0, 0.0, handleSize, handleSize)
         g.FillRectangle(b, rf)
-        rf = New RectangleF((w - sbsize) / 2, 0.0, sbsize, sbsize)
+        rf = New RectangleF((w - handleSize) / 2, 0.0, handleSize, handleSize)
         g.FillRectangle(b, rf)
-        rf = New RectangleF(w - sbsize, 0.0, sbsize, sbsize)
+        rf = New RectangleF(w - handleSize, 0.0, handleSize, handleSize)
         g.FillRectangle(b, rf)
-        rf = New RectangleF(w - sbsize, (h - sbsize) / 2, sbsize, sbsize)
+        rf = New RectangleF(w - handleSize, (h - handleSize) / 2, handleSize, handleSize)
         g.FillRectangle(b, rf)
-        rf = New RectangleF(w - sbsize, h - sbsize, sbsize, sbsize)
+        rf = New RectangleF(w - handleSize, h - handleSize, handleSize, handleSize)
         g.FillRectangle(b, rf)
-        rf = New RectangleF((w - sbsize) / 2, h - sbsize, sbsize, sbsize)
+        rf = New RectangleF((w - handleSize) / 2, h - handleSize, handleSize, handleSize)
         g.FillRectangle(b, rf)
-        rf = New RectangleF(0.0, h - sbsize, sbsize, sbsize)
+        rf = New RectangleF(0.0, h - handleSize, handleSize, handleSize)
         g.FillRectangle(b, rf)
-        rf = New RectangleF(0.0, (h - sbsize) / 2, sbsize, sbsize)
+        rf = New RectangleF(0.0, (h - handleSize) / 2, handleSize, handleSize)
         g.FillRectangle(b, rf)
     End Sub
 
 
-    Private Sub ltx_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ResizableControl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.BackColor = Color.Transparent
         ' TextFormat is changed in place, so no repaint is triggered. It governs every variant
         ' that draws with TextFormat.
@@ -459,65 +459,65 @@ Public Class ResizableControl
         TextFormat.FormatFlags = StringFormatFlags.NoWrap
     End Sub
 
-    Private Sub ltx_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Click
+    Private Sub ResizableControl_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Click
         ' Clicking selects the control.
         If Mode = 0 Or Mode = 2 Then
             Mode = 1
             Me.Refresh()
         End If
     End Sub
-    Private Sub ltx_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.MouseLeave
+    Private Sub ResizableControl_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.MouseLeave
     End Sub
-    Private Sub ltx_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.MouseEnter
+    Private Sub ResizableControl_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.MouseEnter
         ' Hover mode paints the same as idle.
         If Mode = 0 Then
             Mode = 2
         End If
     End Sub
 
-    Private Sub ltx_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseUp
+    Private Sub ResizableControl_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseUp
         If e.Button = Windows.Forms.MouseButtons.Left And Mode = 1 Then
             ' Ending the drag turns handle hit-testing back on for the next move.
-            pt = False
+            dragging = False
         End If
     End Sub
-    Private px As Single
-    Private py As Single
-    Private w As Single
-    Private h As Single
-    Private pt As Boolean = False
-    Private Sub ltx_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
+    Private pressX As Single
+    Private pressY As Single
+    Private pressWidth As Single
+    Private pressHeight As Single
+    Private dragging As Boolean = False
+    Private Sub ResizableControl_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
         ' A press while hovered selects the control and falls through to the next test, so one
         ' press both selects and starts a drag.
         If e.Button = Windows.Forms.MouseButtons.Left And Mode = 2 Then
             Mode = 1
         End If
         If e.Button = Windows.Forms.MouseButtons.Left And Mode = 1 Then
-            pt = True
+            dragging = True
             ' The size and press point saved here are what the right and bottom handles measure
             ' from.
-            w = Me.Width
-            h = Me.Height
-            px = e.X
-            py = e.Y
+            pressWidth = Me.Width
+            pressHeight = Me.Height
+            pressX = e.X
+            pressY = e.Y
         End If
     End Sub
-    Private Sub ltx_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseMove
+    Private Sub ResizableControl_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseMove
         If Mode = 0 Then
             Return
         End If
         ' The handle is picked only while not dragging. Whichever handle was under the pointer at
         ' the last hover stays in force for the whole drag.
-        If (Mode = 1 Or Mode = 2) And pt = False Then
+        If (Mode = 1 Or Mode = 2) And dragging = False Then
             Dim p As New Point(e.X, e.Y)
-            settms(p)
-            settmsb(tms)
+            FindHandle(p)
+            SetHandleCursor(activeHandle)
         End If
-        If Mode = 1 And pt Then
-            rsize(e.X - px, e.Y - py)
+        If Mode = 1 And dragging Then
+            DragBy(e.X - pressX, e.Y - pressY)
         End If
     End Sub
-    Private Sub settmsb(ByVal s As Short)
+    Private Sub SetHandleCursor(ByVal s As Short)
         Select Case s
             Case 0
                 Me.Cursor = Cursors.SizeAll
@@ -541,66 +541,66 @@ Public Class ResizableControl
     End Sub
     ''' <summary>
     ''' Handles are tested before the body, so a point on a handle never counts as a move. A point
-    ''' outside every area leaves tms unchanged.
+    ''' outside every area leaves activeHandle unchanged.
     ''' </summary>
-    Private Sub settms(ByVal p As Point)
+    Private Sub FindHandle(ByVal p As Point)
         Dim reg As Region
         Dim rf As RectangleF
         Dim w As Single = Me.Width - 1
         Dim h As Single = Me.Height - 1
-        rf = New RectangleF(0.0, 0.0, sbsize, sbsize)
+        rf = New RectangleF(0.0, 0.0, handleSize, handleSize)
         reg = New Region(rf)
         If reg.IsVisible(p) Then
-            tms = 1
+            activeHandle = 1
             Exit Sub
         End If
-        rf = New RectangleF((w - sbsize) / 2, 0.0, sbsize, sbsize)
+        rf = New RectangleF((w - handleSize) / 2, 0.0, handleSize, handleSize)
         reg = New Region(rf)
         If reg.IsVisible(p) Then
-            tms = 2
+            activeHandle = 2
             Exit Sub
         End If
-        rf = New RectangleF(w - sbsize, 0.0, sbsize, sbsize)
+        rf = New RectangleF(w - handleSize, 0.0, handleSize, handleSize)
         reg = New Region(rf)
         If reg.IsVisible(p) Then
-            tms = 3
+            activeHandle = 3
             Exit Sub
         End If
-        rf = New RectangleF(w - sbsize, (h - sbsize) / 2, sbsize, sbsize)
+        rf = New RectangleF(w - handleSize, (h - handleSize) / 2, handleSize, handleSize)
         reg = New Region(rf)
         If reg.IsVisible(p) Then
-            tms = 4
+            activeHandle = 4
             Exit Sub
         End If
-        rf = New RectangleF(w - sbsize, h - sbsize, sbsize, sbsize)
+        rf = New RectangleF(w - handleSize, h - handleSize, handleSize, handleSize)
         reg = New Region(rf)
         If reg.IsVisible(p) Then
-            tms = 5
+            activeHandle = 5
             Exit Sub
         End If
-        rf = New RectangleF((w - sbsize) / 2, h - sbsize, sbsize, sbsize)
+        rf = New RectangleF((w - handleSize) / 2, h - handleSize, handleSize, handleSize)
         reg = New Region(rf)
         If reg.IsVisible(p) Then
-            tms = 6
+            activeHandle = 6
             Exit Sub
         End If
-        rf = New RectangleF(0.0, h - sbsize, sbsize, sbsize)
+        rf = New RectangleF(0.0, h - handleSize, handleSize, handleSize)
         reg = New Region(rf)
         If reg.IsVisible(p) Then
-            tms = 7
+            activeHandle = 7
             Exit Sub
         End If
-        rf = New RectangleF(0.0, (h - sbsize) / 2, sbsize, sbsize)
+        rf = New RectangleF(0.0, (h - handleSize) / 2, handleSize, handleSize)
         reg = New Region(rf)
         If reg.IsVisible(p) Then
-            tms = 8
+            activeHandle = 8
             Exit Sub
         End If
         ' The body area stops one pixel short of the right and bottom edges.
         rf = New RectangleF(0.0, 0.0, w, h)
         reg = New Region(rf)
         If reg.IsVisible(p) Then
-            tms = 0
+            activeHandle = 0
             Exit Sub
         End If
     End Sub
@@ -608,40 +608,40 @@ Public Class ResizableControl
     ''' Applies a drag offset using the handle chosen before the press. x and y are the pointer's
     ''' offset from the press point, in control coordinates.
     ''' </summary>
-    Private Sub rsize(ByVal x As Single, ByVal y As Single)
+    Private Sub DragBy(ByVal x As Single, ByVal y As Single)
         ' A zero offset changes nothing, so no repaint or event is raised.
         If x = 0 And y = 0 Then
             Exit Sub
         End If
-        Select Case tms
+        Select Case activeHandle
             Case 0
                 ' For a move and for left or top handles the control's origin follows the pointer,
                 ' so the next offset is measured from the new origin. These cases therefore add x
                 ' or y to the current Left, Top, Width or Height.
-                Me.Bounds = rxy0(New Rectangle(Me.Left + x, Me.Top + y, Me.Width, Me.Height))
+                Me.Bounds = SnapMove(New Rectangle(Me.Left + x, Me.Top + y, Me.Width, Me.Height))
             Case 1
-                Me.Bounds = rxy1(New Rectangle(Me.Left + x, Me.Top + y, Me.Width - x, Me.Height - y))
+                Me.Bounds = SnapTopLeft(New Rectangle(Me.Left + x, Me.Top + y, Me.Width - x, Me.Height - y))
             Case 5
                 ' Right and bottom edges leave the origin in place, so the offset is the total
-                ' since the press and is added to the size saved at MouseDown. Example: w 122,
+                ' since the press and is added to the size saved at MouseDown. Example: pressWidth 122,
                 ' pressed at X 118, pointer at X 130 gives width 134.
-                Me.Bounds = rxy5(New Rectangle(Me.Left, Me.Top, w + x, h + y))
+                Me.Bounds = SnapBottomRight(New Rectangle(Me.Left, Me.Top, pressWidth + x, pressHeight + y))
             Case 2
-                Me.Bounds = rxy2(New Rectangle(Me.Left, Me.Top + y, Me.Width, Me.Height - y))
+                Me.Bounds = SnapTop(New Rectangle(Me.Left, Me.Top + y, Me.Width, Me.Height - y))
             Case 6
-                Me.Bounds = rxy6(New Rectangle(Me.Left, Me.Top, Me.Width, h + y))
+                Me.Bounds = SnapBottom(New Rectangle(Me.Left, Me.Top, Me.Width, pressHeight + y))
             Case 3
                 ' The top-right handle mixes both rules: the top edge moves incrementally, and the
-                ' width comes from the saved w.
-                Me.Bounds = rxy3(New Rectangle(Me.Left, Me.Top + y, w + x, Me.Height - y))
+                ' width comes from the saved pressWidth.
+                Me.Bounds = SnapTopRight(New Rectangle(Me.Left, Me.Top + y, pressWidth + x, Me.Height - y))
             Case 7
                 ' The bottom-left handle works the same way: the left edge moves incrementally,
-                ' and the height comes from the saved h.
-                Me.Bounds = rxy7(New Rectangle(Me.Left + x, Me.Top, Me.Width - x, h + y))
+                ' and the height comes from the saved pressHeight.
+                Me.Bounds = SnapBottomLeft(New Rectangle(Me.Left + x, Me.Top, Me.Width - x, pressHeight + y))
             Case 4
-                Me.Bounds = rxy4(New Rectangle(Me.Left, Me.Top, w + x, Me.Height))
+                Me.Bounds = SnapRight(New Rectangle(Me.Left, Me.Top, pressWidth + x, Me.Height))
             Case 8
-                Me.Bounds = rxy8(New Rectangle(Me.Left + x, Me.Top, Me.Width - x, Me.Height))
+                Me.Bounds = SnapLeft(New Rectangle(Me.Left + x, Me.Top, Me.Width - x, Me.Height))
         End Select
         ' The clamp runs after snapping and keeps Left and Top. If a left or top handle is pulled
         ' past the minimum, the opposite edge shifts instead.
@@ -655,41 +655,41 @@ Public Class ResizableControl
     ''' Snap tolerance in pixels. The tests are strict, so an edge snaps when it is within 5 pixels
     ''' of a guide.
     ''' </summary>
-    Private sx As Short = 6
+    Private snapDistance As Short = 6
     ''' <summary>
     ''' Corner handles snap both edges they move, horizontal first. With auto layout off, the
     ''' rectangle follows the pointer unchanged.
     ''' </summary>
-    Private Function rxy1(ByVal rf As Rectangle) As Rectangle
+    Private Function SnapTopLeft(ByVal rf As Rectangle) As Rectangle
         If IsAutoLayout = False Then
             Return rf
         End If
-        rf = rxy8(rf)
-        rf = rxy2(rf)
+        rf = SnapLeft(rf)
+        rf = SnapTop(rf)
         Return rf
     End Function
-    Private Function rxy3(ByVal rf As Rectangle) As Rectangle
+    Private Function SnapTopRight(ByVal rf As Rectangle) As Rectangle
         If IsAutoLayout = False Then
             Return rf
         End If
-        rf = rxy4(rf)
-        rf = rxy2(rf)
+        rf = SnapRight(rf)
+        rf = SnapTop(rf)
         Return rf
     End Function
-    Private Function rxy5(ByVal rf As Rectangle) As Rectangle
+    Private Function SnapBottomRight(ByVal rf As Rectangle) As Rectangle
         If IsAutoLayout = False Then
             Return rf
         End If
-        rf = rxy4(rf)
-        rf = rxy6(rf)
+        rf = SnapRight(rf)
+        rf = SnapBottom(rf)
         Return rf
     End Function
-    Private Function rxy7(ByVal rf As Rectangle) As Rectangle
+    Private Function SnapBottomLeft(ByVal rf As Rectangle) As Rectangle
         If IsAutoLayout = False Then
             Return rf
         End If
-        rf = rxy8(rf)
-        rf = rxy6(rf)
+        rf = SnapLeft(rf)
+        rf = SnapBottom(rf)
         Return rf
     End Function
 
@@ -697,17 +697,17 @@ Public Class ResizableControl
     ''' Snaps the left edge while keeping the right edge fixed. Left 103 near a neighbour at X 100
     ''' becomes Left 100, with the width three pixels larger.
     ''' </summary>
-    Private Function rxy8(ByVal rf As Rectangle) As Rectangle
+    Private Function SnapLeft(ByVal rf As Rectangle) As Rectangle
         If IsAutoLayout = False Then
             Return rf
         End If
         Dim rct As Rectangle = rf
         ' The first neighbour within tolerance wins; later ones are not checked.
         For Each rz As LabelPosition In LabelPositions
-            If rf.Left < rz.X + sx And rf.Left > rz.X - sx Then
+            If rf.Left < rz.X + snapDistance And rf.Left > rz.X - snapDistance Then
                 rct = New Rectangle(rz.X, rct.Top, rct.Width - (rz.X - rf.Left), rct.Height)
                 Exit For
-            ElseIf rf.Left < rz.Width + sx And rf.Left > rz.Width - sx Then
+            ElseIf rf.Left < rz.Width + snapDistance And rf.Left > rz.Width - snapDistance Then
                 ' Puts the left edge 0.1 mm short of the neighbour's right edge, converted to
                 ' pixels through PixelsPerMmX and ScaleFactor. When 0.1 mm is under half a pixel,
                 ' the offset rounds away.
@@ -721,16 +721,16 @@ Public Class ResizableControl
     ''' Snaps the right edge while keeping Left fixed. Against a neighbour's left edge it stops 0.1
     ''' mm short; against its right edge it lines up exactly.
     ''' </summary>
-    Private Function rxy4(ByVal rf As Rectangle) As Rectangle
+    Private Function SnapRight(ByVal rf As Rectangle) As Rectangle
         If IsAutoLayout = False Then
             Return rf
         End If
         Dim rct As Rectangle = rf
         For Each rz As LabelPosition In LabelPositions
-            If rf.Left + rf.Width < rz.X + sx And rf.Left + rf.Width > rz.X - sx Then
+            If rf.Left + rf.Width < rz.X + snapDistance And rf.Left + rf.Width > rz.X - snapDistance Then
                 rct = New Rectangle(rf.Left, rct.Top, rz.X - rf.Left - 0.1 * PixelsPerMmX * ScaleFactor, rct.Height)
                 Exit For
-            ElseIf rf.Left + rf.Width < rz.Width + sx And rf.Left + rf.Width > rz.Width - sx Then
+            ElseIf rf.Left + rf.Width < rz.Width + snapDistance And rf.Left + rf.Width > rz.Width - snapDistance Then
                 rct = New Rectangle(rf.Left, rct.Top, rz.Width - rf.Left, rct.Height)
                 Exit For
             End If
@@ -738,18 +738,18 @@ Public Class ResizableControl
         Return rct
     End Function
     ''' <summary>
-    ''' Top-edge counterpart of rxy8; the bottom edge stays fixed.
+    ''' Top-edge counterpart of SnapLeft; the bottom edge stays fixed.
     ''' </summary>
-    Private Function rxy2(ByVal rf As Rectangle) As Rectangle
+    Private Function SnapTop(ByVal rf As Rectangle) As Rectangle
         If IsAutoLayout = False Then
             Return rf
         End If
         Dim rct As Rectangle = rf
         For Each rz As LabelPosition In LabelPositions
-            If rf.Top < rz.Y + sx And rf.Top > rz.Y - sx Then
+            If rf.Top < rz.Y + snapDistance And rf.Top > rz.Y - snapDistance Then
                 rct = New Rectangle(rct.Left, rz.Y, rct.Width, rct.Height - (rz.Y - rf.Top))
                 Exit For
-            ElseIf rf.Top < rz.Height + sx And rf.Top > rz.Height - sx Then
+            ElseIf rf.Top < rz.Height + snapDistance And rf.Top > rz.Height - snapDistance Then
                 rct = New Rectangle(rct.Left, rz.Height - 0.1 * PixelsPerMmX * ScaleFactor, rct.Width, rct.Height - (rz.Height - 0.1 * PixelsPerMmX * ScaleFactor - rf.Top))
                 Exit For
             End If
@@ -757,18 +757,18 @@ Public Class ResizableControl
         Return rct
     End Function
     ''' <summary>
-    ''' Bottom-edge counterpart of rxy4; the top edge stays fixed.
+    ''' Bottom-edge counterpart of SnapRight; the top edge stays fixed.
     ''' </summary>
-    Private Function rxy6(ByVal rf As Rectangle) As Rectangle
+    Private Function SnapBottom(ByVal rf As Rectangle) As Rectangle
         If IsAutoLayout = False Then
             Return rf
         End If
         Dim rct As Rectangle = rf
         For Each rz As LabelPosition In LabelPositions
-            If rf.Top + rf.Height < rz.Y + sx And rf.Top + rf.Height > rz.Y - sx Then
+            If rf.Top + rf.Height < rz.Y + snapDistance And rf.Top + rf.Height > rz.Y - snapDistance Then
                 rct = New Rectangle(rct.Left, rct.Top, rct.Width, rz.Y - 0.1 * PixelsPerMmX * ScaleFactor - rf.Top)
                 Exit For
-            ElseIf rf.Top + rf.Height < rz.Height + sx And rf.Top + rf.Height > rz.Height - sx Then
+            ElseIf rf.Top + rf.Height < rz.Height + snapDistance And rf.Top + rf.Height > rz.Height - snapDistance Then
                 rct = New Rectangle(rct.Left, rct.Top, rct.Width, rz.Height - rf.Top)
                 Exit For
             End If
@@ -780,44 +780,44 @@ Public Class ResizableControl
     ''' once per move and is tested against the unsnapped rectangle. A later match on the same axis
     ''' overwrites an earlier one.
     ''' </summary>
-    Private Function rxy0(ByVal rf As Rectangle) As Rectangle
+    Private Function SnapMove(ByVal rf As Rectangle) As Rectangle
         If IsAutoLayout = False Then
             Return rf
         End If
         Dim rct As Rectangle = rf
-        Dim zy1, zy2, zy3, zy4, zy5, zy6, zy7, zy8 As Boolean
+        Dim leftOnLeft, leftOnRight, topOnTop, topOnBottom, rightOnLeft, rightOnRight, bottomOnTop, bottomOnBottom As Boolean
         For Each rz As LabelPosition In LabelPositions
-            If rf.Left < rz.X + sx And rf.Left > rz.X - sx And zy1 = False Then
+            If rf.Left < rz.X + snapDistance And rf.Left > rz.X - snapDistance And leftOnLeft = False Then
                 rct = New Rectangle(rz.X, rct.Top, rct.Width, rct.Height)
-                zy1 = True
+                leftOnLeft = True
             End If
-            If rf.Left < rz.Width + sx And rf.Left > rz.Width - sx And zy2 = False Then
+            If rf.Left < rz.Width + snapDistance And rf.Left > rz.Width - snapDistance And leftOnRight = False Then
                 rct = New Rectangle(rz.Width - 0.1 * PixelsPerMmX * ScaleFactor, rct.Top, rct.Width, rf.Height)
-                zy2 = True
+                leftOnRight = True
             End If
-            If rf.Top < rz.Y + sx And rf.Top > rz.Y - sx And zy3 = False Then
+            If rf.Top < rz.Y + snapDistance And rf.Top > rz.Y - snapDistance And topOnTop = False Then
                 rct = New Rectangle(rct.Left, rz.Y, rct.Width, rct.Height)
-                zy3 = True
+                topOnTop = True
             End If
-            If rf.Top < rz.Height + sx And rf.Top > rz.Height - sx And zy4 = False Then
+            If rf.Top < rz.Height + snapDistance And rf.Top > rz.Height - snapDistance And topOnBottom = False Then
                 rct = New Rectangle(rct.Left, rz.Height - 0.1 * PixelsPerMmX * ScaleFactor, rct.Width, rct.Height)
-                zy4 = True
+                topOnBottom = True
             End If
-            If rf.Left + rf.Width < rz.X + sx And rf.Left + rf.Width > rz.X - sx And zy5 = False Then
+            If rf.Left + rf.Width < rz.X + snapDistance And rf.Left + rf.Width > rz.X - snapDistance And rightOnLeft = False Then
                 rct = New Rectangle(rz.X - rct.Width + 0.1 * PixelsPerMmX * ScaleFactor, rct.Top, rct.Width, rct.Height)
-                zy5 = True
+                rightOnLeft = True
             End If
-            If rf.Left + rf.Width < rz.Width + sx And rf.Left + rf.Width > rz.Width - sx And zy6 = False Then
+            If rf.Left + rf.Width < rz.Width + snapDistance And rf.Left + rf.Width > rz.Width - snapDistance And rightOnRight = False Then
                 rct = New Rectangle(rz.Width - rct.Width, rct.Top, rct.Width, rf.Height)
-                zy6 = True
+                rightOnRight = True
             End If
-            If rf.Top + rf.Height < rz.Y + sx And rf.Top + rf.Height > rz.Y - sx And zy7 = False Then
+            If rf.Top + rf.Height < rz.Y + snapDistance And rf.Top + rf.Height > rz.Y - snapDistance And bottomOnTop = False Then
                 rct = New Rectangle(rct.Left, rz.Y - rct.Height + 0.1 * PixelsPerMmX * ScaleFactor, rct.Width, rct.Height)
-                zy7 = True
+                bottomOnTop = True
             End If
-            If rf.Top + rf.Height < rz.Height + sx And rf.Top + rf.Height > rz.Height - sx And zy8 = False Then
+            If rf.Top + rf.Height < rz.Height + snapDistance And rf.Top + rf.Height > rz.Height - snapDistance And bottomOnBottom = False Then
                 rct = New Rectangle(rct.Left, rz.Height - rct.Height, rct.Width, rct.Height)
-                zy8 = True
+                bottomOnBottom = True
             End If
         Next
         Return rct
@@ -827,7 +827,7 @@ Public Class ResizableControl
     ''' hold right and bottom coordinates, not sizes: a neighbour at Left 50 with Width 100 is
     ''' stored with Width 150.
     ''' </summary>
-    Private Sub setxyw()
+    Private Sub TakeSnapTargets()
         ' The array is sized for every control, including this one. The entry at this control's
         ' own index is not filled.
         ReDim LabelPositions(ActiveCanvas.ImagePanel.Controls.Count - 1)
@@ -842,7 +842,7 @@ Public Class ResizableControl
             End If
         Next
     End Sub
-    Private Sub ltx_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Leave
+    Private Sub ResizableControl_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Leave
         If Mode = 1 Then
             ' Losing focus deselects the control and hides the handles.
             Mode = 0
@@ -853,8 +853,8 @@ Public Class ResizableControl
     ''' Gaining focus refreshes the guide snapshot. Neighbours moved afterwards are not seen until
     ''' this control is entered again.
     ''' </summary>
-    Private Sub ltx_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
-        setxyw()
+    Private Sub ResizableControl_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
+        TakeSnapTargets()
         Mode = 1
         Me.Refresh()
         RaiseEvent BoundsChanged(Me.Left, Me.Top, Me.Left + Me.Width - 1, Me.Top + Me.Height - 1)

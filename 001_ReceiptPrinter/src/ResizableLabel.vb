@@ -7,42 +7,42 @@ Public Class ResizableLabel
     ''' <summary>
     ''' Width and height are clamped to at least this many pixels after every drag step.
     ''' </summary>
-    Private minsize As Single = 10.0
+    Private minimumSide As Single = 10.0
     ''' <summary>
-    ''' Side of the eight square handles. prsb and settms must use the same squares, or the cursor
+    ''' Side of the eight square handles. DrawHandles and FindHandle must use the same squares, or the cursor
     ''' will not match what is drawn.
     ''' </summary>
-    Private sbsize As Single = 5.0
+    Private handleSize As Single = 5.0
     ''' <summary>
     ''' Handle under the mouse: 0 is the body and 1 to 8 go clockwise from top-left. While it stays
-    ''' -1, rsize matches no case, so a drag does nothing.
+    ''' -1, DragBy matches no case, so a drag does nothing.
     ''' </summary>
-    Private tms As Int16 = -1
-    Private _ms As Int16 = 0
-    Private _bg As Int16 = 2
-    Private _txt As String = "控件"
+    Private activeHandle As Int16 = -1
+    Private _mode As Int16 = 0
+    Private _borderWidth As Int16 = 2
+    Private _displayText As String = "控件"
 
-    Private _df As New StringFormat
-    Private _ls As Int16
-    Private _xs As Int16
-    Private _lsa As Int16
+    Private _textFormat As New StringFormat
+    Private _contentKind As Int16
+    Private _digits As Int16
+    Private _contentVariant As Int16
 
     ''' <summary>
     ''' Mouse position at the press, in control coordinates.
     ''' </summary>
-    Private px As Single
-    Private py As Single
+    Private pressX As Single
+    Private pressY As Single
     ''' <summary>
     ''' Size at the press. Right and bottom handles use w or h plus the total offset since the
     ''' press, because the control's origin does not move under the mouse.
     ''' </summary>
-    Private w As Single
-    Private h As Single
+    Private pressWidth As Single
+    Private pressHeight As Single
     ''' <summary>
     ''' True while the left button is held on a selected control. MouseMove then resizes instead of
     ''' re-reading the handle, so the handle chosen at the press holds for the whole drag.
     ''' </summary>
-    Private pt As Boolean = False
+    Private dragging As Boolean = False
 
     ''' <summary>
     ''' x2 and y2 are inclusive. For example, Left 10 and Width 50 give x2 = 59.
@@ -53,10 +53,10 @@ Public Class ResizableLabel
     '设置控件状态，改变该状态会重绘 0 无 、1 选中、2 鼠标停留
     Public Property SelectState() As Int16
         Get
-            Return _ms
+            Return _mode
         End Get
         Set(ByVal value As Int16)
-            _ms = value
+            _mode = value
             Me.Refresh()
         End Set
     End Property
@@ -64,10 +64,10 @@ Public Class ResizableLabel
     '边框线宽度，0 虚线，否则为线宽象素数
     Public Property BorderWidth() As Int16
         Get
-            Return _bg
+            Return _borderWidth
         End Get
         Set(ByVal value As Int16)
-            _bg = value
+            _borderWidth = value
             Me.Refresh()
         End Set
     End Property
@@ -75,93 +75,93 @@ Public Class ResizableLabel
     '设置显示文本
     Public Property DisplayText() As String
         Get
-            Return _txt
+            Return _displayText
         End Get
         Set(ByVal value As String)
-            _txt = value
+            _displayText = value
             Me.Refresh()
         End Set
     End Property
 
     '设置标题,title name
-    Public Property ItemName() As String
+    Public Property KeyName() As String
         Get
-            Return _nm
+            Return _keyName
         End Get
         Set(ByVal value As String)
-            _nm = value
+            _keyName = value
         End Set
     End Property
 
-    Private _nm As String
+    Private _keyName As String
     '设置控件组群名
-    Public Property GroupName() As String
+    Public Property ColumnLink() As String
         Get
-            Return _gnm
+            Return _columnLink
         End Get
         Set(ByVal value As String)
-            _gnm = value
+            _columnLink = value
         End Set
     End Property
-    Private _gnm As String
+    Private _columnLink As String
 
     Public Property TextFormat() As StringFormat
         Get
-            Return _df
+            Return _textFormat
         End Get
         Set(ByVal value As StringFormat)
-            _df = value
+            _textFormat = value
             Me.Refresh()
         End Set
     End Property
 
-    Public Property LeftMargin() As Int16
+    Public Property ContentKind() As Int16
         Get
-            Return _ls
+            Return _contentKind
         End Get
         Set(ByVal value As Int16)
-            _ls = value
+            _contentKind = value
             Me.Refresh()
         End Set
     End Property
 
-    Public Property RightMargin() As Int16
+    Public Property Digits() As Int16
         Get
-            Return _xs
+            Return _digits
         End Get
         Set(ByVal value As Int16)
-            _xs = value
+            _digits = value
             Me.Refresh()
         End Set
     End Property
 
-    Public Property LeftAnchor() As Int16
+    Public Property ContentVariant() As Int16
         Get
-            Return _lsa
+            Return _contentVariant
         End Get
         Set(ByVal value As Int16)
-            _lsa = value
+            _contentVariant = value
             Me.Refresh()
         End Set
     End Property
 
     '绘制控件
-    Private Sub ltx_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
+    Private Sub ResizableLabel_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         Dim g As Graphics = e.Graphics
         ' Hover (2) draws the same as state 0.
         Select Case SelectState
             Case 0 '正常显示
-                mspr0(g)
+                PaintNormal(g)
             Case 1 '选中后
-                mspr1(g)
+                PaintSelected(g)
             Case 2
-                mspr0(g)
+                PaintNormal(g)
             Case 3
-                mspr3(g)
+                PaintBorderOnly(g)
         End Select
     End Sub
 
-    Private Sub prbx(ByVal g As Graphics)
+    Private Sub DrawBorder(ByVal g As Graphics)
         ' One pixel smaller so the right and bottom edges of a 1-pixel pen stay inside the client
         ' area.
         Dim rc As New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
@@ -172,12 +172,12 @@ Public Class ResizableLabel
             g.DrawRectangle(p, rc)
         Else
             p = New Pen(Color.Black, BorderWidth)
-            prf(g, rc)
+            FillBorder(g, rc)
         End If
         p.Dispose()
     End Sub
 
-    Private Sub prf(ByVal g As Graphics, ByVal rc As Rectangle)
+    Private Sub FillBorder(ByVal g As Graphics, ByVal rc As Rectangle)
         Dim sb As New SolidBrush(Color.Black)
         ' Filled bars instead of a pen stroke, so a thick border grows inward from rc and never
         ' outward.
@@ -192,9 +192,9 @@ Public Class ResizableLabel
         sb.Dispose()
     End Sub
 
-    Private Sub dgstr(ByVal g As Graphics)
+    Private Sub DrawContent(ByVal g As Graphics)
         ' When ShowSampleData is False, the text is always centered with a fresh format, and
-        ' TextFormat, LeftMargin, RightMargin and LeftAnchor have no effect here.
+        ' TextFormat, ContentKind, Digits and ContentVariant have no effect here.
         If Module1.ShowSampleData = False Then
 
             Dim rectF As New RectangleF(0, 0, Me.Width, Me.Height)
@@ -203,11 +203,11 @@ Public Class ResizableLabel
             lff.LineAlignment = StringAlignment.Center
             g.DrawString(DisplayText, Me.Font, New SolidBrush(Me.ForeColor), rectF, lff)
         Else
-            dgtxt(g)
+            DrawValue(g)
         End If
 
     End Sub
-    Private Sub dgtxt(ByVal g As Graphics)
+    Private Sub DrawValue(ByVal g As Graphics)
         Dim rectF As New RectangleF(0, 0, Me.Width, Me.Height)
         Dim lff As New StringFormat
         lff.Alignment = StringAlignment.Center
@@ -218,35 +218,35 @@ Public Class ResizableLabel
     ''' <summary>
     ''' Text is drawn last, over the handles and the border.
     ''' </summary>
-    Private Sub mspr0(ByVal g As Graphics)
-        prsb(g)
-        prbx(g)
-        dgstr(g)
+    Private Sub PaintNormal(ByVal g As Graphics)
+        DrawHandles(g)
+        DrawBorder(g)
+        DrawContent(g)
     End Sub
 
     ''' <summary>
     ''' With BorderWidth 0 no frame is drawn, unlike state 0, which shows a dotted box.
     ''' </summary>
-    Private Sub mspr3(ByVal g As Graphics)
-        prsb(g)
+    Private Sub PaintBorderOnly(ByVal g As Graphics)
+        DrawHandles(g)
         If Me.BorderWidth <> 0 Then
             Dim rc As New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
-            prf(g, rc)
+            FillBorder(g, rc)
         End If
 
-        dgstr(g)
+        DrawContent(g)
     End Sub
 
     ''' <summary>
     ''' Text is drawn first, so the handles and border stay visible over long text.
     ''' </summary>
-    Private Sub mspr1(ByVal g As Graphics)
-        dgstr(g)
-        prsb(g)
-        prbx(g)
+    Private Sub PaintSelected(ByVal g As Graphics)
+        DrawContent(g)
+        DrawHandles(g)
+        DrawBorder(g)
     End Sub
 
-    Private Sub prsb(ByVal g As Graphics)
+    Private Sub DrawHandles(ByVal g As Graphics)
         Dim wd As Single
         Dim hg As Single
         ' Handles sit at the corners and edge midpoints. For example, Width 101 gives wd = 100,
@@ -256,33 +256,33 @@ Public Class ResizableLabel
 
         Dim sb As New SolidBrush(Color.Black)
 
-        Dim rc As New RectangleF(0, 0, sbsize, sbsize)
+        Dim rc As New RectangleF(0, 0, handleSize, handleSize)
         g.FillRectangle(sb, rc)
 
-        rc = New RectangleF((wd - sbsize) / 2, 0, sbsize, sbsize)
+        rc = New RectangleF((wd - handleSize) / 2, 0, handleSize, handleSize)
         g.FillRectangle(sb, rc)
 
-        rc = New RectangleF(wd - sbsize, 0, sbsize, sbsize)
+        rc = New RectangleF(wd - handleSize, 0, handleSize, handleSize)
         g.FillRectangle(sb, rc)
 
-        rc = New RectangleF(wd - sbsize, (hg - sbsize) / 2, sbsize, sbsize)
+        rc = New RectangleF(wd - handleSize, (hg - handleSize) / 2, handleSize, handleSize)
         g.FillRectangle(sb, rc)
 
-        rc = New RectangleF(wd - sbsize, hg - sbsize, sbsize, sbsize)
+        rc = New RectangleF(wd - handleSize, hg - handleSize, handleSize, handleSize)
         g.FillRectangle(sb, rc)
 
-        rc = New RectangleF((wd - sbsize) / 2, hg - sbsize, sbsize, sbsize)
+        rc = New RectangleF((wd - handleSize) / 2, hg - handleSize, handleSize, handleSize)
         g.FillRectangle(sb, rc)
 
-        rc = New RectangleF(0, hg - sbsize, sbsize, sbsize)
+        rc = New RectangleF(0, hg - handleSize, handleSize, handleSize)
         g.FillRectangle(sb, rc)
 
-        rc = New RectangleF(0, (hg - sbsize) / 2, sbsize, sbsize)
+        rc = New RectangleF(0, (hg - handleSize) / 2, handleSize, handleSize)
         g.FillRectangle(sb, rc)
         sb.Dispose()
     End Sub
 
-    Private Sub ltx_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub ResizableLabel_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.BackColor = Color.Transparent
 
         TextFormat.Alignment = StringAlignment.Center
@@ -294,7 +294,7 @@ Public Class ResizableLabel
 
     End Sub
 
-    Private Sub ltx_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Click
+    Private Sub ResizableLabel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Click
         ' A click never changes state 3.
         If Me.SelectState = 0 Or Me.SelectState = 2 Then
             Me.SelectState = 1
@@ -303,11 +303,11 @@ Public Class ResizableLabel
 
     End Sub
 
-    Private Sub ltx_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
+    Private Sub ResizableLabel_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
 
     End Sub
 
-    Private Sub ltx_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseEnter
+    Private Sub ResizableLabel_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseEnter
 
         ' Hover is entered only from state 0, so a selected control keeps its state.
         If Me.SelectState = 0 Then
@@ -316,13 +316,13 @@ Public Class ResizableLabel
 
     End Sub
 
-    Private Sub ltx_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
+    Private Sub ResizableLabel_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         If e.Button = Windows.Forms.MouseButtons.Left And Me.SelectState = 1 Then
-            Me.pt = False
+            Me.dragging = False
         End If
     End Sub
 
-    Private Sub ltx_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
+    Private Sub ResizableLabel_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         ' This promotes hover to selected first, so the If below sees state 1 and the same press
         ' starts a drag.
         If e.Button = Windows.Forms.MouseButtons.Left And Me.SelectState = 2 Then
@@ -331,33 +331,33 @@ Public Class ResizableLabel
         End If
 
         If e.Button = Windows.Forms.MouseButtons.Left And Me.SelectState = 1 Then
-            Me.pt = True
-            Me.w = Me.Width
-            Me.h = Me.Height
-            Me.px = e.X
-            Me.py = e.Y
+            Me.dragging = True
+            Me.pressWidth = Me.Width
+            Me.pressHeight = Me.Height
+            Me.pressX = e.X
+            Me.pressY = e.Y
 
         End If
     End Sub
 
     '选中，非选中状态MouseMove，设置光标，变大小
-    Private Sub ltx_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
+    Private Sub ResizableLabel_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
         If Me.SelectState = 0 Then Exit Sub
         ' Outside a drag, this only tracks which handle is under the cursor. State 3 does neither.
-        If (Me.SelectState = 1 Or Me.SelectState = 2) And Me.pt = False Then
+        If (Me.SelectState = 1 Or Me.SelectState = 2) And Me.dragging = False Then
             Dim p As New Point(e.X, e.Y)
-            settms(p)
-            settmsb(Me.tms)
+            FindHandle(p)
+            SetHandleCursor(Me.activeHandle)
         End If
-        If Me.SelectState = 1 And Me.pt = True Then
+        If Me.SelectState = 1 And Me.dragging = True Then
             ' Offset from the press point. Moving the control shifts its origin, so for the body
             ' and the left and top handles this offset is incremental.
-            rsize(e.X - Me.px, e.Y - Me.py)
+            DragBy(e.X - Me.pressX, e.Y - Me.pressY)
         End If
     End Sub
 
     '设置鼠标形状
-    Private Sub settmsb(ByVal s As Int16)
+    Private Sub SetHandleCursor(ByVal s As Int16)
         ' For -1 the cursor is left as it is.
         Select Case s
             Case 0
@@ -374,7 +374,7 @@ Public Class ResizableLabel
     End Sub
 
     '取鼠标位势
-    Private Sub settms(ByVal p As Point)
+    Private Sub FindHandle(ByVal p As Point)
         Dim wd As Single
         Dim hg As Single
         wd = Me.Width - 1
@@ -383,92 +383,92 @@ Public Class ResizableLabel
         Dim rgn As Region
 
         ' Handles are tested before the body because the body rectangle covers them. A point
-        ' outside every area keeps the previous tms.
-        rcf = New RectangleF(0, 0, sbsize, sbsize)
+        ' outside every area keeps the previous activeHandle.
+        rcf = New RectangleF(0, 0, handleSize, handleSize)
         rgn = New Region(rcf)
         If rgn.IsVisible(p) = True Then
-            Me.tms = 1
+            Me.activeHandle = 1
             Return
         End If
 
-        rcf = New RectangleF((wd - sbsize) / 2, 0, sbsize, sbsize)
+        rcf = New RectangleF((wd - handleSize) / 2, 0, handleSize, handleSize)
         rgn = New Region(rcf)
         If rgn.IsVisible(p) = True Then
-            Me.tms = 2
+            Me.activeHandle = 2
             Return
         End If
 
-        rcf = New RectangleF(wd - sbsize, 0, sbsize, sbsize)
+        rcf = New RectangleF(wd - handleSize, 0, handleSize, handleSize)
         rgn = New Region(rcf)
         If rgn.IsVisible(p) = True Then
-            Me.tms = 3
+            Me.activeHandle = 3
             Return
         End If
 
-        rcf = New RectangleF(wd - sbsize, (hg - sbsize) / 2, sbsize, sbsize)
+        rcf = New RectangleF(wd - handleSize, (hg - handleSize) / 2, handleSize, handleSize)
         rgn = New Region(rcf)
         If rgn.IsVisible(p) = True Then
-            Me.tms = 4
+            Me.activeHandle = 4
             Return
         End If
 
-        rcf = New RectangleF(wd - sbsize, hg - sbsize, sbsize, sbsize)
+        rcf = New RectangleF(wd - handleSize, hg - handleSize, handleSize, handleSize)
         rgn = New Region(rcf)
         If rgn.IsVisible(p) = True Then
-            Me.tms = 5
+            Me.activeHandle = 5
             Return
         End If
 
-        rcf = New RectangleF((wd - sbsize) / 2, hg - sbsize, sbsize, sbsize)
+        rcf = New RectangleF((wd - handleSize) / 2, hg - handleSize, handleSize, handleSize)
         rgn = New Region(rcf)
         If rgn.IsVisible(p) = True Then
-            Me.tms = 6
+            Me.activeHandle = 6
             Return
         End If
 
-        rcf = New RectangleF(0, hg - sbsize, sbsize, sbsize)
+        rcf = New RectangleF(0, hg - handleSize, handleSize, handleSize)
         rgn = New Region(rcf)
         If rgn.IsVisible(p) = True Then
-            Me.tms = 7
+            Me.activeHandle = 7
             Return
         End If
 
-        rcf = New RectangleF(0, (hg - sbsize) / 2, sbsize, sbsize)
+        rcf = New RectangleF(0, (hg - handleSize) / 2, handleSize, handleSize)
         rgn = New Region(rcf)
         If rgn.IsVisible(p) = True Then
-            Me.tms = 8
+            Me.activeHandle = 8
             Return
         End If
 
         rcf = New RectangleF(0, 0, wd, hg)
         rgn = New Region(rcf)
         If rgn.IsVisible(p) = True Then
-            Me.tms = 0
+            Me.activeHandle = 0
             Return
         End If
 
     End Sub
 
-    Private Sub rsize(ByVal x As Single, ByVal y As Single)
+    Private Sub DragBy(ByVal x As Single, ByVal y As Single)
         ' A zero offset skips the repaint and the event.
         If x = 0 And y = 0 Then Exit Sub
-        Select Case Me.tms
+        Select Case Me.activeHandle
             Case 0
                 Me.Bounds = New Rectangle(Me.Left + x, Me.Top + y, Me.Width, Me.Height)
             Case 1
                 Me.Bounds = New Rectangle(Me.Left + x, Me.Top + y, Me.Width - x, Me.Height - y)
             Case 5
-                Me.Bounds = New Rectangle(Me.Left, Me.Top, w + x, h + y)
+                Me.Bounds = New Rectangle(Me.Left, Me.Top, pressWidth + x, pressHeight + y)
             Case 2
                 Me.Bounds = New Rectangle(Me.Left, Me.Top + y, Me.Width, Me.Height - y)
             Case 6
-                Me.Bounds = New Rectangle(Me.Left, Me.Top, Me.Width, h + y)
+                Me.Bounds = New Rectangle(Me.Left, Me.Top, Me.Width, pressHeight + y)
             Case 3
-                Me.Bounds = New Rectangle(Me.Left, Me.Top + y, w + x, Me.Height - y)
+                Me.Bounds = New Rectangle(Me.Left, Me.Top + y, pressWidth + x, Me.Height - y)
             Case 7
-                Me.Bounds = New Rectangle(Me.Left + x, Me.Top, Me.Width - x, h + y)
+                Me.Bounds = New Rectangle(Me.Left + x, Me.Top, Me.Width - x, pressHeight + y)
             Case 4
-                Me.Bounds = New Rectangle(Me.Left, Me.Top, w + x, Me.Height)
+                Me.Bounds = New Rectangle(Me.Left, Me.Top, pressWidth + x, Me.Height)
             Case 8
                 Me.Bounds = New Rectangle(Me.Left + x, Me.Top, Me.Width - x, Me.Height)
         End Select
@@ -476,21 +476,21 @@ Public Class ResizableLabel
         ' The clamp grows the width to the right, so when a left or top edge is dragged past the
         ' minimum, the opposite edge moves instead. For example, Left 15 and Width 7 become Width
         ' 10, and the right edge moves from 21 to 24.
-        If Me.Width < minsize Then Me.Width = minsize
-        If Me.Height < minsize Then Me.Height = minsize
+        If Me.Width < minimumSide Then Me.Width = minimumSide
+        If Me.Height < minimumSide Then Me.Height = minimumSide
         Me.Refresh()
         ' Raised after the repaint, with inclusive corners.
         RaiseEvent BoundsChanged(Me.Left, Me.Top, Me.Left + Me.Width - 1, Me.Top + Me.Height - 1)
     End Sub
 
-    Private Sub ltx_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Leave
+    Private Sub ResizableLabel_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Leave
         If Me.SelectState = 1 Then
             Me.SelectState = 0
         End If
 
     End Sub
 
-    Private Sub ltx_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Enter
+    Private Sub ResizableLabel_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Enter
         ' Focus entering selects the control and reports its bounds, so a listener can update to
         ' this control.
         Me.SelectState = 1

@@ -1,80 +1,80 @@
 Public Class ResizablePanel
-    Dim minsize As Single = 10
-    Dim sbsize As Single = 5
-    Private PIBK As Single
-    Private tms As Short = -1
-    Private _dtfn As String = ""
-    Private _ms As Short = 0
-    Private _bg As Short = 0
-    Private _txt As String = "控件"
-    Private _pibk As Single = 1
-    Private _pi As Single = 1
-    Private px As Single
-    Private py As Single
-    Private w As Single
-    Private h As Single
-    Private pt As Boolean = False
-    Private sx As Short = 6
+    Dim minimumSide As Single = 10
+    Dim handleSize As Single = 5
+    Private startScale As Single
+    Private activeHandle As Short = -1
+    Private _dataFileName As String = ""
+    Private _mode As Short = 0
+    Private _borderWidth As Short = 0
+    Private _labelText As String = "控件"
+    Private _appliedScale As Single = 1
+    Private _scale As Single = 1
+    Private pressX As Single
+    Private pressY As Single
+    Private pressWidth As Single
+    Private pressHeight As Single
+    Private dragging As Boolean = False
+    Private snapDistance As Short = 6
     Public Event BoundsChanged(ByVal x1 As Single, ByVal y1 As Single, ByVal x2 As Single, ByVal y2 As Single)
     Property DataFileName() As String '打印文件名
         Get
-            Return _dtfn
+            Return _dataFileName
         End Get
         Set(ByVal value As String)
-            _dtfn = value
+            _dataFileName = value
         End Set
     End Property
     Property DisplayMode() As Short '   显示模式
         Get
-            Return _ms
+            Return _mode
 
         End Get
         Set(ByVal value As Short)
-            _ms = value
+            _mode = value
             Me.Refresh()
         End Set
     End Property
     Property BorderWidth() As Short '   显示边框
         Get
-            Return _bg
+            Return _borderWidth
 
         End Get
         Set(ByVal value As Short)
-            _bg = value
+            _borderWidth = value
             Me.Refresh()
         End Set
     End Property
     Property LabelText() As String '   注释文本
         Get
-            Return _txt
+            Return _labelText
         End Get
         Set(ByVal value As String)
-            _txt = value
+            _labelText = value
         End Set
     End Property
     ''' <summary>
-    ''' Font size and bounds are rescaled from the last applied scale _pibk, and setting the current
+    ''' Font size and bounds are rescaled from the last applied scale _appliedScale, and setting the current
     ''' scale again does nothing. A Left of 100 at scale 1 becomes 150 at 1.5 and returns to 100 at
     ''' 1. Results are rounded to whole pixels, so repeated changes can drift.
     ''' </summary>
     Shadows Property Scale() As Single
         Get
-            Return _pi
+            Return _scale
         End Get
         Set(ByVal value As Single)
-            _pi = value
-            If _pi = _pibk Then Exit Property
+            _scale = value
+            If _scale = _appliedScale Then Exit Property
             Dim r As New Rectangle
             r = Me.Bounds
-            Me.Font = New Font(Me.Font.FontFamily, Me.Font.Size / _pibk * _pi, Me.Font.Style)
-            Me.Bounds = New Rectangle(r.Left / _pibk * _pi, r.Top / _pibk * _pi, r.Width / _pibk * _pi, r.Height / _pibk * _pi)
-            _pibk = _pi
+            Me.Font = New Font(Me.Font.FontFamily, Me.Font.Size / _appliedScale * _scale, Me.Font.Style)
+            Me.Bounds = New Rectangle(r.Left / _appliedScale * _scale, r.Top / _appliedScale * _scale, r.Width / _appliedScale * _scale, r.Height / _appliedScale * _scale)
+            _appliedScale = _scale
         End Set
     End Property
     Public Sub New()
         MyBase.New()
         InitializeComponent()
-        PIBK = Scale
+        startScale = Scale
     End Sub
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
         MyBase.OnPaint(e)
@@ -83,20 +83,20 @@ Public Class ResizablePanel
         ' BorderWidth is nonzero, never the dotted outline.
         Select Case DisplayMode
             Case 0
-                mspr0(g)
+                PaintNormal(g)
             Case 1
-                mspr1(g)
+                PaintSelected(g)
             Case 2
-                mspr0(g)
+                PaintNormal(g)
             Case 3
-                mspr3(g)
+                PaintBorderOnly(g)
         End Select
     End Sub
     ''' <summary>
     ''' A zero BorderWidth draws a dotted 1-pixel outline, and any other width fills solid bars. rc
     ''' is one pixel smaller because DrawRectangle covers Width + 1 pixels.
     ''' </summary>
-    Private Sub prbx(ByVal g As Graphics)
+    Private Sub DrawBorder(ByVal g As Graphics)
         Dim rc As New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
         Dim p As Pen
         If Me.BorderWidth = 0 Then
@@ -105,7 +105,7 @@ Public Class ResizablePanel
             g.DrawRectangle(p, rc)
         Else
             p = New Pen(Color.Black, CType(Me.BorderWidth, Single))
-            prf(g, rc)
+            FillBorder(g, rc)
         End If
         p.Dispose()
     End Sub
@@ -114,7 +114,7 @@ Public Class ResizablePanel
     ''' Fills four bars BorderWidth thick inside rc. With Width 58 and BorderWidth 3, the right bar
     ''' covers x 54 to 56, one pixel short of the control edge.
     ''' </summary>
-    Private Sub prf(ByVal g As Graphics, ByVal rc As Rectangle)
+    Private Sub FillBorder(ByVal g As Graphics, ByVal rc As Rectangle)
         Dim b As New SolidBrush(Color.Black)
         Dim rcb As Rectangle
         rcb = New Rectangle(0, 0, rc.Width, Me.BorderWidth)
@@ -130,11 +130,11 @@ Public Class ResizablePanel
     ''' <summary>
     ''' The placeholder text shows only while ShowSampleData is true and no BackgroundImage is set.
     ''' </summary>
-    Private Sub dgstr(ByVal g As Graphics)
+    Private Sub DrawContent(ByVal g As Graphics)
         If Not ShowSampleData Then Exit Sub
-        dgtxt(g)
+        DrawValue(g)
     End Sub
-    Private Sub dgtxt(ByVal g As Graphics)
+    Private Sub DrawValue(ByVal g As Graphics)
         If Me.BackgroundImage Is Nothing Then
             Dim rcf As New RectangleF(0, 0, Me.Width, Me.Height)
             Dim sf As New StringFormat()
@@ -145,107 +145,107 @@ Public Class ResizablePanel
             Exit Sub
         End If
     End Sub
-    Private Sub mspr0(ByVal g As Graphics)
-        prbx(g)
-        dgstr(g)
+    Private Sub PaintNormal(ByVal g As Graphics)
+        DrawBorder(g)
+        DrawContent(g)
     End Sub
-    Private Sub mspr3(ByVal g As Graphics)
+    Private Sub PaintBorderOnly(ByVal g As Graphics)
         If Not Me.BorderWidth = 0 Then
             Dim rc As New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
-            prf(g, rc)
+            FillBorder(g, rc)
         End If
-        dgstr(g)
+        DrawContent(g)
     End Sub
     ''' <summary>
     ''' The border is drawn last, so it paints over the outer edge of the handles.
     ''' </summary>
-    Private Sub mspr1(ByVal g As Graphics)
-        dgstr(g)
-        prsb(g)
-        prbx(g)
+    Private Sub PaintSelected(ByVal g As Graphics)
+        DrawContent(g)
+        DrawHandles(g)
+        DrawBorder(g)
     End Sub
     ''' <summary>
-    ''' Draws eight handles clockwise from the top-left corner. settms hit-tests the same squares,
+    ''' Draws eight handles clockwise from the top-left corner. FindHandle hit-tests the same squares,
     ''' so both must change together. With Width 58, the top-middle handle starts at x = (57 - 5) /
     ''' 2 = 26.
     ''' </summary>
-    Private Sub prsb(ByVal g As Graphics) 'sb M0
+    Private Sub DrawHandles(ByVal g As Graphics) 'sb M0
         Dim x As Single = Me.Width - 1
         Dim y As Single = Me.Height - 1
         Dim b As New SolidBrush(Color.Black)
-        Dim rc As New RectangleF(0, 0, sbsize, sbsize)
+        Dim rc As New RectangleF(0, 0, handleSize, handleSize)
         g.FillRectangle(b, rc)
-        rc = New RectangleF((x - sbsize) / 2, 0, sbsize, sbsize)
+        rc = New RectangleF((x - handleSize) / 2, 0, handleSize, handleSize)
         g.FillRectangle(b, rc)
-        rc = New RectangleF(x - sbsize, 0, sbsize, sbsize)
+        rc = New RectangleF(x - handleSize, 0, handleSize, handleSize)
         g.FillRectangle(b, rc)
-        rc = New RectangleF(x - sbsize, (y - sbsize) / 2, sbsize, sbsize)
+        rc = New RectangleF(x - handleSize, (y - handleSize) / 2, handleSize, handleSize)
         g.FillRectangle(b, rc)
-        rc = New RectangleF(x - sbsize, y - sbsize, sbsize, sbsize)
+        rc = New RectangleF(x - handleSize, y - handleSize, handleSize, handleSize)
         g.FillRectangle(b, rc)
-        rc = New RectangleF((x - sbsize) / 2, y - sbsize, sbsize, sbsize)
+        rc = New RectangleF((x - handleSize) / 2, y - handleSize, handleSize, handleSize)
         g.FillRectangle(b, rc)
-        rc = New RectangleF(0, y - sbsize, sbsize, sbsize)
+        rc = New RectangleF(0, y - handleSize, handleSize, handleSize)
         g.FillRectangle(b, rc)
-        rc = New RectangleF(0, (y - sbsize) / 2, sbsize, sbsize)
+        rc = New RectangleF(0, (y - handleSize) / 2, handleSize, handleSize)
         g.FillRectangle(b, rc)
 
     End Sub
-    Private Sub ltx_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub ResizablePanel_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.BackColor = Color.Transparent
     End Sub
 
-    Private Sub ltx_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Click
+    Private Sub ResizablePanel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Click
         If DisplayMode = 0 Or DisplayMode = 2 Then DisplayMode = 1 : Me.Refresh()
     End Sub
 
-    Private Sub ltx_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
+    Private Sub ResizablePanel_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
     End Sub
 
-    Private Sub ltx_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.MouseEnter
+    Private Sub ResizablePanel_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.MouseEnter
         ' Hover draws the same as idle but lets MouseMove set the resize cursor.
         If DisplayMode = 0 Then DisplayMode = 2
     End Sub
 
-    Private Sub ltx_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
-        If e.Button = Windows.Forms.MouseButtons.Left And DisplayMode = 1 Then pt = 0
+    Private Sub ResizablePanel_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
+        If e.Button = Windows.Forms.MouseButtons.Left And DisplayMode = 1 Then dragging = 0
     End Sub
 
-    Private Sub ltx_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
+    Private Sub ResizablePanel_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         ' A press while hovering is promoted to selection first, so the next test starts the drag
         ' on that same press.
         If e.Button = Windows.Forms.MouseButtons.Left And DisplayMode = 2 Then DisplayMode = 1
         If e.Button = Windows.Forms.MouseButtons.Left And DisplayMode = 1 Then
-            pt = True
-            w = Me.Width
-            h = Me.Height
-            px = e.X
-            py = e.Y
+            dragging = True
+            pressWidth = Me.Width
+            pressHeight = Me.Height
+            pressX = e.X
+            pressY = e.Y
 
         End If
 
     End Sub
 
-    Private Sub ltx_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
+    Private Sub ResizablePanel_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
         If DisplayMode = 0 Then Exit Sub
         ' The hit area and cursor follow the pointer only when no drag is running, so the handle
         ' picked at the press holds for the whole drag.
-        If (DisplayMode = 1 Or DisplayMode = 2) And pt = 0 Then
+        If (DisplayMode = 1 Or DisplayMode = 2) And dragging = 0 Then
             Dim p As New Point(e.X, e.Y)
-            settms(p)
-            settmsb(tms)
+            FindHandle(p)
+            SetHandleCursor(activeHandle)
         End If
 
-        ' Left and top handles move the control with the pointer, so e.X - px is the step since
+        ' Left and top handles move the control with the pointer, so e.X - pressX is the step since
         ' the last event and is added to the current Width and Height. Right and bottom handles
         ' leave the origin in place, so the offset is the total since the press and is added to
         ' the saved w and h.
-        If DisplayMode = 1 And pt Then rsize(e.X - px, e.Y - py)
+        If DisplayMode = 1 And dragging Then DragBy(e.X - pressX, e.Y - pressY)
 
         Exit Sub
     End Sub
 
-    Private Sub settmsb(ByVal s As Short)
+    Private Sub SetHandleCursor(ByVal s As Short)
         Select Case s
             Case 0
                 Me.Cursor = Cursors.SizeAll
@@ -270,93 +270,93 @@ Public Class ResizablePanel
     End Sub
     ''' <summary>
     ''' Handles are tested before the body, so a point on a handle resolves to that handle, in the
-    ''' same 1 to 8 order that prsb draws them. A point in no area leaves tms at its previous value.
+    ''' same 1 to 8 order that DrawHandles draws them. A point in no area leaves activeHandle at its previous value.
     ''' </summary>
-    Private Sub settms(ByVal p As Point)
+    Private Sub FindHandle(ByVal p As Point)
         Dim r As Region
         Dim rc As RectangleF
         Dim x As Single = Me.Width - 1
         Dim y As Single = Me.Height - 1
-        rc = New RectangleF(0, 0, sbsize, sbsize)
+        rc = New RectangleF(0, 0, handleSize, handleSize)
         r = New Region(rc)
         If r.IsVisible(p) Then
-            tms = 1
+            activeHandle = 1
             Exit Sub
         End If
-        rc = New RectangleF((x - sbsize) / 2, 0, sbsize, sbsize)
+        rc = New RectangleF((x - handleSize) / 2, 0, handleSize, handleSize)
         r = New Region(rc)
         If r.IsVisible(p) Then
-            tms = 2
+            activeHandle = 2
             Exit Sub
         End If
-        rc = New RectangleF(x - sbsize, 0, sbsize, sbsize)
+        rc = New RectangleF(x - handleSize, 0, handleSize, handleSize)
         r = New Region(rc)
         If r.IsVisible(p) Then
-            tms = 3
+            activeHandle = 3
             Exit Sub
         End If
-        rc = New RectangleF(x - sbsize, (y - sbsize) / 2, sbsize, sbsize)
+        rc = New RectangleF(x - handleSize, (y - handleSize) / 2, handleSize, handleSize)
         r = New Region(rc)
         If r.IsVisible(p) Then
-            tms = 4
+            activeHandle = 4
             Exit Sub
         End If
-        rc = New RectangleF(x - sbsize, y - sbsize, sbsize, sbsize)
+        rc = New RectangleF(x - handleSize, y - handleSize, handleSize, handleSize)
         r = New Region(rc)
         If r.IsVisible(p) Then
-            tms = 5
+            activeHandle = 5
             Exit Sub
         End If
-        rc = New RectangleF((x - sbsize) / 2, y - sbsize, sbsize, sbsize)
+        rc = New RectangleF((x - handleSize) / 2, y - handleSize, handleSize, handleSize)
         r = New Region(rc)
         If r.IsVisible(p) Then
-            tms = 6
+            activeHandle = 6
             Exit Sub
         End If
 
-        rc = New RectangleF(0, y - sbsize, sbsize, sbsize)
+        rc = New RectangleF(0, y - handleSize, handleSize, handleSize)
         r = New Region(rc)
         If r.IsVisible(p) Then
-            tms = 7
+            activeHandle = 7
             Exit Sub
         End If
-        rc = New RectangleF(0, (y - sbsize) / 2, sbsize, sbsize)
+        rc = New RectangleF(0, (y - handleSize) / 2, handleSize, handleSize)
         r = New Region(rc)
         If r.IsVisible(p) Then
-            tms = 8
+            activeHandle = 8
             Exit Sub
         End If
 
         rc = New RectangleF(0, 0, x, y)
         r = New Region(rc)
         If r.IsVisible(p) Then
-            tms = 0
+            activeHandle = 0
             Exit Sub
         End If
 
     End Sub
-    Private Sub rsize(ByVal x As Single, ByVal y As Single)
+    Private Sub DragBy(ByVal x As Single, ByVal y As Single)
         If x = 0 And y = 0 Then Exit Sub
-        Select Case tms
+        Select Case activeHandle
             Case 0
-                Me.Bounds = rxy0(New Rectangle(Me.Left + x, Me.Top + y, Me.Width, Me.Height))
+                Me.Bounds = SnapMove(New Rectangle(Me.Left + x, Me.Top + y, Me.Width, Me.Height))
 
             Case 1
-                Me.Bounds = rxy1(New Rectangle(Me.Left + x, Me.Top + y, Me.Width - x, Me.Height - y))
+                Me.Bounds = SnapTopLeft(New Rectangle(Me.Left + x, Me.Top + y, Me.Width - x, Me.Height - y))
             Case 5
-                Me.Bounds = rxy5(New Rectangle(Me.Left, Me.Top, Me.w + x, Me.h + y))
+                Me.Bounds = SnapBottomRight(New Rectangle(Me.Left, Me.Top, Me.pressWidth + x, Me.pressHeight + y))
             Case 2
-                Me.Bounds = rxy2(New Rectangle(Me.Left, Me.Top + y, Me.Width, Me.Height - y))
+                Me.Bounds = SnapTop(New Rectangle(Me.Left, Me.Top + y, Me.Width, Me.Height - y))
             Case 6
-                Me.Bounds = rxy6(New Rectangle(Me.Left, Me.Top, Me.Width, Me.h + y))
+                Me.Bounds = SnapBottom(New Rectangle(Me.Left, Me.Top, Me.Width, Me.pressHeight + y))
             Case 3
-                Me.Bounds = rxy3(New Rectangle(Me.Left, Me.Top + y, Me.w + x, Me.Height - y))
+                Me.Bounds = SnapTopRight(New Rectangle(Me.Left, Me.Top + y, Me.pressWidth + x, Me.Height - y))
             Case 7
-                Me.Bounds = rxy7(New Rectangle(Me.Left + x, Me.Top, Me.Width - x, Me.h + y))
+                Me.Bounds = SnapBottomLeft(New Rectangle(Me.Left + x, Me.Top, Me.Width - x, Me.pressHeight + y))
             Case 4
-                Me.Bounds = rxy4(New Rectangle(Me.Left, Me.Top, Me.w + x, Me.Height))
+                Me.Bounds = SnapRight(New Rectangle(Me.Left, Me.Top, Me.pressWidth + x, Me.Height))
             Case 8
-                Me.Bounds = rxy8(New Rectangle(Me.Left + x, Me.Top, Me.Width - x, Me.Height))
+                Me.Bounds = SnapLeft(New Rectangle(Me.Left + x, Me.Top, Me.Width - x, Me.Height))
         End Select
         ' The 10-pixel minimum is applied after snapping and keeps Left and Top. A left- or
         ' top-handle drag below it therefore pushes the opposite edge outward.
@@ -367,50 +367,50 @@ Public Class ResizablePanel
         RaiseEvent BoundsChanged(Me.Left, Me.Top, Me.Left + Me.Width - 1, Me.Top + Me.Height - 1)
     End Sub
     ''' <summary>
-    ''' Corner snaps chain two edge snaps, left or right first and then top or bottom. rxy3, rxy5
-    ''' and rxy7 follow the same pattern.
+    ''' Corner snaps chain two edge snaps, left or right first and then top or bottom. SnapTopRight, SnapBottomRight
+    ''' and SnapBottomLeft follow the same pattern.
     ''' </summary>
-    Private Function rxy1(ByVal rf As Rectangle) As Rectangle
+    Private Function SnapTopLeft(ByVal rf As Rectangle) As Rectangle
         If Not IsAutoLayout Then Return rf
-        rxy1 = rf
-        rxy1 = rxy8(rxy1)
-        rxy1 = rxy2(rxy1)
+        SnapTopLeft = rf
+        SnapTopLeft = SnapLeft(SnapTopLeft)
+        SnapTopLeft = SnapTop(SnapTopLeft)
     End Function
-    Private Function rxy3(ByVal rf As Rectangle) As Rectangle
+    Private Function SnapTopRight(ByVal rf As Rectangle) As Rectangle
         If Not IsAutoLayout Then Return rf
-        rxy3 = rf
-        rxy3 = rxy4(rxy3)
-        rxy3 = rxy2(rxy3)
+        SnapTopRight = rf
+        SnapTopRight = SnapRight(SnapTopRight)
+        SnapTopRight = SnapTop(SnapTopRight)
     End Function
-    Private Function rxy5(ByVal rf As Rectangle) As Rectangle
+    Private Function SnapBottomRight(ByVal rf As Rectangle) As Rectangle
         If Not IsAutoLayout Then Return rf
-        rxy5 = rf
-        rxy5 = rxy4(rxy5)
-        rxy5 = rxy6(rxy5)
+        SnapBottomRight = rf
+        SnapBottomRight = SnapRight(SnapBottomRight)
+        SnapBottomRight = SnapBottom(SnapBottomRight)
     End Function
-    Private Function rxy7(ByVal rf As Rectangle) As Rectangle
+    Private Function SnapBottomLeft(ByVal rf As Rectangle) As Rectangle
         If Not IsAutoLayout Then Return rf
-        rxy7 = rf
-        rxy7 = rxy8(rxy7)
-        rxy7 = rxy6(rxy7)
+        SnapBottomLeft = rf
+        SnapBottomLeft = SnapLeft(SnapBottomLeft)
+        SnapBottomLeft = SnapBottom(SnapBottomLeft)
     End Function
 
     ''' <summary>
-    ''' Snaps the left edge and keeps the right edge fixed. With sx = 6, a left of 103 beside a
+    ''' Snaps the left edge and keeps the right edge fixed. With snapDistance = 6, a left of 103 beside a
     ''' neighbour at X = 100 becomes 100 and the width grows by 3. Near a neighbour's right edge,
     ''' the left goes 0.1 mm left of it. The first neighbour in range wins; with none, rf comes back
     ''' unchanged.
     ''' </summary>
-    Private Function rxy8(ByVal rf As Rectangle) As Rectangle
+    Private Function SnapLeft(ByVal rf As Rectangle) As Rectangle
         If Not IsAutoLayout Then Return rf
-        rxy8 = rf
+        SnapLeft = rf
         For Each rt As LabelPosition In LabelPositions
-            If rf.Left < rt.X + sx And rf.Left > rt.X - sx Then
-                rxy8 = New Rectangle(rt.X, rxy8.Top, rxy8.Width - (rt.X - rf.Left), rxy8.Height)
-                Return rxy8
-            ElseIf rf.Left < rt.Width + sx And rf.Left > rt.Width - sx Then
-                rxy8 = New Rectangle(rt.Width - 0.1 * PixelsPerMmX * Scale, rxy8.Top, rxy8.Width - (rt.Width - 0.1 * PixelsPerMmX * Scale - rf.Left), rxy8.Height)
-                Return rxy8
+            If rf.Left < rt.X + snapDistance And rf.Left > rt.X - snapDistance Then
+                SnapLeft = New Rectangle(rt.X, SnapLeft.Top, SnapLeft.Width - (rt.X - rf.Left), SnapLeft.Height)
+                Return SnapLeft
+            ElseIf rf.Left < rt.Width + snapDistance And rf.Left > rt.Width - snapDistance Then
+                SnapLeft = New Rectangle(rt.Width - 0.1 * PixelsPerMmX * Scale, SnapLeft.Top, SnapLeft.Width - (rt.Width - 0.1 * PixelsPerMmX * Scale - rf.Left), SnapLeft.Height)
+                Return SnapLeft
             End If
         Next
     End Function
@@ -418,51 +418,51 @@ Public Class ResizablePanel
     ''' Snaps the right edge and keeps Left. The edge ends 0.1 mm short of a neighbour's left edge
     ''' or flush with its right edge, and the first match wins.
     ''' </summary>
-    Private Function rxy4(ByVal rf As Rectangle) As Rectangle
+    Private Function SnapRight(ByVal rf As Rectangle) As Rectangle
         If Not IsAutoLayout Then Return rf
-        rxy4 = rf
+        SnapRight = rf
         For Each rt As LabelPosition In LabelPositions
-            If (rf.Left + rf.Width) < rt.X + sx And (rf.Left + rf.Width) > rt.X - sx Then
-                rxy4 = New Rectangle(rf.Left, rxy4.Top, rt.X - rf.Left - 0.1 * PixelsPerMmX * Scale, rxy4.Height)
-                Return rxy4
-            ElseIf (rf.Left + rf.Width) < rt.Width + sx And (rf.Left + rf.Width) > rt.Width - sx Then
-                rxy4 = New Rectangle(rf.Left, rxy4.Top, rt.Width - rf.Left, rxy4.Height)
-                Return rxy4
+            If (rf.Left + rf.Width) < rt.X + snapDistance And (rf.Left + rf.Width) > rt.X - snapDistance Then
+                SnapRight = New Rectangle(rf.Left, SnapRight.Top, rt.X - rf.Left - 0.1 * PixelsPerMmX * Scale, SnapRight.Height)
+                Return SnapRight
+            ElseIf (rf.Left + rf.Width) < rt.Width + snapDistance And (rf.Left + rf.Width) > rt.Width - snapDistance Then
+                SnapRight = New Rectangle(rf.Left, SnapRight.Top, rt.Width - rf.Left, SnapRight.Height)
+                Return SnapRight
             End If
         Next
     End Function
 
     ''' <summary>
-    ''' Works like rxy8 for the top edge. The bottom stays fixed, and near a neighbour's bottom the
+    ''' Works like SnapLeft for the top edge. The bottom stays fixed, and near a neighbour's bottom the
     ''' top goes 0.1 mm above it.
     ''' </summary>
-    Private Function rxy2(ByVal rf As Rectangle) As Rectangle
+    Private Function SnapTop(ByVal rf As Rectangle) As Rectangle
         If Not IsAutoLayout Then Return rf
-        rxy2 = rf
+        SnapTop = rf
         For Each rt As LabelPosition In LabelPositions
-            If rf.Top < rt.Y + sx And rf.Top > rt.Y - sx Then
-                rxy2 = New Rectangle(rxy2.Left, rt.Y, rxy2.Width, rxy2.Height - (rt.Y - rf.Top))
-                Return rxy2
-            ElseIf rf.Top < rt.Height + sx And rf.Top > rt.Height - sx Then
-                rxy2 = New Rectangle(rxy2.Left, rt.Height - 0.1 * PixelsPerMmX * Scale, rxy2.Width, rxy2.Height - (rt.Height - 0.1 * PixelsPerMmX * Scale - rf.Top))
-                Return rxy2
+            If rf.Top < rt.Y + snapDistance And rf.Top > rt.Y - snapDistance Then
+                SnapTop = New Rectangle(SnapTop.Left, rt.Y, SnapTop.Width, SnapTop.Height - (rt.Y - rf.Top))
+                Return SnapTop
+            ElseIf rf.Top < rt.Height + snapDistance And rf.Top > rt.Height - snapDistance Then
+                SnapTop = New Rectangle(SnapTop.Left, rt.Height - 0.1 * PixelsPerMmX * Scale, SnapTop.Width, SnapTop.Height - (rt.Height - 0.1 * PixelsPerMmX * Scale - rf.Top))
+                Return SnapTop
             End If
         Next
     End Function
     ''' <summary>
-    ''' Works like rxy4 for the bottom edge. Top stays fixed, and the bottom ends 0.1 mm above a
+    ''' Works like SnapRight for the bottom edge. Top stays fixed, and the bottom ends 0.1 mm above a
     ''' neighbour's top or flush with its bottom.
     ''' </summary>
-    Private Function rxy6(ByVal rf As Rectangle) As Rectangle
+    Private Function SnapBottom(ByVal rf As Rectangle) As Rectangle
         If Not IsAutoLayout Then Return rf
-        rxy6 = rf
+        SnapBottom = rf
         For Each rt As LabelPosition In LabelPositions
-            If (rf.Top + rf.Height) < rt.Y + sx And (rf.Top + rf.Height) > rt.Y - sx Then
-                rxy6 = New Rectangle(rxy6.Left, rxy6.Top, rxy6.Width, rt.Y - 0.1 * PixelsPerMmX * Scale - rf.Top)
-                Return rxy6
-            ElseIf (rf.Top + rf.Height) < rt.Height + sx And (rf.Top + rf.Height) > rt.Height - sx Then
-                rxy6 = New Rectangle(rxy6.Left, rxy6.Top, rxy6.Width, rt.Height - rf.Top)
-                Return rxy6
+            If (rf.Top + rf.Height) < rt.Y + snapDistance And (rf.Top + rf.Height) > rt.Y - snapDistance Then
+                SnapBottom = New Rectangle(SnapBottom.Left, SnapBottom.Top, SnapBottom.Width, rt.Y - 0.1 * PixelsPerMmX * Scale - rf.Top)
+                Return SnapBottom
+            ElseIf (rf.Top + rf.Height) < rt.Height + snapDistance And (rf.Top + rf.Height) > rt.Height - snapDistance Then
+                SnapBottom = New Rectangle(SnapBottom.Left, SnapBottom.Top, SnapBottom.Width, rt.Height - rf.Top)
+                Return SnapBottom
             End If
         Next
     End Function
@@ -471,34 +471,34 @@ Public Class ResizablePanel
     ''' lets its rule fire only once. Rules on the same axis overwrite each other, so the matching
     ''' rule that runs last decides that axis.
     ''' </summary>
-    Private Function rxy0(ByVal rf As Rectangle) As Rectangle
+    Private Function SnapMove(ByVal rf As Rectangle) As Rectangle
         If Not IsAutoLayout Then Return rf
-        Dim fy1, fy2, fy3, fy4, fy5, fy6, fy7, fy8 As Boolean
-        rxy0 = rf
+        Dim leftOnLeft, leftOnRight, topOnTop, topOnBottom, rightOnLeft, rightOnRight, bottomOnTop, bottomOnBottom As Boolean
+        SnapMove = rf
         For Each rt As LabelPosition In LabelPositions
-            If rf.Left < rt.X + sx And rf.Left > rt.X - sx And fy1 = 0 Then   '左靠 ->||  1
-                rxy0 = New Rectangle(rt.X, rxy0.Top, rxy0.Width, rxy0.Height) : fy1 = 1
+            If rf.Left < rt.X + snapDistance And rf.Left > rt.X - snapDistance And leftOnLeft = 0 Then   '左靠 ->||  1
+                SnapMove = New Rectangle(rt.X, SnapMove.Top, SnapMove.Width, SnapMove.Height) : leftOnLeft = 1
             End If
-            If rf.Left < rt.Width + sx And rf.Left > rt.Width - sx And fy2 = 0 Then   '左靠->
-                rxy0 = New Rectangle(rt.Width - 0.1 * PixelsPerMmX * Scale, rxy0.Top, rxy0.Width, rf.Height) : fy2 = 1
+            If rf.Left < rt.Width + snapDistance And rf.Left > rt.Width - snapDistance And leftOnRight = 0 Then   '左靠->
+                SnapMove = New Rectangle(rt.Width - 0.1 * PixelsPerMmX * Scale, SnapMove.Top, SnapMove.Width, rf.Height) : leftOnRight = 1
             End If
-            If rf.Top < rt.Y + sx And rf.Top > rt.Y - sx And fy3 = 0 Then   '上靠 ^ 3
-                rxy0 = New Rectangle(rxy0.Left, rt.Y, rxy0.Width, rxy0.Height) : fy3 = 1
+            If rf.Top < rt.Y + snapDistance And rf.Top > rt.Y - snapDistance And topOnTop = 0 Then   '上靠 ^ 3
+                SnapMove = New Rectangle(SnapMove.Left, rt.Y, SnapMove.Width, SnapMove.Height) : topOnTop = 1
             End If
-            If rf.Top < rt.Height + sx And rf.Top > rt.Height - sx And fy4 = 0 Then   '上靠 v   4
-                rxy0 = New Rectangle(rxy0.Left, rt.Height - 0.1 * PixelsPerMmX * Scale, rxy0.Width, rxy0.Height) : fy4 = 1
+            If rf.Top < rt.Height + snapDistance And rf.Top > rt.Height - snapDistance And topOnBottom = 0 Then   '上靠 v   4
+                SnapMove = New Rectangle(SnapMove.Left, rt.Height - 0.1 * PixelsPerMmX * Scale, SnapMove.Width, SnapMove.Height) : topOnBottom = 1
             End If
-            If (rf.Left + rf.Width) < rt.X + sx And (rf.Left + rf.Width) > rt.X - sx And fy5 = 0 Then   '右靠 -> | 5
-                rxy0 = New Rectangle(rt.X - rxy0.Width + 0.1 * PixelsPerMmX * Scale, rxy0.Top, rxy0.Width, rxy0.Height) : fy5 = 1
+            If (rf.Left + rf.Width) < rt.X + snapDistance And (rf.Left + rf.Width) > rt.X - snapDistance And rightOnLeft = 0 Then   '右靠 -> | 5
+                SnapMove = New Rectangle(rt.X - SnapMove.Width + 0.1 * PixelsPerMmX * Scale, SnapMove.Top, SnapMove.Width, SnapMove.Height) : rightOnLeft = 1
             End If
-            If (rf.Left + rf.Width) < rt.Width + sx And (rf.Left + rf.Width) > rt.Width - sx And fy6 = 0 Then   '右靠->  6
-                rxy0 = New Rectangle(rt.Width - rxy0.Width, rxy0.Top, rxy0.Width, rf.Height) : fy6 = 1
+            If (rf.Left + rf.Width) < rt.Width + snapDistance And (rf.Left + rf.Width) > rt.Width - snapDistance And rightOnRight = 0 Then   '右靠->  6
+                SnapMove = New Rectangle(rt.Width - SnapMove.Width, SnapMove.Top, SnapMove.Width, rf.Height) : rightOnRight = 1
             End If
-            If (rf.Top + rf.Height) < rt.Y + sx And (rf.Top + rf.Height) > rt.Y - sx And fy7 = 0 Then   '下靠 ^ 7
-                rxy0 = New Rectangle(rxy0.Left, rt.Y - rxy0.Height + 0.1 * PixelsPerMmX * Scale, rxy0.Width, rxy0.Height) : fy7 = 1
+            If (rf.Top + rf.Height) < rt.Y + snapDistance And (rf.Top + rf.Height) > rt.Y - snapDistance And bottomOnTop = 0 Then   '下靠 ^ 7
+                SnapMove = New Rectangle(SnapMove.Left, rt.Y - SnapMove.Height + 0.1 * PixelsPerMmX * Scale, SnapMove.Width, SnapMove.Height) : bottomOnTop = 1
             End If
-            If (rf.Top + rf.Height) < rt.Height + sx And (rf.Top + rf.Height) > rt.Height - sx And fy8 = 0 Then   '下靠 v 8
-                rxy0 = New Rectangle(rxy0.Left, rt.Height - rxy0.Height, rxy0.Width, rxy0.Height) : fy8 = 1
+            If (rf.Top + rf.Height) < rt.Height + snapDistance And (rf.Top + rf.Height) > rt.Height - snapDistance And bottomOnBottom = 0 Then   '下靠 v 8
+                SnapMove = New Rectangle(SnapMove.Left, rt.Height - SnapMove.Height, SnapMove.Width, SnapMove.Height) : bottomOnBottom = 1
             End If
 
         Next
@@ -509,7 +509,7 @@ Public Class ResizablePanel
     ''' hold the right and bottom edges, not sizes. This control's own slot keeps its default
     ''' values.
     ''' </summary>
-    Private Sub setxyw()
+    Private Sub TakeSnapTargets()
         ReDim LabelPositions(ActiveCanvas.ImagePanel.Controls.Count - 1)
         For i As Short = 0 To ActiveCanvas.ImagePanel.Controls.Count - 1
             If ActiveCanvas.ImagePanel.Controls(i).Name = Me.Name Then Continue For
@@ -520,12 +520,12 @@ Public Class ResizablePanel
             LabelPositions(i).Height = ActiveCanvas.ImagePanel.Controls(i).Height + ActiveCanvas.ImagePanel.Controls(i).Top
         Next
     End Sub
-    Private Sub ltx_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Leave
+    Private Sub ResizablePanel_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Leave
         If DisplayMode = 1 Then DisplayMode = 0
     End Sub
 
-    Private Sub ltx_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Enter
-        setxyw()
+    Private Sub ResizablePanel_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Enter
+        TakeSnapTargets()
         DisplayMode = 1
         Me.Refresh()
         ' Also raised on focus, so listeners get the bounds of the newly selected item before any
