@@ -1,18 +1,18 @@
 Public Class GridControl
 
     '鼠标是否移动到了sb上 0~7左上-上-右上-右-右下-下-左下-左+10=8可变大10x10 9=13x6 10=6x13宽 -1不在
-    Dim tms As Short = -1
+    Dim activeHandle As Short = -1
     ''' <summary>
-    ''' mzh is the least height for a data row or band while dragging row lines, and mzw the least
+    ''' minimumRowHeight is the least height for a data row or band while dragging row lines, and minimumColumnWidth the least
     ''' column width used when fitting columns.
     ''' </summary>
-    Dim mzh As Single = 10 '高，宽
-    Dim mzw As Single = 15
+    Dim minimumRowHeight As Single = 10 '高，宽
+    Dim minimumColumnWidth As Single = 15
     ''' <summary>
-    ''' rsx is True only while setpi rescales. Setting Bounds and Font there triggers repaints, and
+    ''' rescaling is True only while ApplyScale rescales. Setting Bounds and Font there triggers repaints, and
     ''' OnPaint skips them so half-scaled sizes are never drawn.
     ''' </summary>
-    Dim rsx As Boolean = False
+    Dim rescaling As Boolean = False
     ''' <summary>
     ''' GridCell is a structure, so every read of an array element, SelectedCell or an event
     ''' argument is a copy. A change made to a copy reaches the grid only when it is assigned back
@@ -30,19 +30,19 @@ Public Class GridControl
         Dim font As Font
         Dim forecolor As Color
     End Structure
-    Dim _dzi As GridCell
+    Dim _selectedCell As GridCell
     Public TitleCells(), ContentCells(), SubRow1Cells(), SubRow2Cells() As GridCell
     ''' <summary>
     ''' Mode 0 is idle and ignores moves, and 1 shows handles and allows resizing. Entering the
     ''' control turns 0 into 2, and a left press turns 2 into 1.
     ''' </summary>
-    Dim _ms As Short = 0 '鼠标状态 主 0 正常 1选择大小的4 2
+    Dim _mode As Short = 0 '鼠标状态 主 0 正常 1选择大小的4 2
     Public Property Mode As Short
         Get
-            Return _ms
+            Return _mode
         End Get
         Set(value As Short)
-            _ms = value
+            _mode = value
             Me.Refresh()
         End Set
     End Property
@@ -50,56 +50,56 @@ Public Class GridControl
     ''' 0 draws a dotted outline, 1 a single line and 2 a double line. Other values draw no outline,
     ''' but the corner cross is always drawn.
     ''' </summary>
-    Dim _bg As Short = 0 '边框 主 0 没有边框 1单边框 2带背影
+    Dim _borderKind As Short = 0 '边框 主 0 没有边框 1单边框 2带背影
     Public Property BorderKind As Short
         Get
-            Return _bg
+            Return _borderKind
         End Get
         Set(value As Short)
-            _bg = value
+            _borderKind = value
             Me.Refresh()
         End Set
     End Property
-    Dim _bgi As Short = 0 '标斜线 主 0 没有 1标题 2余行 3两者
+    Dim _lineStyle As Short = 0 '标斜线 主 0 没有 1标题 2余行 3两者
     Public Property LineStyle As Short
         Get
-            Return _bgi
+            Return _lineStyle
         End Get
         Set(value As Short)
-            _bgi = value
+            _lineStyle = value
             Me.Refresh()
         End Set
     End Property
     ''' <summary>
-    ''' _pibk holds the factor already applied, and setpi scales every size by _pi / _pibk. Example:
+    ''' _appliedScale holds the factor already applied, and ApplyScale scales every size by _scale / _appliedScale. Example:
     ''' going from 1 to 1.5 turns a 40 wide column into 60, and going back to 1 gives 60 / 1.5 * 1 =
     ''' 40.
     ''' </summary>
-    Dim _pibk As Single = 1
-    Dim _pi As Single = 1
+    Dim _appliedScale As Single = 1
+    Dim _scale As Single = 1
     Public Property ScaleFactor As Single
         Set(value As Single)
-            _pi = value
-            If _pi = _pibk Then Return 'if is not change ,so if disuseful return
-            setpi()
-            ' This must run after setpi, because setpi divides by the previous factor.
-            _pibk = _pi
+            _scale = value
+            If _scale = _appliedScale Then Return 'if is not change ,so if disuseful return
+            ApplyScale()
+            ' This must run after ApplyScale, because ApplyScale divides by the previous factor.
+            _appliedScale = _scale
             Me.Refresh()
         End Set
         Get
-            Return _pi
+            Return _scale
         End Get
     End Property
-    Private Sub setpi()
-        rsx = True
+    Private Sub ApplyScale()
+        rescaling = True
         Dim rf As Rectangle
         '-------------
         For i = 0 To TitleCells.Length - 1 Step 1
             If TitleCells(i).font Is Nothing Then
                 TitleCells(i).font = Me.CellFont
             End If
-            TitleCells(i).font = New Font(TitleCells(i).font.FontFamily, TitleCells(i).font.Size / _pibk * _pi, TitleCells(i).font.Style)
-            TitleCells(i).Width = TitleCells(i).Width / _pibk * _pi
+            TitleCells(i).font = New Font(TitleCells(i).font.FontFamily, TitleCells(i).font.Size / _appliedScale * _scale, TitleCells(i).font.Style)
+            TitleCells(i).Width = TitleCells(i).Width / _appliedScale * _scale
         Next
         ' ContentCells widths are not scaled because data rows are drawn and hit-tested with the
         ' TitleCells widths.
@@ -107,224 +107,224 @@ Public Class GridControl
             If ContentCells(i).font Is Nothing Then
                 ContentCells(i).font = Me.CellFont
             End If
-            ContentCells(i).font = New Font(ContentCells(i).font.FontFamily, ContentCells(i).font.Size / _pibk * _pi, ContentCells(i).font.Style)
+            ContentCells(i).font = New Font(ContentCells(i).font.FontFamily, ContentCells(i).font.Size / _appliedScale * _scale, ContentCells(i).font.Style)
         Next
         For i = 0 To SubRow1Cells.Length - 1 Step 1
             If SubRow1Cells(i).font Is Nothing Then
                 SubRow1Cells(i).font = Me.CellFont
             End If
-            SubRow1Cells(i).font = New Font(SubRow1Cells(i).font.FontFamily, SubRow1Cells(i).font.Size / _pibk * _pi, SubRow1Cells(i).font.Style)
-            SubRow1Cells(i).Width = SubRow1Cells(i).Width / _pibk * _pi
+            SubRow1Cells(i).font = New Font(SubRow1Cells(i).font.FontFamily, SubRow1Cells(i).font.Size / _appliedScale * _scale, SubRow1Cells(i).font.Style)
+            SubRow1Cells(i).Width = SubRow1Cells(i).Width / _appliedScale * _scale
         Next
         For i = 0 To SubRow2Cells.Length - 1 Step 1
             If SubRow2Cells(i).font Is Nothing Then
                 SubRow2Cells(i).font = Me.CellFont
             End If
-            SubRow2Cells(i).font = New Font(SubRow2Cells(i).font.FontFamily, SubRow2Cells(i).font.Size / _pibk * _pi, SubRow2Cells(i).font.Style)
-            SubRow2Cells(i).Width = SubRow2Cells(i).Width / _pibk * _pi
+            SubRow2Cells(i).font = New Font(SubRow2Cells(i).font.FontFamily, SubRow2Cells(i).font.Size / _appliedScale * _scale, SubRow2Cells(i).font.Style)
+            SubRow2Cells(i).Width = SubRow2Cells(i).Width / _appliedScale * _scale
         Next
-        TitleRowHeight = TitleRowHeight / _pibk * _pi
-        SubRow1Height = SubRow1Height / _pibk * _pi
-        SubRow2Height = SubRow2Height / _pibk * _pi
+        TitleRowHeight = TitleRowHeight / _appliedScale * _scale
+        SubRow1Height = SubRow1Height / _appliedScale * _scale
+        SubRow2Height = SubRow2Height / _appliedScale * _scale
         rf = New Rectangle
         rf = Me.Bounds
-        Me.Font = New Font(Me.Font.FontFamily, Me.Font.Size / _pibk * _pi, Me.Font.Style)
+        Me.Font = New Font(Me.Font.FontFamily, Me.Font.Size / _appliedScale * _scale, Me.Font.Style)
         ' Position is scaled as well as size. Rectangle takes Integers, so each Single result is
         ' rounded to even: a Left of 15 at 1 → 1.5 gives 22.5, which becomes 22.
-        Me.Bounds = New Rectangle(rf.Left / _pibk * _pi, rf.Top / _pibk * _pi, rf.Width / _pibk * _pi, rf.Height / _pibk * _pi)
-        rsx = False
+        Me.Bounds = New Rectangle(rf.Left / _appliedScale * _scale, rf.Top / _appliedScale * _scale, rf.Width / _appliedScale * _scale, rf.Height / _appliedScale * _scale)
+        rescaling = False
     End Sub
     ''' <summary>
     ''' TitleCells and ContentCells always share this count.
     ''' </summary>
-    Dim _zl As Short = 8 '总列数
+    Dim _columnCount As Short = 8 '总列数
     Public Property ColumnCount As Short
         Get
-            Return _zl
+            Return _columnCount
         End Get
         Set(ByVal value As Short)
-            _zl = value
-            setbtcl()
+            _columnCount = value
+            FitTitleColumns()
             Me.Refresh()
         End Set
     End Property
     '标题中的参数
-    Dim _zh As Short = 6     '总行数（包括标题）
+    Dim _rowCount As Short = 6     '总行数（包括标题）
     ''' <summary>
     ''' RowCount includes the title row and shown sub rows; setting it publishes the data row count
     ''' to ReceiptData.DefaultPageSize.
     ''' </summary>
     Public Property RowCount As Short
         Get
-            Return _zh
+            Return _rowCount
         End Get
         Set(ByVal value As Short)
-            _zh = value
-            ReceiptData.DefaultPageSize = rhs()
+            _rowCount = value
+            ReceiptData.DefaultPageSize = DataRowCount()
             Me.Refresh()
         End Set
     End Property
-    Dim _xlt As Boolean = False       '标题的下划线
-    Dim _tsl As Boolean = True       '有标题栏
-    Dim _slh As Single = 20       '标题栏的高
+    Dim _showGuides As Boolean = False       '标题的下划线
+    Dim _hasTitleRow As Boolean = True       '有标题栏
+    Dim _titleRowHeight As Single = 20       '标题栏的高
     Public Property ShowGuides As Boolean
         Get
-            Return _xlt
+            Return _showGuides
         End Get
         Set(ByVal value As Boolean)
-            _xlt = value
-            ReceiptData.DefaultPageSize = rhs()
+            _showGuides = value
+            ReceiptData.DefaultPageSize = DataRowCount()
             Me.Refresh()
         End Set
     End Property
     Public Property HasTitleRow As Boolean
         Get
-            Return _tsl
+            Return _hasTitleRow
         End Get
         Set(ByVal value As Boolean)
-            _tsl = value
-            ReceiptData.DefaultPageSize = rhs()
+            _hasTitleRow = value
+            ReceiptData.DefaultPageSize = DataRowCount()
             Me.Refresh()
         End Set
     End Property
     Public Property TitleRowHeight As Single
         Get
-            Return _slh
+            Return _titleRowHeight
         End Get
         Set(ByVal value As Single)
-            If _slh < 8 Then _slh = 8
-            _slh = value
+            If _titleRowHeight < 8 Then _titleRowHeight = 8
+            _titleRowHeight = value
             Me.Refresh()
         End Set
     End Property
     '标题中的参数
-    Dim _tsj1 As Boolean = True  '有上数据栏
-    Dim _sth1 As Single = 20  '数据栏的高
-    Dim _sths1 As Short = 2 '总行数
+    Dim _hasSubRow1 As Boolean = True  '有上数据栏
+    Dim _subRow1Height As Single = 20  '数据栏的高
+    Dim _subRow1Columns As Short = 2 '总行数
     Public Property HasSubRow1 As Boolean
         Get
-            Return _tsj1
+            Return _hasSubRow1
         End Get
         Set(ByVal value As Boolean)
-            _tsj1 = value
-            setsj1()
-            ReceiptData.DefaultPageSize = rhs()
+            _hasSubRow1 = value
+            FitSubRow1Columns()
+            ReceiptData.DefaultPageSize = DataRowCount()
             Me.Refresh()
         End Set
     End Property
     Public Property SubRow1Height As Single
         Get
-            Return _sth1
+            Return _subRow1Height
         End Get
         Set(ByVal value As Single)
-            If _sth1 < 8 Then _sth1 = 8
-            _sth1 = value
+            If _subRow1Height < 8 Then _subRow1Height = 8
+            _subRow1Height = value
             Me.Refresh()
         End Set
     End Property
     Public Property SubRow1Columns As Short
         Get
-            Return _sths1
+            Return _subRow1Columns
         End Get
         Set(ByVal value As Short)
-            _sths1 = value
-            setsj1()
+            _subRow1Columns = value
+            FitSubRow1Columns()
             Me.Refresh()
         End Set
     End Property
     '标题中的参数
-    Dim _tsj2 As Boolean = False  '有上数据栏
-    Dim _sth2 As Single = 20  '数据栏的高
-    Dim _sths2 As Short = 3 '总行数
+    Dim _hasSubRow2 As Boolean = False  '有上数据栏
+    Dim _subRow2Height As Single = 20  '数据栏的高
+    Dim _subRow2Columns As Short = 3 '总行数
     Public Property HasSubRow2 As Boolean
         Get
-            Return _tsj2
+            Return _hasSubRow2
         End Get
         Set(ByVal value As Boolean)
-            ' setsj2 sizes SubRow2Cells from SubRow2Columns alone, so the array is ready whichever
+            ' FitSubRow2Columns sizes SubRow2Cells from SubRow2Columns alone, so the array is ready whichever
             ' way the flag changes.
-            Call setsj2()
-            _tsj2 = value
-            ReceiptData.DefaultPageSize = rhs()
+            Call FitSubRow2Columns()
+            _hasSubRow2 = value
+            ReceiptData.DefaultPageSize = DataRowCount()
             Me.Refresh()
         End Set
     End Property
     Public Property SubRow2Height As Single
         Get
-            Return _sth2
+            Return _subRow2Height
         End Get
         Set(ByVal value As Single)
-            If _sth2 < 8 Then _sth2 = 8
-            _sth2 = value
+            If _subRow2Height < 8 Then _subRow2Height = 8
+            _subRow2Height = value
             Me.Refresh()
         End Set
     End Property
     Public Property SubRow2Columns As Short
         Get
-            Return _sths2
+            Return _subRow2Columns
         End Get
         Set(ByVal value As Short)
-            _sths2 = value
-            setsj2()
+            _subRow2Columns = value
+            FitSubRow2Columns()
             Me.Refresh()
         End Set
     End Property
     ''' <summary>
     ''' Runs before the constructor body, and the constructor then replaces it with 宋体 9.
     ''' </summary>
-    Dim _fnt As Font = Me.Font '默认字体
+    Dim _cellFont As Font = Me.Font '默认字体
     Public Property CellFont As Font
         Get
-            Return _fnt
+            Return _cellFont
         End Get
         Set(ByVal value As Font)
-            _fnt = value
+            _cellFont = value
         End Set
     End Property
-    Dim _fntc As Color = Me.ForeColor '文字色
+    Dim _cellForeColor As Color = Me.ForeColor '文字色
     Public Property CellForeColor As Color
         Get
-            Return _fntc
+            Return _cellForeColor
         End Get
         Set(ByVal value As Color)
-            _fntc = value
+            _cellForeColor = value
         End Set
     End Property
     Public CenterFormat As StringFormat
     ''' <summary>
-    ''' Setbyclsj runs before InitializeComponent so that TitleCells and ContentCells already exist
-    ''' when the designer sets Size. That raises Resize, which calls setbtcl, and SyncLock on a
+    ''' SplitColumnsEvenly runs before InitializeComponent so that TitleCells and ContentCells already exist
+    ''' when the designer sets Size. That raises Resize, which calls FitTitleColumns, and SyncLock on a
     ''' Nothing array throws. The second call splits the columns again for the designer width.
     ''' </summary>
     Public Sub New()
         ' 此调用是设计器所必需的。
-        Call Setbyclsj()
+        Call SplitColumnsEvenly()
         InitializeComponent()
 
         ' 在 InitializeComponent() 调用之后添加任何初始化。
-        Call Setbyclsj()
+        Call SplitColumnsEvenly()
         CenterFormat = New StringFormat
         CenterFormat.Alignment = StringAlignment.Center
         CenterFormat.LineAlignment = StringAlignment.Center
         CenterFormat.FormatFlags = StringFormatFlags.LineLimit
         CellFont = New Font("宋体", 9)
         CellForeColor = Color.Black
-        ' -1 means nothing is selected, so prselectbg draws nothing.
+        ' -1 means nothing is selected, so DrawSelection draws nothing.
         SelectedGroup = -1
     End Sub
     ''' <summary>
     ''' Splits the width evenly and renames every title cell. Example: Width 589 with 8 columns
     ''' gives (589 - 1) / 8 = 73.5. Sub rows are split only when their flag is on.
     ''' </summary>
-    Private Sub Setbyclsj()
-        Dim th As Single
+    Private Sub SplitColumnsEvenly()
+        Dim columnWidth As Single
         '--------------------------标题拆分--------------------------
-        th = (Me.Width - 1) / ColumnCount
+        columnWidth = (Me.Width - 1) / ColumnCount
         ReDim Preserve TitleCells(ColumnCount - 1)
         SyncLock TitleCells
             For i = 0 To ColumnCount - 1 Step 1
                 TitleCells(i).name = "标题" & i.ToString
-                TitleCells(i).Width = th
+                TitleCells(i).Width = columnWidth
             Next
         End SyncLock
         '--------------------1------------------'列
@@ -333,9 +333,9 @@ Public Class GridControl
         If HasSubRow1 = True Then
             ReDim Preserve SubRow1Cells(SubRow1Columns - 1)
             SyncLock SubRow1Cells
-                th = (Me.Width - 1) / SubRow1Columns
+                columnWidth = (Me.Width - 1) / SubRow1Columns
                 For i = 0 To SubRow1Columns - 1 Step 1
-                    SubRow1Cells(i).Width = th
+                    SubRow1Cells(i).Width = columnWidth
                 Next
             End SyncLock
         End If
@@ -344,9 +344,9 @@ Public Class GridControl
         If HasSubRow2 = True Then
             ReDim Preserve SubRow2Cells(SubRow2Columns - 1)
             SyncLock SubRow2Cells
-                th = (Me.Width - 1) / SubRow2Columns
+                columnWidth = (Me.Width - 1) / SubRow2Columns
                 For i = 0 To SubRow2Columns - 1 Step 1
-                    SubRow2Cells(i).Width = th
+                    SubRow2Cells(i).Width = columnWidth
                 Next
             End SyncLock
         End If
@@ -356,136 +356,136 @@ Public Class GridControl
     ''' </summary>
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
         MyBase.OnPaint(e)
-        If rsx = True Then
+        If rescaling = True Then
             Return
         End If
-        gbx(e.Graphics) '边框
-        gbsb(e.Graphics) '画水平线
-        gbsa(e.Graphics) '画垂线
+        DrawBorder(e.Graphics) '边框
+        DrawHorizontalLines(e.Graphics) '画水平线
+        DrawVerticalLines(e.Graphics) '画垂线
         If Me.Mode = 1 Then
-            prsb(e.Graphics) '改变大小的方块
+            DrawHandles(e.Graphics) '改变大小的方块
         End If
-        prtxt(e.Graphics) '画文字
-        prselectbg(e.Graphics) '画选择用的背影颜色
+        DrawCells(e.Graphics) '画文字
+        DrawSelection(e.Graphics) '画选择用的背影颜色
     End Sub
-    Private Sub prselectbg(g As Graphics)
+    Private Sub DrawSelection(g As Graphics)
         If SelectedGroup < 0 Then Return
         Dim _rf As RectangleF
-        _rf = rebgref()
+        _rf = SelectionBounds()
         ' Alpha 60 of 255 lets the text show through the selection.
         Dim sbr As New SolidBrush(Color.FromArgb(60, 0, 0, 255))
         g.FillRectangle(sbr, _rf)
         sbr.Dispose()
     End Sub
-    Private Sub gbx(g As Graphics)
-        Dim rf As Rectangle, po As Pen
+    Private Sub DrawBorder(g As Graphics)
+        Dim rf As Rectangle, linePen As Pen
         rf = New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
         Select Case BorderKind
             Case 0 '不得边框
-                po = New Pen(Color.Black, 1)
-                po.DashStyle = Drawing2D.DashStyle.Dot
-                g.DrawRectangle(po, rf)
+                linePen = New Pen(Color.Black, 1)
+                linePen.DashStyle = Drawing2D.DashStyle.Dot
+                g.DrawRectangle(linePen, rf)
             Case 1 '单线
-                po = New Pen(Color.Black, 1)
-                g.DrawRectangle(po, rf)
+                linePen = New Pen(Color.Black, 1)
+                g.DrawRectangle(linePen, rf)
             Case 2 '双线
-                po = New Pen(Color.Black, 1)
-                g.DrawRectangle(po, rf)
+                linePen = New Pen(Color.Black, 1)
+                g.DrawRectangle(linePen, rf)
                 rf = New Rectangle(1, 1, Me.Width - 3, Me.Height - 3)
-                g.DrawRectangle(po, rf)
+                g.DrawRectangle(linePen, rf)
         End Select
-        Dim pp As Pen
-        pp = New Pen(Color.Black, 1)
-        g.DrawLine(pp, 0, 8, 16, 8)
-        g.DrawLine(pp, 8, 0, 8, 16)
-        pp.Dispose()
-        If po IsNot Nothing Then po.Dispose()
+        Dim crossPen As Pen
+        crossPen = New Pen(Color.Black, 1)
+        g.DrawLine(crossPen, 0, 8, 16, 8)
+        g.DrawLine(crossPen, 8, 0, 8, 16)
+        crossPen.Dispose()
+        If linePen IsNot Nothing Then linePen.Dispose()
     End Sub
-    Private Sub gbsa(g As Graphics) '画垂线
-        Dim x, phi, phi2 As Single
-        Dim po As Pen
+    Private Sub DrawVerticalLines(g As Graphics) '画垂线
+        Dim x, dataBottom, bandBottom As Single
+        Dim linePen As Pen
         '-----------------
-        po = New Pen(Color.Black, 1)
+        linePen = New Pen(Color.Black, 1)
         ' Vertical lines are solid only for LineStyle 1.
         If LineStyle <> 1 Then
-            po.DashStyle = Drawing2D.DashStyle.Dot
+            linePen.DashStyle = Drawing2D.DashStyle.Dot
         End If
         '最下面那条线起点
-        phi = Me.Height - 1
-        If HasSubRow1 Then phi -= SubRow1Height '最下面那条线起点-数据1
-        If HasSubRow2 Then phi -= SubRow2Height '最下面那条线起点-数据2
-        phi2 = phi
+        dataBottom = Me.Height - 1
+        If HasSubRow1 Then dataBottom -= SubRow1Height '最下面那条线起点-数据1
+        If HasSubRow2 Then dataBottom -= SubRow2Height '最下面那条线起点-数据2
+        bandBottom = dataBottom
         '------------1------
         x = 0
         ' Stops one column short because the right edge of the last column is the border.
         For i = 0 To ColumnCount - 2 Step 1
             x += TitleCells(i).Width
-            g.DrawLine(po, x, 0, x, phi)
+            g.DrawLine(linePen, x, 0, x, dataBottom)
         Next
-        'phi2 = 标题index终点1
+        'bandBottom = 标题index终点1
         '-----------2------
         If HasSubRow1 Then 'tsj1
             x = 0
-            ' Without sub row 1, phi2 stays equal to phi, so sub row 2 lines start where the data
+            ' Without sub row 1, bandBottom stays equal to dataBottom, so sub row 2 lines start where the data
             ' area ends.
-            phi2 = phi + SubRow1Height
+            bandBottom = dataBottom + SubRow1Height
             For iSub = 0 To SubRow1Columns - 2 Step 1
                 x += SubRow1Cells(iSub).Width
-                g.DrawLine(po, x, phi, x, phi2)
+                g.DrawLine(linePen, x, dataBottom, x, bandBottom)
             Next
         End If
         '----------------
         If HasSubRow2 Then 'tsj2
             x = 0
-            phi = phi2 '子标题index3的起点
-            phi2 = phi + SubRow2Height
+            dataBottom = bandBottom '子标题index3的起点
+            bandBottom = dataBottom + SubRow2Height
             For isub = 0 To SubRow2Columns - 2 Step 1
                 x += SubRow2Cells(isub).Width
-                g.DrawLine(po, x, phi, x, phi2)
+                g.DrawLine(linePen, x, dataBottom, x, bandBottom)
             Next
         End If
-        po.Dispose()
+        linePen.Dispose()
     End Sub
-    Private Sub gbsb(g As Graphics) '画水平线
+    Private Sub DrawHorizontalLines(g As Graphics) '画水平线
         Dim y, th As Single
-        Dim po As Pen
+        Dim linePen As Pen
         Dim i, mah As Short
-        Dim ppi As Pen
-        po = New Pen(Color.Black, 1)
-        ppi = New Pen(Color.Black, 1)
+        Dim innerPen As Pen
+        linePen = New Pen(Color.Black, 1)
+        innerPen = New Pen(Color.Black, 1)
         ' Outer band lines are dotted only for LineStyle 0, and lines between data rows for 0 or
         ' 2.
         If LineStyle = 0 Then
-            po.DashStyle = Drawing2D.DashStyle.Dot '两头虚线
+            linePen.DashStyle = Drawing2D.DashStyle.Dot '两头虚线
         End If
         If LineStyle = 2 Then
-            ppi.DashStyle = Drawing2D.DashStyle.Dot '中间虚线
+            innerPen.DashStyle = Drawing2D.DashStyle.Dot '中间虚线
         End If
         If LineStyle = 0 Then
-            ppi.DashStyle = Drawing2D.DashStyle.Dot '中间虚线
+            innerPen.DashStyle = Drawing2D.DashStyle.Dot '中间虚线
         End If
         '第一步：0--0到末
         y = 0  '判断行间隔
         If HasTitleRow = True Then
             y = TitleRowHeight
-            g.DrawLine(po, 0, y, Me.Width, y)
+            g.DrawLine(linePen, 0, y, Me.Width, y)
         End If
         '第二步：找出数据区所有行线的位置
-        th = rhh() '每行宽
+        th = DataRowHeight() '每行宽
         ' Only the separators between data rows; the last data row is closed by the sub row line
         ' or by the border.
-        mah = rhs() - 1
+        mah = DataRowCount() - 1
         '
         For i = 1 To mah Step 1
             y = y + th
-            g.DrawLine(ppi, 0, y, Me.Width, y)
+            g.DrawLine(innerPen, 0, y, Me.Width, y)
         Next
         '第3步画子标题1 0--上到下
         If HasSubRow1 = True Then
             ' This line closes the last data row, so it adds the data row height; sub row 1 starts
             ' here.
             y = y + th
-            g.DrawLine(po, 0, y, Me.Width, y)
+            g.DrawLine(linePen, 0, y, Me.Width, y)
         End If
         If HasSubRow2 = True Then
             If HasSubRow1 = True Then
@@ -495,15 +495,15 @@ Public Class GridControl
                 ' there.
                 y = y + th
             End If
-            g.DrawLine(po, 0, y, Me.Width, y)
+            g.DrawLine(linePen, 0, y, Me.Width, y)
         End If
-        po.Dispose() : ppi.Dispose()
+        linePen.Dispose() : innerPen.Dispose()
     End Sub
     ''' <summary>
     ''' Number of data rows: RowCount minus the title row and the sub rows that are shown. Example:
     ''' RowCount 6 with a title and sub row 1 gives 4. While hidden it reports 1.
     ''' </summary>
-    Private Function rhs() As Short
+    Private Function DataRowCount() As Short
         '行数
         If Me.Visible = False Then
             Return 1
@@ -525,7 +525,7 @@ Public Class GridControl
     ''' Height of one data row. Example: Height 219, title 20, sub row 1 20 and 4 data rows give
     ''' (218 - 40) / 4 = 44.5.
     ''' </summary>
-    Private Function rhh() As Single
+    Private Function DataRowHeight() As Single
         '取得每一行宽
         Dim i As Single
         i = CType(Me.Height, Single) - 1
@@ -539,98 +539,98 @@ Public Class GridControl
             i = i - SubRow2Height
         End If
         '取得中间的空间宽
-        i = i / rhs()
+        i = i / DataRowCount()
         Return i
     End Function
-    Private Sub prsb(g As Graphics)
+    Private Sub DrawHandles(g As Graphics)
         Dim w, h As Single
         Dim sb As SolidBrush
         Dim rf As RectangleF
         w = CType(Me.Width - 1, Single)
         h = CType(Me.Height - 1, Single)
         sb = New SolidBrush(Color.Black)
-        rf = New RectangleF(0, 0, sbsize, sbsize)
+        rf = New RectangleF(0, 0, handleSize, handleSize)
         g.FillRectangle(sb, rf)
 
-        rf = New RectangleF((w - sbsize) / 2, 0, sbsize, sbsize)
+        rf = New RectangleF((w - handleSize) / 2, 0, handleSize, handleSize)
         g.FillRectangle(sb, rf)
 
-        rf = New RectangleF(w - sbsize, 0, sbsize, sbsize)
+        rf = New RectangleF(w - handleSize, 0, handleSize, handleSize)
         g.FillRectangle(sb, rf)
 
-        rf = New RectangleF(w - sbsize, (h - sbsize) / 2, sbsize, sbsize)
+        rf = New RectangleF(w - handleSize, (h - handleSize) / 2, handleSize, handleSize)
         g.FillRectangle(sb, rf)
 
-        rf = New RectangleF(w - sbsize, h - sbsize, sbsize, sbsize)
+        rf = New RectangleF(w - handleSize, h - handleSize, handleSize, handleSize)
         g.FillRectangle(sb, rf)
 
-        rf = New RectangleF((w - sbsize) / 2, h - sbsize, sbsize, sbsize)
+        rf = New RectangleF((w - handleSize) / 2, h - handleSize, handleSize, handleSize)
         g.FillRectangle(sb, rf)
 
-        rf = New RectangleF(0, h - sbsize, sbsize, sbsize)
+        rf = New RectangleF(0, h - handleSize, handleSize, handleSize)
         g.FillRectangle(sb, rf)
 
-        rf = New RectangleF(0, (h - sbsize) / 2, sbsize, sbsize)
+        rf = New RectangleF(0, (h - handleSize) / 2, handleSize, handleSize)
         g.FillRectangle(sb, rf)
     End Sub
-    Dim tjs As Boolean = True
-    Dim sbsize As Single = 5
-    Dim px, py As Single
-    Dim w, h As Single
-    Dim pt As Boolean = False
+    Dim widthsChanged As Boolean = True
+    Dim handleSize As Single = 5
+    Dim pressX, pressY As Single
+    Dim pressWidth, pressHeight As Single
+    Dim dragging As Boolean = False
     ''' <summary>
-    ''' Snap distance: an edge snaps when it is strictly less than sx pixels from a target.
+    ''' Snap distance: an edge snaps when it is strictly less than snapDistance pixels from a target.
     ''' </summary>
-    Dim sx As Short = 6
-    Private Sub ltx_MouseLeave(sender As Object, e As EventArgs) Handles Me.MouseLeave
+    Dim snapDistance As Short = 6
+    Private Sub GridControl_MouseLeave(sender As Object, e As EventArgs) Handles Me.MouseLeave
     End Sub
 
-    Private Sub ltx_MouseEnter(sender As Object, e As EventArgs) Handles Me.MouseEnter
-        pbt = False
-        pbty = False
+    Private Sub GridControl_MouseEnter(sender As Object, e As EventArgs) Handles Me.MouseEnter
+        overColumnSplit = False
+        overRowSplit = False
         If Mode = 0 Then Mode = 2
     End Sub
-    Private Sub ltx_MouseUp(sender As Object, e As MouseEventArgs) Handles Me.MouseUp
+    Private Sub GridControl_MouseUp(sender As Object, e As MouseEventArgs) Handles Me.MouseUp
         If e.Button = Windows.Forms.MouseButtons.Left And Mode = 1 Then
-            pt = False
+            dragging = False
         End If
-        Call Pb_MouseUp(sender, e)
+        Call Splitters_MouseUp(sender, e)
     End Sub
-    Private Sub ltx_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
+    Private Sub GridControl_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
         ' A left press in mode 2 switches to mode 1, and the next If then also holds. The same
         ' press therefore starts a resize or move at once.
         If e.Button = Windows.Forms.MouseButtons.Left And Mode = 2 Then
             Mode = 1
         End If
         If e.Button = Windows.Forms.MouseButtons.Left And Mode = 1 Then
-            pt = True
+            dragging = True
             ' The size at the press is kept because right and bottom drags measure from the press
             ' point, and the control origin does not move during them. Left and top drags move the
-            ' control itself, so e.X stays near px and each move applies only a small step to the
+            ' control itself, so e.X stays near pressX and each move applies only a small step to the
             ' current Left and Width.
-            w = Me.Width
-            h = Me.Height
-            px = e.X
-            py = e.Y
+            pressWidth = Me.Width
+            pressHeight = Me.Height
+            pressX = e.X
+            pressY = e.Y
         End If
-        Call selbg(e)
+        Call SelectCellAt(e)
     End Sub
-    Private Sub ltx_MouseMove(sender As Object, e As MouseEventArgs) Handles Me.MouseMove
+    Private Sub GridControl_MouseMove(sender As Object, e As MouseEventArgs) Handles Me.MouseMove
         If Mode = 0 Then Return
         ' Handles are hit-tested only while no drag is running, so the grabbed handle stays fixed
         ' for the whole drag.
-        If (Mode = 1 Or Mode = 2) And pt = False Then
+        If (Mode = 1 Or Mode = 2) And dragging = False Then
             Dim P As New Point(e.X, e.Y)
-            settms(P)
-            settmsb(tms)
+            FindHandle(P)
+            SetHandleCursor(activeHandle)
         End If
-        If Mode = 1 And pt Then
-            rsize(e.X - px, e.Y - py)
+        If Mode = 1 And dragging Then
+            DragBy(e.X - pressX, e.Y - pressY)
         End If
-        Pb_MouseMove(sender, e)
-        Pc_MouseMove(sender, e)
+        ColumnSplitters_MouseMove(sender, e)
+        RowSplitters_MouseMove(sender, e)
     End Sub
-    Private Sub settmsb(s As Short)
+    Private Sub SetHandleCursor(s As Short)
         Me.Cursor = Cursors.Default
         Select Case s
             Case 0
@@ -661,7 +661,7 @@ Public Class GridControl
                 Me.Cursor = Cursors.Default
         End Select
     End Sub
-    Private Sub settms(p As Point)
+    Private Sub FindHandle(p As Point)
         '鼠标是否移动到了sb上 0~7左上-上-右上-右-右下-下-左下-左+10=8可变大10x10 9=13x6 10=6x13宽 -1不在
         Dim w, h As Single
         Dim rf As RectangleF
@@ -670,251 +670,251 @@ Public Class GridControl
         h = CType(Me.Height - 1, Single)
         ' -1 means no handle. The codes are 1 to 8 clockwise from top-left and 0 for the move
         ' grip. Codes 9 and 10 are set elsewhere for column and row splitters.
-        tms = -1
+        activeHandle = -1
         '---------------左上---------------
-        rf = New RectangleF(0, 0, sbsize, sbsize)
+        rf = New RectangleF(0, 0, handleSize, handleSize)
         r = New Region(rf)
         If r.IsVisible(p) Then
-            tms = 1
+            activeHandle = 1
             Return
         End If
         '--------------1上---------------
-        rf = New RectangleF((w - sbsize) / 2, 0, sbsize, sbsize)
+        rf = New RectangleF((w - handleSize) / 2, 0, handleSize, handleSize)
         r = New Region(rf)
         If r.IsVisible(p) Then
-            tms = 2
+            activeHandle = 2
             Return
         End If
 
         '-----------右上
-        rf = New RectangleF(w - sbsize, 0, sbsize, sbsize)
+        rf = New RectangleF(w - handleSize, 0, handleSize, handleSize)
         r = New Region(rf)
         If r.IsVisible(p) Then
-            tms = 3
+            activeHandle = 3
             Return
         End If
         '-----------------4右
-        rf = New RectangleF(w - sbsize, (h - sbsize) / 2, sbsize, sbsize)
+        rf = New RectangleF(w - handleSize, (h - handleSize) / 2, handleSize, handleSize)
         r = New Region(rf)
         If r.IsVisible(p) Then
-            tms = 4
+            activeHandle = 4
             Return
         End If
         '----------------------2右下
-        rf = New RectangleF(w - sbsize, h - sbsize, sbsize, sbsize)
+        rf = New RectangleF(w - handleSize, h - handleSize, handleSize, handleSize)
         r = New Region(rf)
         If r.IsVisible(p) Then
-            tms = 5
+            activeHandle = 5
             Return
         End If
         '---------5下------------
-        rf = New RectangleF((w - sbsize) / 2, h - sbsize, sbsize, sbsize)
+        rf = New RectangleF((w - handleSize) / 2, h - handleSize, handleSize, handleSize)
         r = New Region(rf)
         If r.IsVisible(p) Then
-            tms = 6
+            activeHandle = 6
             Return
         End If
         '------------3左下
-        rf = New RectangleF(0, h - sbsize, sbsize, sbsize)
+        rf = New RectangleF(0, h - handleSize, handleSize, handleSize)
         r = New Region(rf)
         If r.IsVisible(p) Then
-            tms = 7
+            activeHandle = 7
             Return
         End If
         '----------7左----
-        rf = New RectangleF(0, (h - sbsize) / 2, sbsize, sbsize)
+        rf = New RectangleF(0, (h - handleSize) / 2, handleSize, handleSize)
         r = New Region(rf)
         If r.IsVisible(p) Then
-            tms = 8
+            activeHandle = 8
             Return
         End If
         '---------------8整体------------
         rf = New RectangleF(0, 0, 10, 10)
         r = New Region(rf)
         If r.IsVisible(p) Then
-            tms = 0
+            activeHandle = 0
             Return
         End If
     End Sub
     '自动固定格式
-    Private Sub rsize(x As Single, y As Single)
+    Private Sub DragBy(x As Single, y As Single)
         If x = 0 And y = 0 Then Exit Sub
-        Select Case tms
+        Select Case activeHandle
             Case 0
-                Me.Bounds = rxy0(New Rectangle(Me.Left + x, Me.Top + y, Me.Width, Me.Height))
+                Me.Bounds = SnapMove(New Rectangle(Me.Left + x, Me.Top + y, Me.Width, Me.Height))
             Case 1
-                Me.Bounds = rxy1(New Rectangle(Me.Left + x, Me.Top + y, Me.Width - x, Me.Height - y))
+                Me.Bounds = SnapTopLeft(New Rectangle(Me.Left + x, Me.Top + y, Me.Width - x, Me.Height - y))
             Case 5
-                Me.Bounds = rxy5(New Rectangle(Me.Left, Me.Top, w + x, h + y))
+                Me.Bounds = SnapBottomRight(New Rectangle(Me.Left, Me.Top, pressWidth + x, pressHeight + y))
             Case 2
-                Me.Bounds = rxy2(New Rectangle(Me.Left, Me.Top + y, Me.Width, Me.Height - y))
+                Me.Bounds = SnapTop(New Rectangle(Me.Left, Me.Top + y, Me.Width, Me.Height - y))
             Case 6
-                Me.Bounds = rxy6(New Rectangle(Me.Left, Me.Top, Me.Width, h + y))
+                Me.Bounds = SnapBottom(New Rectangle(Me.Left, Me.Top, Me.Width, pressHeight + y))
             Case 3
-                Me.Bounds = rxy3(New Rectangle(Me.Left, Me.Top + y, w + x, Me.Height - y))
+                Me.Bounds = SnapTopRight(New Rectangle(Me.Left, Me.Top + y, pressWidth + x, Me.Height - y))
             Case 7
-                Me.Bounds = rxy7(New Rectangle(Me.Left + x, Me.Top, Me.Width - x, h + y))
+                Me.Bounds = SnapBottomLeft(New Rectangle(Me.Left + x, Me.Top, Me.Width - x, pressHeight + y))
             Case 4
-                Me.Bounds = rxy4(New Rectangle(Me.Left, Me.Top, w + x, Me.Height))
+                Me.Bounds = SnapRight(New Rectangle(Me.Left, Me.Top, pressWidth + x, Me.Height))
             Case 8
-                Me.Bounds = rxy8(New Rectangle(Me.Left + x, Me.Top, Me.Width - x, Me.Height))
+                Me.Bounds = SnapLeft(New Rectangle(Me.Left + x, Me.Top, Me.Width - x, Me.Height))
         End Select
         If Me.Width < 10 Then Me.Width = 10
         If Me.Height < 10 Then Me.Height = 10
 
         Me.Refresh()
     End Sub
-    Private Function rxy1(rf As Rectangle) As Rectangle
+    Private Function SnapTopLeft(rf As Rectangle) As Rectangle
         If IsAutoLayout = 0 Then Return rf
-        rf = rxy8(rf)
-        rf = rxy2(rf)
+        rf = SnapLeft(rf)
+        rf = SnapTop(rf)
         Return rf
     End Function
-    Private Function rxy3(rf As Rectangle) As Rectangle
+    Private Function SnapTopRight(rf As Rectangle) As Rectangle
         If IsAutoLayout = 0 Then Return rf
-        rf = rxy4(rf)
-        rf = rxy2(rf)
+        rf = SnapRight(rf)
+        rf = SnapTop(rf)
         Return rf
     End Function
-    Private Function rxy5(rf As Rectangle) As Rectangle
+    Private Function SnapBottomRight(rf As Rectangle) As Rectangle
         If IsAutoLayout = 0 Then Return rf
         '左右下
-        rf = rxy4(rf)
-        rf = rxy6(rf)
+        rf = SnapRight(rf)
+        rf = SnapBottom(rf)
         Return rf
     End Function
-    Private Function rxy7(rf As Rectangle) As Rectangle
+    Private Function SnapBottomLeft(rf As Rectangle) As Rectangle
         If IsAutoLayout = 0 Then Return rf
         '左下
-        rf = rxy8(rf)
-        rf = rxy6(rf)
+        rf = SnapLeft(rf)
+        rf = SnapBottom(rf)
         Return rf
     End Function
     ''' <summary>
     ''' Snaps the left edge to another item's left (z.X) or right (z.Width) edge when it is strictly
-    ''' within sx pixels, keeping the right edge where it was. The first matching item in
+    ''' within snapDistance pixels, keeping the right edge where it was. The first matching item in
     ''' LabelPositions wins.
     ''' </summary>
-    Private Function rxy8(rf As Rectangle) As Rectangle  'left
+    Private Function SnapLeft(rf As Rectangle) As Rectangle  'left
         If IsAutoLayout = 0 Then Return rf
-        Dim rt As Rectangle
-        rt = rf
-        For Each z As LabelPosition In LabelPositions
-            If rf.Left < z.X + sx And rf.Left > z.X - sx Then
-                rt = New Rectangle(z.X, rt.Top, rt.Width - (z.X - rf.Left), rt.Height)
+        Dim snapped As Rectangle
+        snapped = rf
+        For Each target As LabelPosition In LabelPositions
+            If rf.Left < target.X + snapDistance And rf.Left > target.X - snapDistance Then
+                snapped = New Rectangle(target.X, snapped.Top, snapped.Width - (target.X - rf.Left), snapped.Height)
                 Exit For
             End If
-            If rf.Left < z.Width + sx And rf.Left > z.Width - sx Then
+            If rf.Left < target.Width + snapDistance And rf.Left > target.Width - snapDistance Then
                 ' When snapping onto another item's right edge, the left edge is placed 0.1 ×
                 ' PixelsPerMmX × ScaleFactor before it.
-                rt = New Rectangle(z.Width - 0.1 * PixelsPerMmX * ScaleFactor, rt.Top, rt.Width - (z.Width - 0.1 * PixelsPerMmX * ScaleFactor - rf.Left), rt.Height)
+                snapped = New Rectangle(target.Width - 0.1 * PixelsPerMmX * ScaleFactor, snapped.Top, snapped.Width - (target.Width - 0.1 * PixelsPerMmX * ScaleFactor - rf.Left), snapped.Height)
                 Exit For
             End If
         Next
-        Return rt
+        Return snapped
     End Function
-    Private Function rxy4(rf As Rectangle) As Rectangle 'right
+    Private Function SnapRight(rf As Rectangle) As Rectangle 'right
         If IsAutoLayout = 0 Then Return rf
-        Dim rt As Rectangle
-        rt = rf
-        For Each z As LabelPosition In LabelPositions
-            If rf.Left + rf.Width < z.X + sx And rf.Left + rf.Width > z.X - sx Then
-                rt = New Rectangle(rf.Left, rt.Top, z.X - rf.Left - 0.1 * PixelsPerMmX * ScaleFactor, rt.Height)
+        Dim snapped As Rectangle
+        snapped = rf
+        For Each target As LabelPosition In LabelPositions
+            If rf.Left + rf.Width < target.X + snapDistance And rf.Left + rf.Width > target.X - snapDistance Then
+                snapped = New Rectangle(rf.Left, snapped.Top, target.X - rf.Left - 0.1 * PixelsPerMmX * ScaleFactor, snapped.Height)
                 Exit For
             End If
-            If rf.Left + rf.Width < z.Width + sx And rf.Left + rf.Width > z.Width - sx Then
-                rt = New Rectangle(rf.Left, rt.Top, z.Width - rf.Left, rt.Height)
+            If rf.Left + rf.Width < target.Width + snapDistance And rf.Left + rf.Width > target.Width - snapDistance Then
+                snapped = New Rectangle(rf.Left, snapped.Top, target.Width - rf.Left, snapped.Height)
                 Exit For
             End If
         Next
-        Return rt
+        Return snapped
     End Function
-    Private Function rxy2(rf As Rectangle) As Rectangle 'top
+    Private Function SnapTop(rf As Rectangle) As Rectangle 'top
         If IsAutoLayout = 0 Then Return rf
-        Dim rt As Rectangle
-        rt = rf
-        For Each z As LabelPosition In LabelPositions
-            If rf.Top < z.Y + sx And rf.Top > z.Y - sx Then
-                rt = New Rectangle(rt.Left, z.Y, rt.Width, rt.Height - (z.Y - rf.Top))
+        Dim snapped As Rectangle
+        snapped = rf
+        For Each target As LabelPosition In LabelPositions
+            If rf.Top < target.Y + snapDistance And rf.Top > target.Y - snapDistance Then
+                snapped = New Rectangle(snapped.Left, target.Y, snapped.Width, snapped.Height - (target.Y - rf.Top))
                 Exit For
             End If
-            If rf.Top < z.Height + sx And rf.Top > z.Height - sx Then
-                rt = New Rectangle(rt.Left, z.Height - 0.1 * PixelsPerMmX * ScaleFactor, rt.Width, rt.Height - (z.Height - 0.1 * PixelsPerMmX * ScaleFactor - rf.Top))
+            If rf.Top < target.Height + snapDistance And rf.Top > target.Height - snapDistance Then
+                snapped = New Rectangle(snapped.Left, target.Height - 0.1 * PixelsPerMmX * ScaleFactor, snapped.Width, snapped.Height - (target.Height - 0.1 * PixelsPerMmX * ScaleFactor - rf.Top))
                 Exit For
             End If
         Next
-        Return rt
+        Return snapped
     End Function
-    Private Function rxy6(rf As Rectangle) As Rectangle 'bottom
+    Private Function SnapBottom(rf As Rectangle) As Rectangle 'bottom
         If IsAutoLayout = 0 Then Return rf
-        Dim rt As Rectangle
-        rt = rf
-        For Each z As LabelPosition In LabelPositions
-            If rf.Top + rf.Height < z.Y + sx And rf.Top + rf.Height > z.Y - sx Then
-                rt = New Rectangle(rt.Left, rt.Top, rt.Width, z.Y - 0.1 * PixelsPerMmX * ScaleFactor - rf.Top)
+        Dim snapped As Rectangle
+        snapped = rf
+        For Each target As LabelPosition In LabelPositions
+            If rf.Top + rf.Height < target.Y + snapDistance And rf.Top + rf.Height > target.Y - snapDistance Then
+                snapped = New Rectangle(snapped.Left, snapped.Top, snapped.Width, target.Y - 0.1 * PixelsPerMmX * ScaleFactor - rf.Top)
                 Exit For
             End If
-            If rf.Top + rf.Height < z.Height + sx And rf.Top + rf.Height > z.Height - sx Then
-                rt = New Rectangle(rt.Left, rt.Top, rt.Width, z.Height - rf.Top)
+            If rf.Top + rf.Height < target.Height + snapDistance And rf.Top + rf.Height > target.Height - snapDistance Then
+                snapped = New Rectangle(snapped.Left, snapped.Top, snapped.Width, target.Height - rf.Top)
                 Exit For
             End If
         Next
-        Return rt
+        Return snapped
     End Function
     ''' <summary>
     ''' Snaps a moved rectangle without changing its size. Each of the eight edge tests fires at
     ''' most once, and every test uses the unsnapped rf. A later match can therefore override the
     ''' Left or Top chosen by an earlier one.
     ''' </summary>
-    Private Function rxy0(rf As Rectangle) As Rectangle '拉动边
+    Private Function SnapMove(rf As Rectangle) As Rectangle '拉动边
         If IsAutoLayout = 0 Then Return rf
-        Dim rt As Rectangle
-        Dim lr, rl, ru, rd, br, bl, bu, bd As Boolean
-        rt = rf
-        For Each z As LabelPosition In LabelPositions
-            If rf.Left < z.X + sx And rf.Left > z.X - sx And lr = False Then
-                rt = New Rectangle(z.X, rt.Top, rt.Width, rt.Height)
-                lr = True
+        Dim snapped As Rectangle
+        Dim leftOnLeft, leftOnRight, topOnTop, topOnBottom, rightOnLeft, rightOnRight, bottomOnTop, bottomOnBottom As Boolean
+        snapped = rf
+        For Each target As LabelPosition In LabelPositions
+            If rf.Left < target.X + snapDistance And rf.Left > target.X - snapDistance And leftOnLeft = False Then
+                snapped = New Rectangle(target.X, snapped.Top, snapped.Width, snapped.Height)
+                leftOnLeft = True
             End If
-            If rf.Left < z.Width + sx And rf.Left > z.Width - sx And rl = False Then
-                rt = New Rectangle(z.Width - 0.1 * PixelsPerMmX * ScaleFactor, rt.Top, rt.Width, rf.Height)
-                rl = True
+            If rf.Left < target.Width + snapDistance And rf.Left > target.Width - snapDistance And leftOnRight = False Then
+                snapped = New Rectangle(target.Width - 0.1 * PixelsPerMmX * ScaleFactor, snapped.Top, snapped.Width, rf.Height)
+                leftOnRight = True
             End If
-            If rf.Top < z.Y + sx And rf.Top > z.Y - sx And ru = False Then
-                rt = New Rectangle(rt.Left, z.Y, rt.Width, rt.Height)
-                ru = True
+            If rf.Top < target.Y + snapDistance And rf.Top > target.Y - snapDistance And topOnTop = False Then
+                snapped = New Rectangle(snapped.Left, target.Y, snapped.Width, snapped.Height)
+                topOnTop = True
             End If
-            If rf.Top < z.Height + sx And rf.Top > z.Height - sx And rd = False Then
-                rt = New Rectangle(rt.Left, z.Height - 0.1 * PixelsPerMmX * ScaleFactor, rt.Width, rt.Height)
-                rd = True
+            If rf.Top < target.Height + snapDistance And rf.Top > target.Height - snapDistance And topOnBottom = False Then
+                snapped = New Rectangle(snapped.Left, target.Height - 0.1 * PixelsPerMmX * ScaleFactor, snapped.Width, snapped.Height)
+                topOnBottom = True
             End If
-            If rf.Left + rf.Width < z.X + sx And rf.Left + rf.Width > z.X - sx And br = False Then
-                ' A right-edge match shifts Left so that the right edge lands on z.X, less the 0.1
+            If rf.Left + rf.Width < target.X + snapDistance And rf.Left + rf.Width > target.X - snapDistance And rightOnLeft = False Then
+                ' A right-edge match shifts Left so that the right edge lands on target.X, less the 0.1
                 ' × PixelsPerMmX × ScaleFactor gap.
-                rt = New Rectangle(z.X - rt.Width - 0.1 * PixelsPerMmX * ScaleFactor, rt.Top, rt.Width, rt.Height)
-                br = True
+                snapped = New Rectangle(target.X - snapped.Width - 0.1 * PixelsPerMmX * ScaleFactor, snapped.Top, snapped.Width, snapped.Height)
+                rightOnLeft = True
             End If
-            If rf.Left + rf.Width < z.Width + sx And rf.Left + rf.Width > z.Width - sx And bl = False Then
-                rt = New Rectangle(z.Width - rt.Width, rt.Top, rt.Width, rf.Height)
-                bl = True
+            If rf.Left + rf.Width < target.Width + snapDistance And rf.Left + rf.Width > target.Width - snapDistance And rightOnRight = False Then
+                snapped = New Rectangle(target.Width - snapped.Width, snapped.Top, snapped.Width, rf.Height)
+                rightOnRight = True
             End If
-            If rf.Top + rf.Height < z.Y + sx And rf.Top + rf.Height > z.Y - sx And bu = False Then
-                rt = New Rectangle(rt.Left, z.Y - rt.Height - 0.1 * PixelsPerMmX * ScaleFactor, rt.Width, rt.Height)
-                bu = True
+            If rf.Top + rf.Height < target.Y + snapDistance And rf.Top + rf.Height > target.Y - snapDistance And bottomOnTop = False Then
+                snapped = New Rectangle(snapped.Left, target.Y - snapped.Height - 0.1 * PixelsPerMmX * ScaleFactor, snapped.Width, snapped.Height)
+                bottomOnTop = True
             End If
-            If rf.Top + rf.Height < z.Height + sx And rf.Top + rf.Height > z.Height - sx And bd = False Then
-                rt = New Rectangle(rt.Left, z.Height - rt.Height, rt.Width, rt.Height)
-                bd = True
+            If rf.Top + rf.Height < target.Height + snapDistance And rf.Top + rf.Height > target.Height - snapDistance And bottomOnBottom = False Then
+                snapped = New Rectangle(snapped.Left, target.Height - snapped.Height, snapped.Width, snapped.Height)
+                bottomOnBottom = True
             End If
         Next
-        Return rt
+        Return snapped
     End Function
     ''' <summary>
     ''' Takes a snapshot of the sibling controls on ActiveCanvas.ImagePanel for snapping. Width and Height
     ''' here hold right and bottom coordinates (Left + Width, Top + Height), not sizes. The snapshot
     ''' is only refreshed on Enter, so items moved later are not seen until the next Enter.
     ''' </summary>
-    Private Sub setxyw()
+    Private Sub TakeSnapTargets()
         Dim i As Short
 
         ReDim LabelPositions(ActiveCanvas.ImagePanel.Controls.Count - 1)
@@ -934,12 +934,12 @@ Public Class GridControl
     ''' <summary>
     ''' Leaving hides the handles; Enter shows them again and refreshes the snap targets.
     ''' </summary>
-    Private Sub ltx_Leave(sender As Object, e As EventArgs) Handles Me.Leave
+    Private Sub GridControl_Leave(sender As Object, e As EventArgs) Handles Me.Leave
         If Mode = 1 Then Mode = 0
     End Sub
 
-    Private Sub ltx_Enter(sender As Object, e As EventArgs) Handles Me.Enter
-        Call setxyw()
+    Private Sub GridControl_Enter(sender As Object, e As EventArgs) Handles Me.Enter
+        Call TakeSnapTargets()
         Mode = 1
         Me.Refresh()
     End Sub
@@ -949,152 +949,151 @@ Public Class GridControl
     ''' </summary>
     Private Sub GridControl_Resize(sender As Object, e As EventArgs) Handles Me.Resize
         '调整列数
-        Call setbtcl()
-        Call setsj1()
-        Call setsj2()
+        Call FitTitleColumns()
+        Call FitSubRow1Columns()
+        Call FitSubRow2Columns()
 
     End Sub
     ''' <summary>
     ''' Sizes TitleCells and ContentCells to ColumnCount, names new title cells, and gives
-    ''' zero-width columns mzw. It then makes the widths add up to Width - 1. Example: Width 101
+    ''' zero-width columns minimumColumnWidth. It then makes the widths add up to Width - 1. Example: Width 101
     ''' with columns 30 and 30 makes the last column 100 - 60 + 30 = 70.
     ''' </summary>
-    Private Sub setbtcl()
+    Private Sub FitTitleColumns()
         SyncLock TitleCells
             SyncLock ContentCells
                 '-----------第二步：按列数增加或减小bt和cl
                 ReDim Preserve TitleCells(ColumnCount - 1)
                 ReDim Preserve ContentCells(ColumnCount - 1)
                 '-----------第三步：重新调整手动调整后的宽度
-                Dim k As Single = 0
+                Dim total As Single = 0
                 For i = 0 To ColumnCount - 1 Step 1
                     If TitleCells(i).name Is Nothing Then
                         TitleCells(i).name = "标题" & i.ToString
                     End If
-                    If TitleCells(i).Width <= 0 Then TitleCells(i).Width = mzw
-                    k += TitleCells(i).Width
+                    If TitleCells(i).Width <= 0 Then TitleCells(i).Width = minimumColumnWidth
+                    total += TitleCells(i).Width
                 Next
-                If k < CType(Me.Width - 1, Single) Then
-                    TitleCells(ColumnCount - 1).Width = CType(Me.Width - 1, Single) - k + TitleCells(ColumnCount - 1).Width
+                If total < CType(Me.Width - 1, Single) Then
+                    TitleCells(ColumnCount - 1).Width = CType(Me.Width - 1, Single) - total + TitleCells(ColumnCount - 1).Width
                 End If
-                If k > CType(Me.Width - 1, Single) Then
+                If total > CType(Me.Width - 1, Single) Then
                     ' When too wide, it walks from the last column. Each column that cannot absorb
-                    ' the excess is set to mzw, and the first one that can takes the remaining
+                    ' the excess is set to minimumColumnWidth, and the first one that can takes the remaining
                     ' space.
                     For i = ColumnCount - 1 To 0 Step -1
-                        k -= TitleCells(i).Width
-                        If k + mzw <= CType(Me.Width - 1, Single) Then
-                            TitleCells(i).Width = CType(Me.Width - 1, Single) - k
+                        total -= TitleCells(i).Width
+                        If total + minimumColumnWidth <= CType(Me.Width - 1, Single) Then
+                            TitleCells(i).Width = CType(Me.Width - 1, Single) - total
                             Exit For
                         End If
-                        TitleCells(i).Width = mzw
-                        k += mzw
+                        TitleCells(i).Width = minimumColumnWidth
+                        total += minimumColumnWidth
 
                     Next
 
                 End If
             End SyncLock
         End SyncLock
-        ' If the width cannot give every column mzw, the control is widened, for example to 8 × 15
+        ' If the width cannot give every column minimumColumnWidth, the control is widened, for example to 8 × 15
         ' + 1 = 121. That raises Resize, which runs this fitting again at the new width.
-        If CType(Me.Width - 1, Single) < ColumnCount * mzw Then Me.Width = CType((ColumnCount * mzw + 1), Single)
+        If CType(Me.Width - 1, Single) < ColumnCount * minimumColumnWidth Then Me.Width = CType((ColumnCount * minimumColumnWidth + 1), Single)
     End Sub
     ''' <summary>
-    ''' Sizes SubRow1Cells to SubRow1Columns and fits it to the width in the same way as setbtcl. It
+    ''' Sizes SubRow1Cells to SubRow1Columns and fits it to the width in the same way as FitTitleColumns. It
     ''' also runs from Resize when HasSubRow1 is False, so hidden sub row columns can still widen
     ''' the control.
     ''' </summary>
-    Private Sub setsj1()
+    Private Sub FitSubRow1Columns()
         ReDim Preserve SubRow1Cells(SubRow1Columns - 1)
         SyncLock SubRow1Cells
-            Dim tw As Single
-            tw = 0
+            Dim total As Single
+            total = 0
             For i = 0 To SubRow1Columns - 1 Step 1
-                If SubRow1Cells(i).Width <= 0 Then SubRow1Cells(i).Width = mzw
-                tw += SubRow1Cells(i).Width
+                If SubRow1Cells(i).Width <= 0 Then SubRow1Cells(i).Width = minimumColumnWidth
+                total += SubRow1Cells(i).Width
             Next
-            If tw < CType(Me.Width - 1, Single) Then
-                SubRow1Cells(SubRow1Columns - 1).Width = CType(Me.Width - 1, Single) - tw + SubRow1Cells(SubRow1Columns - 1).Width
+            If total < CType(Me.Width - 1, Single) Then
+                SubRow1Cells(SubRow1Columns - 1).Width = CType(Me.Width - 1, Single) - total + SubRow1Cells(SubRow1Columns - 1).Width
             End If
-            If tw > CType(Me.Width - 1, Single) Then
+            If total > CType(Me.Width - 1, Single) Then
                 For i = SubRow1Columns - 1 To 0 Step -1
-                    tw -= SubRow1Cells(i).Width
-                    If tw + mzw <= CType(Me.Width - 1, Single) Then
-                        SubRow1Cells(i).Width = CType(Me.Width - 1, Single) - tw
+                    total -= SubRow1Cells(i).Width
+                    If total + minimumColumnWidth <= CType(Me.Width - 1, Single) Then
+                        SubRow1Cells(i).Width = CType(Me.Width - 1, Single) - total
                         Exit For
                     End If
-                    SubRow1Cells(i).Width = mzw
-                    tw += mzw
+                    SubRow1Cells(i).Width = minimumColumnWidth
+                    total += minimumColumnWidth
                 Next
             End If
-            ' Widening here happens inside SyncLock, and the Resize it raises re-enters setsj1 on
+            ' Widening here happens inside SyncLock, and the Resize it raises re-enters FitSubRow1Columns on
             ' the same thread. Monitor locks are re-entrant, so this does not block.
-            If CType(Me.Width - 1, Single) < SubRow1Columns * mzw Then Me.Width = CType((SubRow1Columns * mzw + 1), Single)
+            If CType(Me.Width - 1, Single) < SubRow1Columns * minimumColumnWidth Then Me.Width = CType((SubRow1Columns * minimumColumnWidth + 1), Single)
         End SyncLock
     End Sub
-    Private Sub setsj2()
+    Private Sub FitSubRow2Columns()
         ReDim Preserve SubRow2Cells(SubRow2Columns - 1)
         SyncLock SubRow2Cells
-            Dim tw As Single
-            tw = 0
+            Dim total As Single
+            total = 0
             For i = 0 To SubRow2Columns - 1 Step 1
-                If SubRow2Cells(i).Width <= 0 Then SubRow2Cells(i).Width = mzw
-                tw += SubRow2Cells(i).Width
+                If SubRow2Cells(i).Width <= 0 Then SubRow2Cells(i).Width = minimumColumnWidth
+                total += SubRow2Cells(i).Width
             Next
-            If tw < CType(Me.Width - 1, Single) Then
-                SubRow2Cells(SubRow2Columns - 1).Width = CType(Me.Width - 1, Single) - tw + SubRow2Cells(SubRow2Columns - 1).Width
+            If total < CType(Me.Width - 1, Single) Then
+                SubRow2Cells(SubRow2Columns - 1).Width = CType(Me.Width - 1, Single) - total + SubRow2Cells(SubRow2Columns - 1).Width
             End If
-            If tw > CType(Me.Width - 1, Single) Then
+            If total > CType(Me.Width - 1, Single) Then
                 For i = SubRow2Columns - 1 To 0 Step -1
-                    tw -= SubRow2Cells(i).Width
-                    If tw + mzw <= CType(Me.Width - 1, Single) Then
-                        SubRow2Cells(i).Width = CType(Me.Width - 1, Single) - tw
+                    total -= SubRow2Cells(i).Width
+                    If total + minimumColumnWidth <= CType(Me.Width - 1, Single) Then
+                        SubRow2Cells(i).Width = CType(Me.Width - 1, Single) - total
                         Exit For
                     End If
-                    SubRow2Cells(i).Width = mzw
-                    tw += mzw
+                    SubRow2Cells(i).Width = minimumColumnWidth
+                    total += minimumColumnWidth
                 Next
             End If
-            If CType(Me.Width - 1, Single) < SubRow2Columns * mzw Then Me.Width = CType((SubRow2Columns * mzw + 1), Single)
+            If CType(Me.Width - 1, Single) < SubRow2Columns * minimumColumnWidth Then Me.Width = CType((SubRow2Columns * minimumColumnWidth + 1), Single)
         End SyncLock
     End Sub
-    Dim pbt, pban As Boolean '鼠标是否在边缘线附近 是否选中了边线
-    Dim pbxi As Short '线条的序号
-    Private Sub Pc_MouseMove(sender As Object, e As MouseEventArgs) '移动数据线
-        If RFT1(e.Y) Then '标题字行间隔线
-            tslymove(e) '移动线的代码
+    Dim overColumnSplit, draggingColumnSplit As Boolean '鼠标是否在边缘线附近 是否选中了边线
+    Dim splitIndex As Short '线条的序号
+    Private Sub RowSplitters_MouseMove(sender As Object, e As MouseEventArgs) '移动数据线
+        If IsNearTitleLine(e.Y) Then '标题字行间隔线
+            DragTitleLine(e) '移动线的代码
         End If
-        If RFT2(e.Y) Then '数据区的第一行
-            sj1ymove(e)
+        If IsNearSubRow1Line(e.Y) Then '数据区的第一行
+            DragSubRow1Line(e)
         End If
-        If RFT3(e.Y) Then
-            sj2ymove(e)
+        If IsNearSubRow2Line(e.Y) Then
+            DragSubRow2Line(e)
         End If
         ' Code 10 marks the row-splitter cursor. The default cursor is restored only if this code
         ' set it, so handle cursors are left alone.
-        If pbany Or pbty Then
-            tms = 10
+        If draggingRowSplit Or overRowSplit Then
+            activeHandle = 10
             Me.Cursor = Cursors.HSplit
         Else
-            If tms = 10 Then
+            If activeHandle = 10 Then
                 Me.Cursor = Cursors.Default
-                tms = -1
+                activeHandle = -1
             End If
         End If
     End Sub
-    Dim pby As Single
-    Dim pbyi As Short
-    Public pbtty As Boolean
-    Dim pbty, pbany As Boolean
+    Dim lastSplitY As Single
+    Public RowSplitDragged As Boolean
+    Dim overRowSplit, draggingRowSplit As Boolean
     ''' <summary>
-    ''' Largest height a band may take while every data row keeps at least mzh. Example: Height 219
+    ''' Largest height a band may take while every data row keeps at least minimumRowHeight. Example: Height 219
     ''' with 4 data rows gives maxh = 40. With sub row 1 at 20, the title can reach 218 - 40 - 20 =
     ''' 158.
     ''' </summary>
-    Private Function rmaxch(i As Short) As Single
+    Private Function MaxBandHeight(i As Short) As Single
         '返回能够移动线条的最下宽度
         Dim d As Single
-        Dim maxh As Single = rmch() * mzh
+        Dim maxh As Single = DataRowTotal() * minimumRowHeight
         d = 0
         Select Case i
             Case 0 '标题-算法保留头
@@ -1113,9 +1112,9 @@ Public Class GridControl
         Return d
     End Function
     ''' <summary>
-    ''' Same count as rhs, but without the value of 1 that rhs reports while hidden.
+    ''' Same count as DataRowCount, but without the value of 1 that DataRowCount reports while hidden.
     ''' </summary>
-    Private Function rmch() As Short '行数(不包括正文所占的行）
+    Private Function DataRowTotal() As Short '行数(不包括正文所占的行）
         Dim i As Short
         i = RowCount
         If HasTitleRow Then
@@ -1129,7 +1128,7 @@ Public Class GridControl
         End If
         Return i
     End Function
-    Private Function RFT3(Y As Single) As Boolean '是不是子标题2的序线的y坐标
+    Private Function IsNearSubRow2Line(Y As Single) As Boolean '是不是子标题2的序线的y坐标
         If HasSubRow2 = False Then Return False
         Dim f As Single
         f = Me.Height - 1
@@ -1141,7 +1140,7 @@ Public Class GridControl
             Return False
         End If
     End Function
-    Private Function RFT2(Y As Single) As Boolean '是不是子标题1的序线的y坐标
+    Private Function IsNearSubRow1Line(Y As Single) As Boolean '是不是子标题1的序线的y坐标
         If HasSubRow1 = False Then Return False
         Dim f As Single
         f = Me.Height - 1
@@ -1153,7 +1152,7 @@ Public Class GridControl
             Return False
         End If
     End Function
-    Private Function RFT1(Y As Single) As Boolean '是不是字标题的序线的y坐标
+    Private Function IsNearTitleLine(Y As Single) As Boolean '是不是字标题的序线的y坐标
         If HasTitleRow = False Then Return False
         If Y > TitleRowHeight - 10 And Y < TitleRowHeight + 10 Then
             Return True
@@ -1163,98 +1162,98 @@ Public Class GridControl
     End Function
     ''' <summary>
     ''' The splitter for sub row 1 is its top line. Dragging down by d makes the row d shorter,
-    ''' clamped to mzh below and rmaxch(1) above.
+    ''' clamped to minimumRowHeight below and MaxBandHeight(1) above.
     ''' </summary>
-    Private Sub sj1ymove(e As MouseEventArgs) '子标题1 
+    Private Sub DragSubRow1Line(e As MouseEventArgs) '子标题1 
         If HasSubRow1 = False Then Exit Sub
         Dim y, f As Single
-        pbty = False
+        overRowSplit = False
         y = e.Y
         f = Me.Height - 1
         If HasSubRow2 = True Then f -= SubRow2Height
         f -= SubRow1Height
         If y > f - 5 And y < f + 5 Then
-            pbty = True
+            overRowSplit = True
             Me.Cursor = Cursors.HSplit
         End If
         If e.Button = Windows.Forms.MouseButtons.Left Then
-            If pbany Then
-                pbtty = True
-                SubRow1Height -= y - pby
-                If SubRow1Height < mzh Then SubRow1Height = mzh
-                If SubRow1Height > rmaxch(1) Then SubRow1Height = rmaxch(1)
-                pby = y
+            If draggingRowSplit Then
+                RowSplitDragged = True
+                SubRow1Height -= y - lastSplitY
+                If SubRow1Height < minimumRowHeight Then SubRow1Height = minimumRowHeight
+                If SubRow1Height > MaxBandHeight(1) Then SubRow1Height = MaxBandHeight(1)
+                lastSplitY = y
             Else
-                If pbty Then
-                    pbany = True
-                    pby = y
+                If overRowSplit Then
+                    draggingRowSplit = True
+                    lastSplitY = y
                 End If
             End If
         Else
             ' Any move without the left button drops the grab.
-            pbany = False
+            draggingRowSplit = False
         End If
 
     End Sub
-    Private Sub sj2ymove(e As MouseEventArgs) '子标题2
+    Private Sub DragSubRow2Line(e As MouseEventArgs) '子标题2
         If HasSubRow2 = False Then Exit Sub
         Dim y, f As Single
-        pbty = False
+        overRowSplit = False
         y = e.Y
         f = Me.Height - 1 - SubRow2Height
         If y > f - 5 And y < f + 5 Then
-            pbty = True
+            overRowSplit = True
             Me.Cursor = Cursors.HSplit
         End If
         If e.Button = Windows.Forms.MouseButtons.Left Then
-            If pbany Then
-                pbtty = True
-                SubRow2Height -= y - pby
-                If SubRow2Height < mzh Then SubRow2Height = mzh
-                If SubRow2Height > rmaxch(2) Then SubRow2Height = rmaxch(2)
-                pby = y
+            If draggingRowSplit Then
+                RowSplitDragged = True
+                SubRow2Height -= y - lastSplitY
+                If SubRow2Height < minimumRowHeight Then SubRow2Height = minimumRowHeight
+                If SubRow2Height > MaxBandHeight(2) Then SubRow2Height = MaxBandHeight(2)
+                lastSplitY = y
             Else
-                If pbty Then
-                    pbany = True
-                    pby = y
+                If overRowSplit Then
+                    draggingRowSplit = True
+                    lastSplitY = y
                 End If
             End If
         Else
-            pbany = False
+            draggingRowSplit = False
         End If
 
     End Sub
-    Private Sub tslymove(e As MouseEventArgs) '标题
+    Private Sub DragTitleLine(e As MouseEventArgs) '标题
         If HasTitleRow = False Then Exit Sub
         Dim y As Single
-        pbty = False
+        overRowSplit = False
         y = e.Y
         If y > TitleRowHeight - 5 And y < TitleRowHeight + 5 Then
-            pbty = True
+            overRowSplit = True
             Me.Cursor = Cursors.HSplit
         End If
         If e.Button = Windows.Forms.MouseButtons.Left Then
-            If pbany Then
-                pbtty = True
+            If draggingRowSplit Then
+                RowSplitDragged = True
                 ' The title splitter is its bottom line, so dragging down makes the title taller.
-                TitleRowHeight += y - pby
-                If TitleRowHeight < mzh Then TitleRowHeight = mzh
-                If TitleRowHeight > rmaxch(0) Then TitleRowHeight = rmaxch(0)
-                pby = y
+                TitleRowHeight += y - lastSplitY
+                If TitleRowHeight < minimumRowHeight Then TitleRowHeight = minimumRowHeight
+                If TitleRowHeight > MaxBandHeight(0) Then TitleRowHeight = MaxBandHeight(0)
+                lastSplitY = y
             Else
-                If pbty Then
-                    pbany = True
-                    pby = y
+                If overRowSplit Then
+                    draggingRowSplit = True
+                    lastSplitY = y
                 End If
             End If
 
         Else
-            pbany = False
+            draggingRowSplit = False
         End If
     End Sub
-    Dim pbx As Single
+    Dim lastSplitX As Single
     Public ColumnSplitDragged As Boolean
-    Private Sub Pb_MouseMove(sender As Object, e As MouseEventArgs)   '起点线
+    Private Sub ColumnSplitters_MouseMove(sender As Object, e As MouseEventArgs)   '起点线
         If TitleCells Is Nothing Then
             Return
         End If
@@ -1264,171 +1263,171 @@ Public Class GridControl
         If HasSubRow2 Then h -= SubRow2Height
         ' Bands are tested with strict bounds, so a point exactly on a band edge moves no
         ' splitter.
-        If e.Y > 0 And e.Y < h Then bqmove(e)
+        If e.Y > 0 And e.Y < h Then DragTitleSplit(e)
         If HasSubRow1 = True Then
-            If e.Y > h And e.Y < h + SubRow1Height Then sj1move(e)
+            If e.Y > h And e.Y < h + SubRow1Height Then DragSubRow1Split(e)
             h += SubRow1Height
         End If
         If HasSubRow2 = True Then
-            If e.Y > h And e.Y < h + SubRow2Height Then sj2move(e)
+            If e.Y > h And e.Y < h + SubRow2Height Then DragSubRow2Split(e)
         End If
 
         '---------------------------检查是否选中了线的四个------------------------
-        If pban = True Or pbt = True Then
-            tms = 9
+        If draggingColumnSplit = True Or overColumnSplit = True Then
+            activeHandle = 9
             Me.Cursor = Cursors.VSplit
         Else
-            If tms = 9 Then
+            If activeHandle = 9 Then
                 Me.Cursor = Cursors.Default
-                tms = -1
+                activeHandle = -1
             End If
         End If
         '---------------------------
     End Sub
-    Private Sub sj2move(e As MouseEventArgs)
-        pbt = False
-        Dim rx, th As Single
-        rx = e.X
+    Private Sub DragSubRow2Split(e As MouseEventArgs)
+        overColumnSplit = False
+        Dim mouseX, splitX As Single
+        mouseX = e.X
         Dim i As Short
         For i = 0 To SubRow2Cells.Length - 2 Step 1
-            th += SubRow2Cells(i).Width
-            If rx > th - 5 And rx < th + 5 Then
-                pbt = True
-                pbxi = i
+            splitX += SubRow2Cells(i).Width
+            If mouseX > splitX - 5 And mouseX < splitX + 5 Then
+                overColumnSplit = True
+                splitIndex = i
                 Me.Cursor = Cursors.VSplit
                 Exit For
             End If
         Next
         '----------------------松右键时恢复-------------
-        If pbxi > SubRow2Cells.Length - 2 Then Return
+        If splitIndex > SubRow2Cells.Length - 2 Then Return
         If e.Button = Windows.Forms.MouseButtons.Left Then
-            If pban Then '抓住
+            If draggingColumnSplit Then '抓住
                 ColumnSplitDragged = True
-                Dim tth, tthl, lv0, lv1 As Single
-                tth = SubRow2Cells(pbxi).Width
-                ' The dragged splitter snaps to a splitter within 5 px in the title row (lv0) or
-                ' sub row 1 (lv1). lv1 wins when both match, and 0 means no match.
-                lv0 = rzd0(rx)
-                lv1 = rzd1(rx)
-                If lv0 > 0 Then tthl = lv0
-                If lv1 > 0 Then tthl = lv1
-                If tthl > 0 Then
+                Dim oldWidth, snapX, firstSnap, secondSnap As Single
+                oldWidth = SubRow2Cells(splitIndex).Width
+                ' The dragged splitter snaps to a splitter within 5 pressX in the title row (firstSnap) or
+                ' sub row 1 (secondSnap). secondSnap wins when both match, and 0 means no match.
+                firstSnap = TitleSplitNear(mouseX)
+                secondSnap = SubRow1SplitNear(mouseX)
+                If firstSnap > 0 Then snapX = firstSnap
+                If secondSnap > 0 Then snapX = secondSnap
+                If snapX > 0 Then
                     ' The new width is the snapped x minus the widths of the cells before it.
                     ' Example: cells before it total 100 and the snap x is 150, so the width
                     ' becomes 50.
-                    SubRow2Cells(pbxi).Width = tthl - rww(SubRow2Cells, pbxi)
+                    SubRow2Cells(splitIndex).Width = snapX - LeftOfCell(SubRow2Cells, splitIndex)
                 Else
-                    SubRow2Cells(pbxi).Width += rx - pbx
+                    SubRow2Cells(splitIndex).Width += mouseX - lastSplitX
                 End If
-                If SubRow2Cells(pbxi).Width < 10 Then SubRow2Cells(pbxi).Width = 10
+                If SubRow2Cells(splitIndex).Width < 10 Then SubRow2Cells(splitIndex).Width = 10
                 ' The next cell takes up the change so the row total stays the same. Example: old
                 ' width 50, new 60, so the neighbour shrinks by 10.
-                SubRow2Cells(pbxi + 1).Width = SubRow2Cells(pbxi + 1).Width - SubRow2Cells(pbxi).Width + tth
-                tjs = True
-                Call setsj2()
+                SubRow2Cells(splitIndex + 1).Width = SubRow2Cells(splitIndex + 1).Width - SubRow2Cells(splitIndex).Width + oldWidth
+                widthsChanged = True
+                Call FitSubRow2Columns()
                 Me.Refresh()
-                pbx = rx
+                lastSplitX = mouseX
             Else
-                If pbt Then '选中
-                    pban = True
-                    pbx = rx
+                If overColumnSplit Then '选中
+                    draggingColumnSplit = True
+                    lastSplitX = mouseX
                 End If
             End If
         Else
-            pban = False
+            draggingColumnSplit = False
         End If
     End Sub
-    Private Sub sj1move(e As MouseEventArgs)
-        pbt = False
-        Dim rx, th As Single
-        rx = e.X
+    Private Sub DragSubRow1Split(e As MouseEventArgs)
+        overColumnSplit = False
+        Dim mouseX, splitX As Single
+        mouseX = e.X
         Dim i As Short
         For i = 0 To SubRow1Cells.Length - 2 Step 1
-            th += SubRow1Cells(i).Width
-            If rx > th - 5 And rx < th + 5 Then
-                pbt = True
-                pbxi = i
+            splitX += SubRow1Cells(i).Width
+            If mouseX > splitX - 5 And mouseX < splitX + 5 Then
+                overColumnSplit = True
+                splitIndex = i
                 Me.Cursor = Cursors.VSplit
                 Exit For
             End If
         Next
         '----------------------松右键时恢复-------------
-        If pbxi > SubRow1Cells.Length - 2 Then Return
+        If splitIndex > SubRow1Cells.Length - 2 Then Return
         If e.Button = Windows.Forms.MouseButtons.Left Then
-            If pban Then '抓住
+            If draggingColumnSplit Then '抓住
                 ColumnSplitDragged = True
-                Dim tth, tthl, lv0, lv1 As Single
-                tth = SubRow1Cells(pbxi).Width
-                lv0 = rzd0(rx)
-                lv1 = rzd2(rx)
-                If lv0 > 0 Then tthl = lv0
-                If lv1 > 0 Then tthl = lv1
-                If tthl > 0 Then
-                    SubRow1Cells(pbxi).Width = tthl - rww(SubRow1Cells, pbxi)
+                Dim oldWidth, snapX, firstSnap, secondSnap As Single
+                oldWidth = SubRow1Cells(splitIndex).Width
+                firstSnap = TitleSplitNear(mouseX)
+                secondSnap = SubRow2SplitNear(mouseX)
+                If firstSnap > 0 Then snapX = firstSnap
+                If secondSnap > 0 Then snapX = secondSnap
+                If snapX > 0 Then
+                    SubRow1Cells(splitIndex).Width = snapX - LeftOfCell(SubRow1Cells, splitIndex)
                 Else
-                    SubRow1Cells(pbxi).Width += rx - pbx
+                    SubRow1Cells(splitIndex).Width += mouseX - lastSplitX
                 End If
-                If SubRow1Cells(pbxi).Width < 10 Then SubRow1Cells(pbxi).Width = 10
-                SubRow1Cells(pbxi + 1).Width = SubRow1Cells(pbxi + 1).Width - SubRow1Cells(pbxi).Width + tth
-                tjs = True
-                Call setsj1()
-                ' There is no Refresh here; the row is redrawn when Pb_MouseUp sees pban on
+                If SubRow1Cells(splitIndex).Width < 10 Then SubRow1Cells(splitIndex).Width = 10
+                SubRow1Cells(splitIndex + 1).Width = SubRow1Cells(splitIndex + 1).Width - SubRow1Cells(splitIndex).Width + oldWidth
+                widthsChanged = True
+                Call FitSubRow1Columns()
+                ' There is no Refresh here; the row is redrawn when Splitters_MouseUp sees draggingColumnSplit on
                 ' release.
-                pbx = rx
+                lastSplitX = mouseX
             Else
-                If pbt Then '选中
-                    pban = True
-                    pbx = rx
+                If overColumnSplit Then '选中
+                    draggingColumnSplit = True
+                    lastSplitX = mouseX
                 End If
             End If
         Else
-            pban = False
+            draggingColumnSplit = False
         End If
     End Sub
-    Private Sub bqmove(e As MouseEventArgs) 'biaoti 线 横向
-        pbt = False
-        Dim rx, th As Single
-        rx = e.X
+    Private Sub DragTitleSplit(e As MouseEventArgs) 'biaoti 线 横向
+        overColumnSplit = False
+        Dim mouseX, splitX As Single
+        mouseX = e.X
         Dim i As Short
         For i = 0 To TitleCells.Length - 2 Step 1
-            th += TitleCells(i).Width
-            If rx > th - 5 And rx < th + 5 Then
-                pbt = True
-                pbxi = i
+            splitX += TitleCells(i).Width
+            If mouseX > splitX - 5 And mouseX < splitX + 5 Then
+                overColumnSplit = True
+                splitIndex = i
                 Me.Cursor = Cursors.VSplit
                 Exit For
             End If
         Next
         '----------------------松右键时恢复-------------
-        If pbxi > TitleCells.Length - 2 Then Return
+        If splitIndex > TitleCells.Length - 2 Then Return
         If e.Button = Windows.Forms.MouseButtons.Left Then
-            If pban Then '抓住
+            If draggingColumnSplit Then '抓住
                 ColumnSplitDragged = True
-                Dim tth, tthl, lv0, lv1 As Single
-                tth = TitleCells(pbxi).Width
-                lv0 = rzd1(rx)
-                lv1 = rzd2(rx)
-                If lv0 > 0 Then tthl = lv0
-                If lv1 > 0 Then tthl = lv1
-                If tthl > 0 Then
-                    TitleCells(pbxi).Width = tthl - rww(TitleCells, pbxi)
+                Dim oldWidth, snapX, firstSnap, secondSnap As Single
+                oldWidth = TitleCells(splitIndex).Width
+                firstSnap = SubRow1SplitNear(mouseX)
+                secondSnap = SubRow2SplitNear(mouseX)
+                If firstSnap > 0 Then snapX = firstSnap
+                If secondSnap > 0 Then snapX = secondSnap
+                If snapX > 0 Then
+                    TitleCells(splitIndex).Width = snapX - LeftOfCell(TitleCells, splitIndex)
                 Else
-                    TitleCells(pbxi).Width += rx - pbx
+                    TitleCells(splitIndex).Width += mouseX - lastSplitX
                 End If
-                If TitleCells(pbxi).Width < 10 Then TitleCells(pbxi).Width = 10
-                TitleCells(pbxi + 1).Width = TitleCells(pbxi + 1).Width - TitleCells(pbxi).Width + tth
-                tjs = True
-                Call setbtcl()
+                If TitleCells(splitIndex).Width < 10 Then TitleCells(splitIndex).Width = 10
+                TitleCells(splitIndex + 1).Width = TitleCells(splitIndex + 1).Width - TitleCells(splitIndex).Width + oldWidth
+                widthsChanged = True
+                Call FitTitleColumns()
                 Me.Refresh()
-                pbx = rx
+                lastSplitX = mouseX
             Else
-                If pbt Then '选中
-                    pban = True
-                    pbx = rx
+                If overColumnSplit Then '选中
+                    draggingColumnSplit = True
+                    lastSplitX = mouseX
                 End If
             End If
         Else
-            pban = False
+            draggingColumnSplit = False
         End If
     End Sub
     ''' <summary>
@@ -1438,31 +1437,31 @@ Public Class GridControl
         Me.BackColor = Color.Transparent
     End Sub
 
-    Private Sub Pb_MouseUp(sender As Object, e As MouseEventArgs) '鼠标左键松开
-        If pban = True Then
+    Private Sub Splitters_MouseUp(sender As Object, e As MouseEventArgs) '鼠标左键松开
+        If draggingColumnSplit = True Then
             Me.Refresh()
-            pban = False
+            draggingColumnSplit = False
         End If
-        If pbany = True Then
+        If draggingRowSplit = True Then
             Me.Refresh()
-            pbany = False
+            draggingRowSplit = False
         End If
     End Sub
     ''' <summary>
     ''' This is the sum of the widths of the cells before ix, which is the left x of cell ix.
     ''' </summary>
-    Private Function rww(dz() As GridCell, ix As Short) As Single '原始记录宽
-        rww = 0
-        For i = 0 To ix - 1 Step 1
-            rww = rww + dz(i).Width
+    Private Function LeftOfCell(cells() As GridCell, index As Short) As Single '原始记录宽
+        LeftOfCell = 0
+        For i = 0 To index - 1 Step 1
+            LeftOfCell = LeftOfCell + cells(i).Width
         Next
-        Return rww
+        Return LeftOfCell
     End Function
     ''' <summary>
-    ''' Returns the x of a title splitter within 5 px of x. Return Nothing from a Single function
+    ''' Returns the x of a title splitter within 5 pressX of x. Return Nothing from a Single function
     ''' yields 0, which callers read as no match.
     ''' </summary>
-    Private Function rzd0(x As Single) As Single '最动记录的宽度
+    Private Function TitleSplitNear(x As Single) As Single '最动记录的宽度
         Dim d As Single
         For i = 0 To TitleCells.Length - 2 Step 1
             d += TitleCells(i).Width
@@ -1472,7 +1471,7 @@ Public Class GridControl
         Next
         Return Nothing
     End Function
-    Private Function rzd1(x As Single) As Single '最动记录的宽度
+    Private Function SubRow1SplitNear(x As Single) As Single '最动记录的宽度
         ' With sub row 1 off there is nothing to align to, so 0 is returned.
         If HasSubRow1 = False Then Return Nothing
         Dim d As Single
@@ -1484,7 +1483,7 @@ Public Class GridControl
         Next
         Return Nothing
     End Function
-    Private Function rzd2(x As Single) As Single '最动记录的宽度
+    Private Function SubRow2SplitNear(x As Single) As Single '最动记录的宽度
         If HasSubRow2 = False Then Return Nothing
         Dim d As Single
         For i = 0 To SubRow2Cells.Length - 2 Step 1
@@ -1495,7 +1494,7 @@ Public Class GridControl
         Next
         Return Nothing
     End Function
-    Private Sub prtxt(ByVal g As Graphics)
+    Private Sub DrawCells(ByVal g As Graphics)
         Dim rh, x, y, h As Single
         Dim rf As RectangleF
         Dim i, j As Short
@@ -1516,7 +1515,7 @@ Public Class GridControl
                 End If
 
                 rf = New RectangleF(x, y, TitleCells(i).Width, h)
-                Call dgtxt(g, rf, TitleCells(i), j)
+                Call DrawCell(g, rf, TitleCells(i), j)
                 x += TitleCells(i).Width
             Next
         End If
@@ -1524,14 +1523,14 @@ Public Class GridControl
         '----第二步：数据区
         'B0。每行数(2) 2。每行间隔h3.每行左线，4每行的文本和名称
         'for 每行（0到末尾)
-        rh = rhh()
+        rh = DataRowHeight()
         h = rh
         y = 0
         If HasTitleRow Then y = TitleRowHeight
-        Dim mah As Short = rhs()
+        Dim mah As Short = DataRowCount()
         For j = 1 To mah Step 1
             x = 0
-            ' Loops over TitleCells but indexes ContentCells; setbtcl keeps both at ColumnCount.
+            ' Loops over TitleCells but indexes ContentCells; FitTitleColumns keeps both at ColumnCount.
             For i = 0 To TitleCells.Length - 1 Step 1
                 If ContentCells(i).font Is Nothing Then
                     ContentCells(i).font = Me.CellFont
@@ -1541,7 +1540,7 @@ Public Class GridControl
                 End If
                 ' Data cells use the title column widths.
                 rf = New RectangleF(x, y, TitleCells(i).Width, h)
-                Call dgtxt(g, rf, ContentCells(i), j)
+                Call DrawCell(g, rf, ContentCells(i), j)
                 x += TitleCells(i).Width
             Next
             y += h
@@ -1563,7 +1562,7 @@ Public Class GridControl
                     SubRow1Cells(i).forecolor = Me.CellForeColor
                 End If
                 rf = New RectangleF(x, y, SubRow1Cells(i).Width, h)
-                Call dgtxt(g, rf, SubRow1Cells(i), rhs)
+                Call DrawCell(g, rf, SubRow1Cells(i), DataRowCount)
                 x += SubRow1Cells(i).Width
             Next
         End If
@@ -1580,109 +1579,109 @@ Public Class GridControl
                     SubRow2Cells(i).forecolor = Me.CellForeColor
                 End If
                 rf = New RectangleF(x, y, SubRow2Cells(i).Width, h)
-                Call dgtxt(g, rf, SubRow2Cells(i), rhs)
+                Call DrawCell(g, rf, SubRow2Cells(i), DataRowCount)
                 x += SubRow2Cells(i).Width
             Next
         End If
     End Sub
     ''' <summary>
     ''' dz arrives by value, so the defaults and the txt filled in here last only for this one draw.
-    ''' ki is the row number handed to ResolveSummaryText: 0 for the title row, 1 to rhs() for data
-    ''' rows, and rhs() for the sub rows.
+    ''' row is the row number handed to ResolveSummaryText: 0 for the title row, 1 to DataRowCount() for data
+    ''' rows, and DataRowCount() for the sub rows.
     ''' </summary>
-    Private Sub dgtxt(g As Graphics, rf As RectangleF, dz As GridCell, ki As Short) '写文本
-        Dim mdf, mdf2 As StringFormat
-        mdf = New StringFormat
-        mdf2 = New StringFormat
-        mdf.Alignment = StringAlignment.Center
-        mdf.LineAlignment = StringAlignment.Center
-        mdf2.Alignment = StringAlignment.Near
-        mdf2.LineAlignment = StringAlignment.Center
+    Private Sub DrawCell(g As Graphics, rf As RectangleF, cell As GridCell, row As Short) '写文本
+        Dim centered, leftAligned As StringFormat
+        centered = New StringFormat
+        leftAligned = New StringFormat
+        centered.Alignment = StringAlignment.Center
+        centered.LineAlignment = StringAlignment.Center
+        leftAligned.Alignment = StringAlignment.Near
+        leftAligned.LineAlignment = StringAlignment.Center
 
 
-        If dz.TextFormat Is Nothing Then
-            dz.TextFormat = Me.CenterFormat
+        If cell.TextFormat Is Nothing Then
+            cell.TextFormat = Me.CenterFormat
         End If
-        If dz.font Is Nothing Then
-            dz.font = Me.CellFont
+        If cell.font Is Nothing Then
+            cell.font = Me.CellFont
         End If
         ' VB string = treats Nothing as "", so these tests do not throw. An unbound cell shows its
         ' name.
-        If dz.ColumnLink = "无关联的列" Or dz.ColumnLink Is Nothing Or dz.ColumnLink = "" Then
-            If dz.txt <> dz.name Then
-                dz.txt = dz.name
+        If cell.ColumnLink = "无关联的列" Or cell.ColumnLink Is Nothing Or cell.ColumnLink = "" Then
+            If cell.txt <> cell.name Then
+                cell.txt = cell.name
             End If
         Else
-            dz.txt = ReceiptData.ResolveSummaryText(dz.ColumnLink, dz.RowLink, ki, rhs(), dz.name)
+            cell.txt = ReceiptData.ResolveSummaryText(cell.ColumnLink, cell.RowLink, row, DataRowCount(), cell.name)
         End If
         ' ContentKind 0 is plain text, 1 number, 2 amount, 3 date, 4 yes/no. ContentVariant picks
         ' the style within each kind.
-        Select Case dz.ContentKind
+        Select Case cell.ContentKind
             Case 0
-                g.DrawString(dz.txt, dz.font, New SolidBrush(dz.forecolor), rf, dz.TextFormat)
+                g.DrawString(cell.txt, cell.font, New SolidBrush(cell.forecolor), rf, cell.TextFormat)
             Case 1 '数值
                 ' Val reads only the leading number, so "12abc" gives 12. Text that is not
                 ' numeric, or that is zero, leaves the cell blank.
-                If Val(dz.txt) = 0 Then
+                If Val(cell.txt) = 0 Then
                     Return
                 End If
-                g.DrawString(FormatRoundedDigits(dz.txt, dz.Digits), dz.font, New SolidBrush(dz.forecolor), rf, dz.TextFormat)
+                g.DrawString(FormatRoundedDigits(cell.txt, cell.Digits), cell.font, New SolidBrush(cell.forecolor), rf, cell.TextFormat)
             Case 2
-                If Val(dz.txt) = 0 Then
+                If Val(cell.txt) = 0 Then
                     Return
                 End If
-                Select Case dz.ContentVariant
+                Select Case cell.ContentVariant
                     Case 0
-                        g.DrawString(FormatAmount(dz.txt), dz.font, New SolidBrush(dz.forecolor), rf, dz.TextFormat)
+                        g.DrawString(FormatAmount(cell.txt), cell.font, New SolidBrush(cell.forecolor), rf, cell.TextFormat)
                     Case 1
-                        g.DrawString(FormatYenAmount(dz.txt), dz.font, New SolidBrush(dz.forecolor), rf, dz.TextFormat)
+                        g.DrawString(FormatYenAmount(cell.txt), cell.font, New SolidBrush(cell.forecolor), rf, cell.TextFormat)
                     Case 2
-                        g.DrawString(ToChineseCapitalAmount(dz.txt), dz.font, New SolidBrush(dz.forecolor), rf, dz.TextFormat)
+                        g.DrawString(ToChineseCapitalAmount(cell.txt), cell.font, New SolidBrush(cell.forecolor), rf, cell.TextFormat)
                     Case 3 '显元 
                         Dim x, w As Single
                         Dim ts As RectangleF
-                        Dim txs As String
+                        Dim paddedDigits As String
                         x = rf.Left
                         ' Splits the cell into Digits + 6 equal slots with one character each.
                         ' Example: Digits 4 and width 100 give 10 slots of 10. Mid past the end
                         ' yields "", so short strings leave the trailing slots empty.
-                        w = rf.Width / (dz.Digits + 6)
+                        w = rf.Width / (cell.Digits + 6)
                         '------------------------
-                        txs = PadAmountWithYen(dz.txt, dz.Digits)
-                        For i = 1 To dz.Digits + 6 Step 1
+                        paddedDigits = PadAmountWithYen(cell.txt, cell.Digits)
+                        For i = 1 To cell.Digits + 6 Step 1
                             ts = New RectangleF(x, rf.Top, w, rf.Height)
-                            g.DrawString(Mid(txs, i, 1), dz.font, New SolidBrush(dz.forecolor), ts, mdf)
+                            g.DrawString(Mid(paddedDigits, i, 1), cell.font, New SolidBrush(cell.forecolor), ts, centered)
                             x += w
                         Next
                     Case 4
                         Dim x, w As Single
                         Dim ts As RectangleF
-                        Dim txs As String
+                        Dim paddedDigits As String
                         x = rf.Left
-                        w = rf.Width / (dz.Digits + 6)
+                        w = rf.Width / (cell.Digits + 6)
                         '------------------------
-                        txs = ToChineseDigitsPadded(dz.txt, dz.Digits)
-                        For i = 1 To dz.Digits + 6 Step 1
+                        paddedDigits = ToChineseDigitsPadded(cell.txt, cell.Digits)
+                        For i = 1 To cell.Digits + 6 Step 1
                             ts = New RectangleF(x, rf.Top, w, rf.Height)
-                            g.DrawString(Mid(txs, i, 1), dz.font, New SolidBrush(dz.forecolor), ts, mdf2)
+                            g.DrawString(Mid(paddedDigits, i, 1), cell.font, New SolidBrush(cell.forecolor), ts, leftAligned)
                             x += w
                         Next
                 End Select
                 Return
             Case 3
-                If dz.txt = "" Then
+                If cell.txt = "" Then
                     Return
                 End If '/年月日星期时分秒季度
-                Select Case dz.ContentVariant
+                Select Case cell.ContentVariant
                     Case 0
-                        g.DrawString(FormatDateChinese(dz.txt), dz.font, New SolidBrush(dz.forecolor), rf, dz.TextFormat)
+                        g.DrawString(FormatDateChinese(cell.txt), cell.font, New SolidBrush(cell.forecolor), rf, cell.TextFormat)
                     Case 1
-                        g.DrawString(FormatDateDashed(dz.txt), dz.font, New SolidBrush(dz.forecolor), rf, dz.TextFormat)
+                        g.DrawString(FormatDateDashed(cell.txt), cell.font, New SolidBrush(cell.forecolor), rf, cell.TextFormat)
                     Case 2 '年月日
-                        Dim tsj As Date
+                        Dim dateValue As Date
                         ' If the text cannot become a Date the cell stays blank.
                         Try
-                            tsj = CType(FormatDateDashed(dz.txt).Replace("－", "-"), Date)
+                            dateValue = CType(FormatDateDashed(cell.txt).Replace("－", "-"), Date)
                         Catch ex As Exception
                             Return
                         End Try
@@ -1694,20 +1693,20 @@ Public Class GridControl
                         w = rf.Width / 11
                         '------------------------
                         ts = New RectangleF(x, rf.Top, w * 4, rf.Height)
-                        g.DrawString(tsj.Year.ToString, dz.font, New SolidBrush(dz.forecolor), ts, mdf)
+                        g.DrawString(dateValue.Year.ToString, cell.font, New SolidBrush(cell.forecolor), ts, centered)
                         x += w * 5
                         ts = New RectangleF(x, rf.Top, w * 2, rf.Height)
-                        g.DrawString(tsj.Month.ToString, dz.font, New SolidBrush(dz.forecolor), ts, mdf)
+                        g.DrawString(dateValue.Month.ToString, cell.font, New SolidBrush(cell.forecolor), ts, centered)
                         x += w * 3
                         ts = New RectangleF(x, rf.Top, w * 2, rf.Height)
-                        g.DrawString(tsj.Day.ToString, dz.font, New SolidBrush(dz.forecolor), ts, mdf)
+                        g.DrawString(dateValue.Day.ToString, cell.font, New SolidBrush(cell.forecolor), ts, centered)
 
 
                     Case 3
-                        g.DrawString(ToChineseDate(dz.txt), dz.font, New SolidBrush(dz.forecolor), rf, dz.TextFormat)
+                        g.DrawString(ToChineseDate(cell.txt), cell.font, New SolidBrush(cell.forecolor), rf, cell.TextFormat)
                     Case 4 '显示成拆分的16年 4月12日
-                        Dim mcbbj As ChineseDate
-                        mcbbj = SplitChineseDate(dz.txt)
+                        Dim chineseDate As ChineseDate
+                        chineseDate = SplitChineseDate(cell.txt)
                         Dim x, w As Single
                         Dim ts As RectangleF
                         x = rf.Left
@@ -1715,17 +1714,17 @@ Public Class GridControl
                         w = rf.Width / 12
                         '------------------------
                         ts = New RectangleF(x, rf.Top, w * 4, rf.Height)
-                        g.DrawString(mcbbj.Year, dz.font, New SolidBrush(dz.forecolor), ts, mdf)
+                        g.DrawString(chineseDate.Year, cell.font, New SolidBrush(cell.forecolor), ts, centered)
                         x += w * 5
                         ts = New RectangleF(x, rf.Top, w * 3, rf.Height)
-                        g.DrawString(mcbbj.Month, dz.font, New SolidBrush(dz.forecolor), ts, mdf)
+                        g.DrawString(chineseDate.Month, cell.font, New SolidBrush(cell.forecolor), ts, centered)
                         x += w * 4
                         ts = New RectangleF(x, rf.Top, w * 3, rf.Height)
-                        g.DrawString(mcbbj.Day, dz.font, New SolidBrush(dz.forecolor), ts, mdf)
+                        g.DrawString(chineseDate.Day, cell.font, New SolidBrush(cell.forecolor), ts, centered)
                     Case 5 '显2012年3月
-                        Dim tsj As Date
+                        Dim dateValue As Date
                         Try
-                            tsj = CType(FormatDateDashed(dz.txt).Replace("－", "-"), Date)
+                            dateValue = CType(FormatDateDashed(cell.txt).Replace("－", "-"), Date)
                         Catch ex As Exception
                             Return
                         End Try
@@ -1737,20 +1736,20 @@ Public Class GridControl
                         w = rf.Width / 9
                         '------------------------
                         ts = New RectangleF(x, rf.Top, w * 2, rf.Height)
-                        g.DrawString(Mid(tsj.Year.ToString, 3, 2), dz.font, New SolidBrush(dz.forecolor), ts, mdf)
+                        g.DrawString(Mid(dateValue.Year.ToString, 3, 2), cell.font, New SolidBrush(cell.forecolor), ts, centered)
                         x += w * 3
                         ts = New RectangleF(x, rf.Top, w * 2, rf.Height)
-                        g.DrawString(tsj.Month.ToString, dz.font, New SolidBrush(dz.forecolor), ts, mdf)
+                        g.DrawString(dateValue.Month.ToString, cell.font, New SolidBrush(cell.forecolor), ts, centered)
                         x += w * 3
                         ts = New RectangleF(x, rf.Top, w * 2, rf.Height)
-                        g.DrawString(tsj.Day.ToString, dz.font, New SolidBrush(dz.forecolor), ts, mdf)
+                        g.DrawString(dateValue.Day.ToString, cell.font, New SolidBrush(cell.forecolor), ts, centered)
 
 
                 End Select
             Case 4
-                Select Case dz.ContentVariant
+                Select Case cell.ContentVariant
                     Case 0
-                        g.DrawString(ToYesNo(dz.txt), dz.font, New SolidBrush(dz.forecolor), rf, dz.TextFormat)
+                        g.DrawString(ToYesNo(cell.txt), cell.font, New SolidBrush(cell.forecolor), rf, cell.TextFormat)
                     Case 1
 
                 End Select
@@ -1762,196 +1761,196 @@ Public Class GridControl
     Public Event CellSelected(ByVal dzi As GridCell)
     Public SelectedIndex, SelectedGroup As Short
     ''' <summary>
-    ''' Each band and cell is shrunk by 3 px on every side, so presses on a line, where splitters
+    ''' Each band and cell is shrunk by 3 pressX on every side, so presses on a line, where splitters
     ''' are dragged, select nothing.
     ''' </summary>
-    Private Sub selbg(e As MouseEventArgs) '选择哪一行
-        Dim rw As Single
+    Private Sub SelectCellAt(e As MouseEventArgs) '选择哪一行
+        Dim cellLeft As Single
         Dim i As Short
-        rw = 0
-        Dim _rs, _rt As Single
+        cellLeft = 0
+        Dim bandTop, bandBottom As Single
         '------------标题
         If HasTitleRow = True Then
-            _rs = 0
-            _rt = TitleRowHeight
-            If e.Y > _rs + 3 And e.Y < _rt - 3 Then
+            bandTop = 0
+            bandBottom = TitleRowHeight
+            If e.Y > bandTop + 3 And e.Y < bandBottom - 3 Then
                 For i = 0 To TitleCells.Length - 1 Step 1
-                    If e.X > rw + 3 And e.X < rw + TitleCells(i).Width - 3 Then
+                    If e.X > cellLeft + 3 And e.X < cellLeft + TitleCells(i).Width - 3 Then
                         ' Pressing the cell already selected raises no event and causes no
                         ' refresh.
                         If SelectedGroup <> 0 Or (SelectedIndex <> i) Then
                             SelectedGroup = 0
                             SelectedIndex = i
-                            _dzi = TitleCells(i)
+                            _selectedCell = TitleCells(i)
                             RaiseEvent CellSelected(Me.SelectedCell)
                             Me.Refresh()
                         End If
                         Exit Sub
                     End If
-                    rw += TitleCells(i).Width
+                    cellLeft += TitleCells(i).Width
                 Next
             End If
         End If
         '---------行内容----------
-        _rs = 0
-        _rt = CType(Me.Height - 1, Single)
-        If HasTitleRow Then _rs = TitleRowHeight
-        If HasSubRow1 Then _rt -= SubRow1Height
-        If HasSubRow2 Then _rt -= SubRow2Height
-        If e.Y > _rs + 3 And e.Y < _rt - 3 Then
+        bandTop = 0
+        bandBottom = CType(Me.Height - 1, Single)
+        If HasTitleRow Then bandTop = TitleRowHeight
+        If HasSubRow1 Then bandBottom -= SubRow1Height
+        If HasSubRow2 Then bandBottom -= SubRow2Height
+        If e.Y > bandTop + 3 And e.Y < bandBottom - 3 Then
             For i = 0 To TitleCells.Length - 1 Step 1
-                If e.X > rw + 3 And e.X < rw + TitleCells(i).Width - 3 Then
+                If e.X > cellLeft + 3 And e.X < cellLeft + TitleCells(i).Width - 3 Then
                     If SelectedGroup <> 1 Or (SelectedIndex <> i) Then
                         SelectedGroup = 1
                         SelectedIndex = i
-                        _dzi = ContentCells(i)
+                        _selectedCell = ContentCells(i)
                         RaiseEvent CellSelected(Me.SelectedCell)
                         Me.Refresh()
                     End If
                     Exit Sub
                 End If
-                rw += TitleCells(i).Width
+                cellLeft += TitleCells(i).Width
             Next
         End If
         '----------- 子标题1
-        _rs = CType(Me.Height - 1, Single)
-        _rt = CType(Me.Height - 1, Single)
+        bandTop = CType(Me.Height - 1, Single)
+        bandBottom = CType(Me.Height - 1, Single)
         If HasSubRow1 Then
-            _rs -= SubRow1Height
+            bandTop -= SubRow1Height
             If HasSubRow2 Then
-                _rt -= SubRow2Height
-                _rs -= SubRow2Height
+                bandBottom -= SubRow2Height
+                bandTop -= SubRow2Height
             End If
-            If e.Y > _rs + 3 And e.Y < _rt - 3 Then
+            If e.Y > bandTop + 3 And e.Y < bandBottom - 3 Then
                 For i = 0 To SubRow1Cells.Length - 1 Step 1
-                    If e.X > rw + 3 And e.X < rw + SubRow1Cells(i).Width - 3 Then
+                    If e.X > cellLeft + 3 And e.X < cellLeft + SubRow1Cells(i).Width - 3 Then
                         If SelectedGroup <> 2 Or (SelectedIndex <> i) Then
                             SelectedGroup = 2
                             SelectedIndex = i
-                            _dzi = SubRow1Cells(i)
+                            _selectedCell = SubRow1Cells(i)
                             RaiseEvent CellSelected(Me.SelectedCell)
                             Me.Refresh()
                         End If
                         Exit Sub
                     End If
-                    rw += SubRow1Cells(i).Width
+                    cellLeft += SubRow1Cells(i).Width
                 Next
             End If
         End If
         ' 子标题2
-        _rs = CType(Me.Height - 1, Single)
-        _rt = CType(Me.Height - 1, Single)
+        bandTop = CType(Me.Height - 1, Single)
+        bandBottom = CType(Me.Height - 1, Single)
         If HasSubRow2 Then
-            _rs -= SubRow2Height
-            If e.Y > _rs + 3 And e.Y < _rt - 3 Then
+            bandTop -= SubRow2Height
+            If e.Y > bandTop + 3 And e.Y < bandBottom - 3 Then
                 For i = 0 To SubRow2Cells.Length - 1 Step 1
-                    If e.X > rw + 3 And e.X < rw + SubRow2Cells(i).Width - 3 Then
+                    If e.X > cellLeft + 3 And e.X < cellLeft + SubRow2Cells(i).Width - 3 Then
                         If SelectedGroup <> 3 Or (SelectedIndex <> i) Then
                             SelectedGroup = 3
                             SelectedIndex = i
-                            _dzi = SubRow2Cells(i)
+                            _selectedCell = SubRow2Cells(i)
                             RaiseEvent CellSelected(Me.SelectedCell)
                             Me.Refresh()
                         End If
                         Exit For
                     End If
-                    rw += SubRow2Cells(i).Width
+                    cellLeft += SubRow2Cells(i).Width
                 Next
             End If
         End If
     End Sub
     ''' <summary>
-    ''' Same geometry as selbg, less 3 px on each side. A group with no matching case returns an
+    ''' Same geometry as SelectCellAt, less 3 pressX on each side. A group with no matching case returns an
     ''' empty rectangle.
     ''' </summary>
-    Private Function rebgref() As RectangleF
-        Dim rw As Single
+    Private Function SelectionBounds() As RectangleF
+        Dim cellLeft As Single
         Dim i As Short
-        rw = 0
-        Dim _rs, _rt As Single
+        cellLeft = 0
+        Dim bandTop, bandBottom As Single
         '------------标题
         Select Case SelectedGroup
             Case = 0
-                _rs = 0
-                _rt = TitleRowHeight
+                bandTop = 0
+                bandBottom = TitleRowHeight
                 For i = 0 To SelectedIndex
                     If i = SelectedIndex Then
-                        Return New RectangleF(rw + 3, _rs + 3, TitleCells(i).Width - 6, _rt - _rs - 6)
+                        Return New RectangleF(cellLeft + 3, bandTop + 3, TitleCells(i).Width - 6, bandBottom - bandTop - 6)
                     End If
-                    rw += TitleCells(i).Width
+                    cellLeft += TitleCells(i).Width
                 Next
             Case = 1
-                _rs = 0
-                _rt = CType(Me.Height - 1, Single)
-                If HasTitleRow Then _rs = TitleRowHeight
-                If HasSubRow1 Then _rt -= SubRow1Height
-                If HasSubRow2 Then _rt -= SubRow2Height
+                bandTop = 0
+                bandBottom = CType(Me.Height - 1, Single)
+                If HasTitleRow Then bandTop = TitleRowHeight
+                If HasSubRow1 Then bandBottom -= SubRow1Height
+                If HasSubRow2 Then bandBottom -= SubRow2Height
                 For i = 0 To SelectedIndex
                     If i = SelectedIndex Then
-                        Return New RectangleF(rw + 3, _rs + 3, TitleCells(i).Width - 6, _rt - _rs - 6)
+                        Return New RectangleF(cellLeft + 3, bandTop + 3, TitleCells(i).Width - 6, bandBottom - bandTop - 6)
                     End If
-                    rw += TitleCells(i).Width
+                    cellLeft += TitleCells(i).Width
                 Next
             Case 2 '子标题1
-                _rs = CType(Me.Height - 1, Single)
-                _rt = CType(Me.Height - 1, Single)
-                _rs -= SubRow1Height
+                bandTop = CType(Me.Height - 1, Single)
+                bandBottom = CType(Me.Height - 1, Single)
+                bandTop -= SubRow1Height
                 If HasSubRow2 Then
-                    _rt -= SubRow2Height
-                    _rs -= SubRow2Height
+                    bandBottom -= SubRow2Height
+                    bandTop -= SubRow2Height
                 End If
                 For i = 0 To SelectedIndex
                     If i = SelectedIndex Then
-                        Return New RectangleF(rw + 3, _rs + 3, SubRow1Cells(i).Width - 6, _rt - _rs - 6)
+                        Return New RectangleF(cellLeft + 3, bandTop + 3, SubRow1Cells(i).Width - 6, bandBottom - bandTop - 6)
                     End If
-                    rw += SubRow1Cells(i).Width
+                    cellLeft += SubRow1Cells(i).Width
                 Next
             Case 3 ' 子标题2
-                _rs = CType(Me.Height - 1, Single)
-                _rt = CType(Me.Height - 1, Single)
-                _rs -= SubRow2Height
+                bandTop = CType(Me.Height - 1, Single)
+                bandBottom = CType(Me.Height - 1, Single)
+                bandTop -= SubRow2Height
                 For i = 0 To SelectedIndex
                     If i = SelectedIndex Then
-                        Return New RectangleF(rw + 3, _rs + 3, SubRow2Cells(i).Width - 6, _rt - _rs - 6)
+                        Return New RectangleF(cellLeft + 3, bandTop + 3, SubRow2Cells(i).Width - 6, bandBottom - bandTop - 6)
                     End If
-                    rw += SubRow2Cells(i).Width
+                    cellLeft += SubRow2Cells(i).Width
                 Next
         End Select
     End Function
     ''' <summary>
     ''' The getter reads the array again, so it reflects edits made since selection. A bad index is
-    ''' ignored and the last _dzi is returned. The setter is the way to store an edited copy back.
+    ''' ignored and the last _selectedCell is returned. The setter is the way to store an edited copy back.
     ''' </summary>
     Public Property SelectedCell() As GridCell
         Get
             Try
                 Select Case SelectedGroup
                     Case 0
-                        _dzi = TitleCells(SelectedIndex)
+                        _selectedCell = TitleCells(SelectedIndex)
                     Case 1
-                        _dzi = ContentCells(SelectedIndex)
+                        _selectedCell = ContentCells(SelectedIndex)
                     Case 2
-                        _dzi = SubRow1Cells(SelectedIndex)
+                        _selectedCell = SubRow1Cells(SelectedIndex)
                     Case 3
-                        _dzi = SubRow2Cells(SelectedIndex)
+                        _selectedCell = SubRow2Cells(SelectedIndex)
                 End Select
             Catch ex As Exception
             End Try
-            Return _dzi
+            Return _selectedCell
         End Get
 
         Set(value As GridCell)
-            _dzi = value
+            _selectedCell = value
             Try
                 Select Case SelectedGroup
                     Case 0
-                        TitleCells(SelectedIndex) = _dzi
+                        TitleCells(SelectedIndex) = _selectedCell
                     Case 1
-                        ContentCells(SelectedIndex) = _dzi
+                        ContentCells(SelectedIndex) = _selectedCell
                     Case 2
-                        SubRow1Cells(SelectedIndex) = _dzi
+                        SubRow1Cells(SelectedIndex) = _selectedCell
                     Case 3
-                        SubRow2Cells(SelectedIndex) = _dzi
+                        SubRow2Cells(SelectedIndex) = _selectedCell
                 End Select
             Catch ex As Exception
                 MsgBox("更改数据时出现错误：" & vbCr & ex.ToString)
@@ -1960,9 +1959,9 @@ Public Class GridControl
         End Set
     End Property
     ''' <summary>
-    ''' Published again here because rhs reports 1 while the control is hidden.
+    ''' Published again here because DataRowCount reports 1 while the control is hidden.
     ''' </summary>
     Private Sub GridControl_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
-        ReceiptData.DefaultPageSize = rhs()
+        ReceiptData.DefaultPageSize = DataRowCount()
     End Sub
 End Class
