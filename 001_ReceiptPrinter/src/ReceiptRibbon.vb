@@ -29,7 +29,7 @@ Public Class ReceiptRibbon
             Dim pr As New TemplateDesignerForm()
             ' Set before ShowDialog, because the modal call returns only after the designer
             ' closes.
-            pr._templateName = pnm.SelectedName
+            pr.TemplateName = pnm.SelectedName
             pr.ShowDialog()
         End If
 

@@ -2,41 +2,41 @@ Imports excel = Microsoft.Office.Interop.Excel
 Imports System.Xml
 Imports System.IO
 Public Class TemplateDesignerForm
-    Dim lt As New ResizableControl
-    Dim adt As String
-    Dim bmst As String
-    Dim bgk As New GridControl ''表格控件
-    Dim Lgk As New ResizablePanel ''LOGO控件
-    Dim tms As Short = -1 ''-1标识没有选择控件
+    Dim selectedField As New ResizableControl
+    Dim titlePrefix As String
+    Dim backgroundName As String
+    Dim table As New GridControl ''表格控件
+    Dim logo As New ResizablePanel ''LOGO控件
+    Dim selectionKind As Short = -1 ''-1标识没有选择控件
     '' 0为普通控件，1只标样表格，2为LOGO控件
-    Dim tg As Boolean = False
-    Dim mdf As StringFormat
-    Dim mfont As Font
-    Dim mforecolor As Color
+    Dim updatingBoxes As Boolean = False
+    Dim defaultFormat As StringFormat
+    Dim defaultFont As Font
+    Dim defaultForeColor As Color
 
-    Public _templateName As String = ""
-    Private bjnew As Boolean
-    Private Sub adpr_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        mdf = New StringFormat
-        mdf.Alignment = StringAlignment.Center
-        mdf.LineAlignment = StringAlignment.Center
-        mdf.FormatFlags = StringFormatFlags.LineLimit
-        mfont = New Font("宋体", 9)
-        mforecolor = Color.Black
+    Public TemplateName As String = ""
+    Private isNew As Boolean
+    Private Sub TemplateDesignerForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        defaultFormat = New StringFormat
+        defaultFormat.Alignment = StringAlignment.Center
+        defaultFormat.LineAlignment = StringAlignment.Center
+        defaultFormat.FormatFlags = StringFormatFlags.LineLimit
+        defaultFont = New Font("宋体", 9)
+        defaultForeColor = Color.Black
 
 
-        bgk.Visible = False
-        bgk.Top = 60
-        bgk.Left = 60
-        Canvas.ImagePanel.Controls.Add(bgk)
-        AddHandler bgk.CellSelected, AddressOf bgreck
-        bgk.Visible = True
+        table.Visible = False
+        table.Top = 60
+        table.Left = 60
+        Canvas.ImagePanel.Controls.Add(table)
+        AddHandler table.CellSelected, AddressOf Table_CellSelected
+        table.Visible = True
 
-        Lgk.Visible = False
-        Lgk.Top = 20
-        Lgk.Left = 20
-        Canvas.ImagePanel.Controls.Add(Lgk)
-        Lgk.Visible = True
+        logo.Visible = False
+        logo.Top = 20
+        logo.Left = 20
+        Canvas.ImagePanel.Controls.Add(logo)
+        logo.Visible = True
 
         ScaleY = 1
         If IsAutoLayout = False Then
@@ -56,61 +56,61 @@ Public Class TemplateDesignerForm
         ShowSampleData = True
         Me.KeyPreview = True
 
-        bmst = ""
-        If _templateName = "" Then ''不是修改的时候
+        backgroundName = ""
+        If TemplateName = "" Then ''不是修改的时候
             ''插入时才有效 
             Canvas.PageWidth = 18
             Canvas.PageHeight = 8
-            bjnew = True
-            _templateName = nm()
-            Canvas.TemplateName = _templateName
-            Canvas.NewTemplateName = _templateName
-            adt = "新增票据模板—"
-            Me.Text = adt + Canvas.NewTemplateName
+            isNew = True
+            TemplateName = NextTemplateName()
+            Canvas.TemplateName = TemplateName
+            Canvas.NewTemplateName = TemplateName
+            titlePrefix = "新增票据模板—"
+            Me.Text = titlePrefix + Canvas.NewTemplateName
         Else
 
-            Canvas.TemplateName = _templateName
-            Canvas.NewTemplateName = _templateName
-            adt = "修改票据模板—"
-            Me.Text = adt + Canvas.NewTemplateName
-            LoadTemplateXml(ReceiptData.ReadReceiptData(_templateName)) ''重新恢复票据
+            Canvas.TemplateName = TemplateName
+            Canvas.NewTemplateName = TemplateName
+            titlePrefix = "修改票据模板—"
+            Me.Text = titlePrefix + Canvas.NewTemplateName
+            LoadTemplateXml(ReceiptData.ReadReceiptData(TemplateName)) ''重新恢复票据
             Canvas.Refresh()
         End If
 
         ActiveCanvas = Canvas
     End Sub
-    Private Function nm() As String
-        Dim st() As String = ReceiptData.ListReceiptNames()
-        If st Is Nothing Then
+    Private Function NextTemplateName() As String
+        Dim names() As String = ReceiptData.ListReceiptNames()
+        If names Is Nothing Then
             Return "票据1"
         Else
-            Dim sd As String = "票据"
-            Dim kz1 As Short = 0
-            Dim sf As Boolean = True
-            Dim bt As Boolean
+            Dim prefix As String = "票据"
+            Dim number As Short = 0
+            Dim searching As Boolean = True
+            Dim taken As Boolean
 
-            bt = True
-            While sf
-                bt = False
-                kz1 += 1
-                For Each s0 As String In st
-                    If s0 = sd + kz1.ToString Then
-                        bt = True
+            taken = True
+            While searching
+                taken = False
+                number += 1
+                For Each name As String In names
+                    If name = prefix + number.ToString Then
+                        taken = True
                         Exit For
                     End If
                 Next
-                sf = bt
+                searching = taken
             End While
 
-            Return sd + kz1.ToString
+            Return prefix + number.ToString
         End If
     End Function
     '专门控制窗体滚动 后边的线滚动
-    Private Sub P1_mv(ByVal x As Single, ByVal y As Single) Handles Canvas.PositionChanged
+    Private Sub Canvas_PositionChanged(ByVal x As Single, ByVal y As Single) Handles Canvas.PositionChanged
         HorizontalRuler.Marker = x
         VerticalRuler.Marker = y
     End Sub
-    Private Sub p_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles Canvas.Scroll
+    Private Sub Canvas_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles Canvas.Scroll
 
         If e.ScrollOrientation = ScrollOrientation.HorizontalScroll Then
             HorizontalRuler.PixelOffsetX = e.NewValue
@@ -122,7 +122,7 @@ Public Class TemplateDesignerForm
         Canvas.ImagePanel.Refresh()
     End Sub
 
-    Private Sub Form1_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub TemplateDesignerForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Try
             HorizontalRuler.PixelOffsetX = -Canvas.AutoScrollPosition.X
             VerticalRuler.PixelOffsetY = -Canvas.AutoScrollPosition.Y
@@ -136,158 +136,158 @@ Public Class TemplateDesignerForm
     Private Sub ToolStripButton7_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton7.Click
         ''添加打印
         IsModified = True ''设置文档已修改
-        Dim ltx1 As New ResizableControl
-        ltx1.Name = relnm()
-        ltx1.DisplayText = ltx1.Name
-        ltx1.Font = Canvas.TextFont
-        ltx1.ForeColor = Canvas.TextColor
-        ltx1.KeyName = ltx1.Name
-        Canvas.ImagePanel.Controls.Add(ltx1)
-        ltx1.TextFormat.LineAlignment = StringAlignment.Center
-        ltx1.TextFormat.Alignment = StringAlignment.Near
-        ltx1.Bounds = New Rectangle(100, 100, 120, 25)
-        ltx1.ScaleFactor = ScaleY
-        AddHandler ltx1.BoundsChanged, AddressOf Ltx_rebr
-        AddHandler ltx1.Click, AddressOf Ltx1_Load
-        AddHandler ltx1.Enter, AddressOf Lan1_Enter
-        AddHandler ltx1.Leave, AddressOf Lan1_Leave
-        ltx1.BringToFront()
-        ltx1.Focus()
-        lt = ltx1
-        setlt()
+        Dim field As New ResizableControl
+        field.Name = NextFieldName()
+        field.DisplayText = field.Name
+        field.Font = Canvas.TextFont
+        field.ForeColor = Canvas.TextColor
+        field.KeyName = field.Name
+        Canvas.ImagePanel.Controls.Add(field)
+        field.TextFormat.LineAlignment = StringAlignment.Center
+        field.TextFormat.Alignment = StringAlignment.Near
+        field.Bounds = New Rectangle(100, 100, 120, 25)
+        field.ScaleFactor = ScaleY
+        AddHandler field.BoundsChanged, AddressOf Field_BoundsChanged
+        AddHandler field.Click, AddressOf Field_Click
+        AddHandler field.Enter, AddressOf Field_Enter
+        AddHandler field.Leave, AddressOf Field_Leave
+        field.BringToFront()
+        field.Focus()
+        selectedField = field
+        ShowFieldSettings()
     End Sub
 
     Private Sub ToolStripButton8_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton8.Click
         '复制打印
-        copylt()
+        CopyField()
     End Sub
-    Private Sub copylt()
-        tg = True
+    Private Sub CopyField()
+        updatingBoxes = True
 
         IsModified = True ''设置文档已修改
-        Dim ltx1 As New ResizableControl
-        ltx1.Name = relnm()
-        ltx1.ScaleFactor = ScaleY
-        ltx1.BorderWidth = lt.BorderWidth
-        ltx1.DisplayText = lt.DisplayText
-        ltx1.Mode = lt.Mode
-        ltx1.ColumnLink = lt.ColumnLink
+        Dim field As New ResizableControl
+        field.Name = NextFieldName()
+        field.ScaleFactor = ScaleY
+        field.BorderWidth = selectedField.BorderWidth
+        field.DisplayText = selectedField.DisplayText
+        field.Mode = selectedField.Mode
+        field.ColumnLink = selectedField.ColumnLink
 
-        ltx1.KeyName = ltx1.Name
-        Dim stf As New StringFormat
-        stf.Alignment = lt.TextFormat.Alignment
-        stf.LineAlignment = lt.TextFormat.LineAlignment
-        stf.FormatFlags = lt.TextFormat.FormatFlags
-        ltx1.ContentKind = lt.ContentKind
-        ltx1.Digits = lt.Digits
-        ltx1.ContentVariant = lt.ContentVariant
-        ltx1.RowLink = lt.RowLink
+        field.KeyName = field.Name
+        Dim format As New StringFormat
+        format.Alignment = selectedField.TextFormat.Alignment
+        format.LineAlignment = selectedField.TextFormat.LineAlignment
+        format.FormatFlags = selectedField.TextFormat.FormatFlags
+        field.ContentKind = selectedField.ContentKind
+        field.Digits = selectedField.Digits
+        field.ContentVariant = selectedField.ContentVariant
+        field.RowLink = selectedField.RowLink
         Try
-            ltx1.RowLink = RowLinkBox.Items(RowLinkBox.SelectedIndex + 1)
+            field.RowLink = RowLinkBox.Items(RowLinkBox.SelectedIndex + 1)
         Catch ex As Exception
 
         End Try
 
-        ltx1.Font = lt.Font
-        ltx1.ForeColor = lt.ForeColor
+        field.Font = selectedField.Font
+        field.ForeColor = selectedField.ForeColor
 
-        Canvas.ImagePanel.Controls.Add(ltx1)
+        Canvas.ImagePanel.Controls.Add(field)
 
-        ltx1.Top = lt.Top + lt.Height - 0.1 * PixelsPerMmX
-        ltx1.Size = lt.Size
+        field.Top = selectedField.Top + selectedField.Height - 0.1 * PixelsPerMmX
+        field.Size = selectedField.Size
 
-        ltx1.Left = lt.Left
-        AddHandler ltx1.BoundsChanged, AddressOf Ltx_rebr
-        AddHandler ltx1.Click, AddressOf Ltx1_Load
-        AddHandler ltx1.Enter, AddressOf Lan1_Enter
-        AddHandler ltx1.Leave, AddressOf Lan1_Leave
-        ltx1.Focus()
-        ltx1.BringToFront()
-        lt = ltx1
-        lt.TextFormat = stf
+        field.Left = selectedField.Left
+        AddHandler field.BoundsChanged, AddressOf Field_BoundsChanged
+        AddHandler field.Click, AddressOf Field_Click
+        AddHandler field.Enter, AddressOf Field_Enter
+        AddHandler field.Leave, AddressOf Field_Leave
+        field.Focus()
+        field.BringToFront()
+        selectedField = field
+        selectedField.TextFormat = format
 
-        setlt()
+        ShowFieldSettings()
 
-        tg = False
+        updatingBoxes = False
     End Sub
-    Private Function relnm() As String
-        Dim kz As Integer
-        For kz = 1 To 50000
-            If tln(Canvas, kz) Then
+    Private Function NextFieldName() As String
+        Dim number As Integer
+        For number = 1 To 50000
+            If FieldNameIsFree(Canvas, number) Then
                 Exit For
             End If
         Next
-        Return "打印" + kz.ToString
+        Return "打印" + number.ToString
     End Function
 
-    Private Function tln(ByVal pp As ImageViewer, ByVal kz As Integer) As Boolean
-        For kz1 As Integer = 0 To pp.ImagePanel.Controls.Count - 1
-            If pp.ImagePanel.Controls(kz1).Name = "打印" + kz.ToString Then
+    Private Function FieldNameIsFree(ByVal canvasView As ImageViewer, ByVal number As Integer) As Boolean
+        For index As Integer = 0 To canvasView.ImagePanel.Controls.Count - 1
+            If canvasView.ImagePanel.Controls(index).Name = "打印" + number.ToString Then
                 Return False
             End If
         Next
         Return True
     End Function
 
-    Private Sub Ltx_rebr(ByVal x1 As Single, ByVal y1 As Single, ByVal x2 As Single, ByVal y2 As Single)
+    Private Sub Field_BoundsChanged(ByVal x1 As Single, ByVal y1 As Single, ByVal x2 As Single, ByVal y2 As Single)
         HorizontalRuler.MarkerA = x1
         HorizontalRuler.MarkerB = x2
         VerticalRuler.MarkerA = y1
         VerticalRuler.MarkerB = y2
     End Sub
-    Private Sub Lan1_Enter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Field_Enter(ByVal sender As Object, ByVal e As System.EventArgs)
     End Sub
 
-    Private Sub Lan1_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Field_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
     End Sub
 
-    Private Sub Ltx1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) ''装载文本
-        tg = True
-        lt = sender
-        lt.BringToFront()
-        setkj()
-        setlt()
+    Private Sub Field_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) ''装载文本
+        updatingBoxes = True
+        selectedField = sender
+        selectedField.BringToFront()
+        EnableSettingBoxes()
+        ShowFieldSettings()
 
-        tg = False
+        updatingBoxes = False
     End Sub
     '设置文本控件的数据
-    Private Sub setlt()
-        tms = 0
-        setgnm()
-        NameBox.Text = lt.KeyName
-        ColumnLinkBox.SelectedIndex = rgnmi(lt.ColumnLink)
+    Private Sub ShowFieldSettings()
+        selectionKind = 0
+        FillLinkBoxes()
+        NameBox.Text = selectedField.KeyName
+        ColumnLinkBox.SelectedIndex = ColumnLinkIndex(selectedField.ColumnLink)
         Dim n As Single = PixelsPerMmX * 10
-        LeftBox.Text = lt.Left * MmPerPixelX / 10 / ScaleY
-        TopBox.Text = lt.Top * MmPerPixelY / 10 / ScaleY
-        WidthBox.Text = lt.Width * MmPerPixelX / 10 / ScaleY
-        HeightBox.Text = lt.Height * MmPerPixelY / 10 / ScaleY
+        LeftBox.Text = selectedField.Left * MmPerPixelX / 10 / ScaleY
+        TopBox.Text = selectedField.Top * MmPerPixelY / 10 / ScaleY
+        WidthBox.Text = selectedField.Width * MmPerPixelX / 10 / ScaleY
+        HeightBox.Text = selectedField.Height * MmPerPixelY / 10 / ScaleY
 
-        BorderTypeBox.SelectedIndex = lt.BorderWidth
-        RowLinkBox.SelectedIndex = rghsi(lt.RowLink)
+        BorderTypeBox.SelectedIndex = selectedField.BorderWidth
+        RowLinkBox.SelectedIndex = RowLinkIndex(selectedField.RowLink)
     End Sub
 
-    Private Function rghsi(ByVal st As String) As Short
+    Private Function RowLinkIndex(ByVal linkText As String) As Short
 
-        For kz As Short = 0 To RowLinkBox.Items.Count - 1
-            If RowLinkBox.Items(kz) = st Then
-                Return kz
+        For index As Short = 0 To RowLinkBox.Items.Count - 1
+            If RowLinkBox.Items(index) = linkText Then
+                Return index
             End If
         Next
         Return 0
     End Function
 
-    Private Function rgnmi(ByVal st As String) As Short
-        For kz As Short = 0 To ColumnLinkBox.Items.Count - 1
-            If ColumnLinkBox.Items(kz) = st Then
-                Return kz
+    Private Function ColumnLinkIndex(ByVal linkText As String) As Short
+        For index As Short = 0 To ColumnLinkBox.Items.Count - 1
+            If ColumnLinkBox.Items(index) = linkText Then
+                Return index
             End If
         Next
         Return 0 ''找不到相应的关联目录
     End Function
 
     ''确定能操作的单元
-    Private Sub setkj()
-        Select Case tms
+    Private Sub EnableSettingBoxes()
+        Select Case selectionKind
             Case 0  ''普通控件
                 ''所有的控件都可用
                 AlignButton.Enabled = True
@@ -303,8 +303,8 @@ Public Class TemplateDesignerForm
                 WidthBox.Enabled = True
                 HeightBox.Enabled = True
             Case 1   ''只在表格线中
-                setgnm()
-                Select Case bgk.SelectedGroup
+                FillLinkBoxes()
+                Select Case table.SelectedGroup
                     Case 0 ''不管
                         AlignButton.Enabled = True
                         FormatButton.Enabled = True
@@ -363,140 +363,140 @@ Public Class TemplateDesignerForm
         End Select
     End Sub
     ''BG处于表格时选择的控件
-    Private Sub bgreck(ByVal dz As GridControl.GridCell)
-        tms = 1
-        tg = True
-        setkj()
-        setgnm()
-        Select Case bgk.SelectedGroup
+    Private Sub Table_CellSelected(ByVal cell As GridControl.GridCell)
+        selectionKind = 1
+        updatingBoxes = True
+        EnableSettingBoxes()
+        FillLinkBoxes()
+        Select Case table.SelectedGroup
             Case 0 ''不管
-                NameBox.Text = dz.name
+                NameBox.Text = cell.name
             Case 1
                 NameBox.Text = ""
-                ColumnLinkBox.SelectedIndex = rgnmi(dz.ColumnLink)
-                RowLinkBox.SelectedIndex = rghsi(dz.RowLink)
+                ColumnLinkBox.SelectedIndex = ColumnLinkIndex(cell.ColumnLink)
+                RowLinkBox.SelectedIndex = RowLinkIndex(cell.RowLink)
             Case 2
-                NameBox.Text = dz.name
-                ColumnLinkBox.SelectedIndex = rgnmi(dz.ColumnLink)
-                RowLinkBox.SelectedIndex = rghsi(dz.RowLink)
+                NameBox.Text = cell.name
+                ColumnLinkBox.SelectedIndex = ColumnLinkIndex(cell.ColumnLink)
+                RowLinkBox.SelectedIndex = RowLinkIndex(cell.RowLink)
             Case 3
-                NameBox.Text = dz.name
-                ColumnLinkBox.SelectedIndex = rgnmi(dz.ColumnLink)
-                RowLinkBox.SelectedIndex = rghsi(dz.RowLink)
+                NameBox.Text = cell.name
+                ColumnLinkBox.SelectedIndex = ColumnLinkIndex(cell.ColumnLink)
+                RowLinkBox.SelectedIndex = RowLinkIndex(cell.RowLink)
         End Select
-        tg = False
+        updatingBoxes = False
 
     End Sub
 
-    Private Sub Form1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub TemplateDesignerForm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If TypeOf Me.ActiveControl Is TextBoxBase Then Exit Sub ''keys typed in a text box edit its text
         If e.KeyValue = 46 Then ''delete
             IsModified = True
-            Canvas.ImagePanel.Controls.Remove(Me.lt)
-            Me.lt.Dispose()
+            Canvas.ImagePanel.Controls.Remove(Me.selectedField)
+            Me.selectedField.Dispose()
         End If
         If e.KeyValue = 45 Then ''insert
-            copylt()
+            CopyField()
         End If
     End Sub
-    Private Sub Lan5_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteButton.Click
+    Private Sub DeleteButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteButton.Click
         ''删除此控件
         IsModified = True
-        Canvas.ImagePanel.Controls.Remove(Me.lt)
+        Canvas.ImagePanel.Controls.Remove(Me.selectedField)
     End Sub
-    Private Sub bg_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BorderTypeBox.SelectedIndexChanged
+    Private Sub BorderTypeBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BorderTypeBox.SelectedIndexChanged
 
-        If tg Then
+        If updatingBoxes Then
             Exit Sub
         End If
         IsModified = True ''设置文档已修改
-        If lt.BorderWidth = BorderTypeBox.SelectedIndex Then
+        If selectedField.BorderWidth = BorderTypeBox.SelectedIndex Then
             Exit Sub
         End If
-        Me.lt.BorderWidth = BorderTypeBox.SelectedIndex
-        Me.lt.Refresh()
+        Me.selectedField.BorderWidth = BorderTypeBox.SelectedIndex
+        Me.selectedField.Refresh()
 
     End Sub
 
-    Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NameBox.Leave
-        If tg Then
+    Private Sub NameBox_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NameBox.Leave
+        If updatingBoxes Then
             Exit Sub
         End If
         IsModified = True ''设置文档已修改
-        Select Case tms
+        Select Case selectionKind
             Case 0
                 Try
-                    lt.KeyName = NameBox.Text
+                    selectedField.KeyName = NameBox.Text
                 Catch ex As Exception
                     MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "错误")
                 End Try
             Case 1 ''表格
                 Try
-                    Dim a As GridControl.GridCell = bgk.SelectedCell
-                    a.name = NameBox.Text
-                    bgk.SelectedCell = a
+                    Dim cell As GridControl.GridCell = table.SelectedCell
+                    cell.name = NameBox.Text
+                    table.SelectedCell = cell
                 Catch ex As Exception
                 End Try
         End Select
     End Sub
 
-    Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ColumnLinkBox.SelectedIndexChanged
-        If tg Then
+    Private Sub ColumnLinkBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ColumnLinkBox.SelectedIndexChanged
+        If updatingBoxes Then
             Exit Sub
         End If
         IsModified = True ''设置文档已修改
-        Select Case tms
+        Select Case selectionKind
             Case 0
                 Try
                     If ColumnLinkBox.SelectedIndex > -1 Then
-                        lt.ColumnLink = ColumnLinkBox.Items(ColumnLinkBox.SelectedIndex)
-                        lt.Refresh()
+                        selectedField.ColumnLink = ColumnLinkBox.Items(ColumnLinkBox.SelectedIndex)
+                        selectedField.Refresh()
                     End If
                 Catch ex As Exception
                     MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "错误")
                 End Try
             Case 1 ''表格
                 Try
-                    Dim a As GridControl.GridCell = bgk.SelectedCell
-                    a.ColumnLink = ColumnLinkBox.Items(ColumnLinkBox.SelectedIndex)
-                    If bgk.SelectedGroup = 1 Then
-                        a.RowLink = "表格行填充 在表格内容中行数递增填充"
+                    Dim cell As GridControl.GridCell = table.SelectedCell
+                    cell.ColumnLink = ColumnLinkBox.Items(ColumnLinkBox.SelectedIndex)
+                    If table.SelectedGroup = 1 Then
+                        cell.RowLink = "表格行填充 在表格内容中行数递增填充"
                     End If
-                    bgk.SelectedCell = a
+                    table.SelectedCell = cell
                 Catch ex As Exception
                 End Try
         End Select
     End Sub
-    Private Sub ComboBox1_SelectedIndexChanged_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RowLinkBox.SelectedIndexChanged
-        If tg Then Exit Sub
-        Select Case tms
+    Private Sub RowLinkBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RowLinkBox.SelectedIndexChanged
+        If updatingBoxes Then Exit Sub
+        Select Case selectionKind
             Case 0
                 If RowLinkBox.Enabled Then
-                    lt.RowLink = RowLinkBox.Items(RowLinkBox.SelectedIndex)
+                    selectedField.RowLink = RowLinkBox.Items(RowLinkBox.SelectedIndex)
                 Else
-                    lt.RowLink = ""
+                    selectedField.RowLink = ""
                 End If
             Case 1
                 If RowLinkBox.Enabled Then
-                    Dim a As GridControl.GridCell = bgk.SelectedCell
-                    a.RowLink = RowLinkBox.Items(RowLinkBox.SelectedIndex)
-                    bgk.SelectedCell = a
+                    Dim cell As GridControl.GridCell = table.SelectedCell
+                    cell.RowLink = RowLinkBox.Items(RowLinkBox.SelectedIndex)
+                    table.SelectedCell = cell
                 Else
-                    Dim a As GridControl.GridCell = bgk.SelectedCell
-                    a.RowLink = ""
-                    bgk.SelectedCell = a
+                    Dim cell As GridControl.GridCell = table.SelectedCell
+                    cell.RowLink = ""
+                    table.SelectedCell = cell
                 End If
         End Select
     End Sub
 
     ''修改左边界
-    Private Sub Lt2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LeftBox.TextChanged
+    Private Sub LeftBox_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LeftBox.TextChanged
         IsModified = True ''设置文档已修改
 
         Try
 
-            lt.Left = Val(LeftBox.Text) * PixelsPerMmX * 10 * ScaleY
-            lt.Refresh()
+            selectedField.Left = Val(LeftBox.Text) * PixelsPerMmX * 10 * ScaleY
+            selectedField.Refresh()
 
         Catch ex As Exception
             MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "错误")
@@ -504,139 +504,139 @@ Public Class TemplateDesignerForm
     End Sub
 
     ''修改上边界
-    Private Sub Lt5_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TopBox.TextChanged
+    Private Sub TopBox_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TopBox.TextChanged
         IsModified = True ''设置文档已修改
 
         Try
 
-            lt.Top = Val(TopBox.Text) * PixelsPerMmY * 10 * ScaleY
-            lt.Refresh()
+            selectedField.Top = Val(TopBox.Text) * PixelsPerMmY * 10 * ScaleY
+            selectedField.Refresh()
 
         Catch ex As Exception
             MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "错误")
         End Try
     End Sub
     ''修改宽度
-    Private Sub Lt3_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WidthBox.TextChanged
+    Private Sub WidthBox_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WidthBox.TextChanged
         IsModified = True ''设置文档已修改
 
         Try
 
-            lt.Width = Val(WidthBox.Text) * PixelsPerMmX * 10 * ScaleY
-            lt.Refresh()
+            selectedField.Width = Val(WidthBox.Text) * PixelsPerMmX * 10 * ScaleY
+            selectedField.Refresh()
 
         Catch ex As Exception
             MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "错误")
         End Try
     End Sub
     ''修改高度
-    Private Sub Lt4_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HeightBox.TextChanged
+    Private Sub HeightBox_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HeightBox.TextChanged
         IsModified = True ''设置文档已修改
 
         Try
 
-            lt.Height = Val(HeightBox.Text) * PixelsPerMmY * 10 * ScaleY
-            lt.Refresh()
+            selectedField.Height = Val(HeightBox.Text) * PixelsPerMmY * 10 * ScaleY
+            selectedField.Refresh()
 
         Catch ex As Exception
             MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "错误")
         End Try
     End Sub
 
-    Private Sub Lan1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AlignButton.Click
-        Select Case tms
+    Private Sub AlignButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AlignButton.Click
+        Select Case selectionKind
             Case 0
-                Dim nf As New AlignmentForm
-                Dim d1 As StringFormat = lt.TextFormat
-                nf.TextFormat = d1
-                nf.ShowDialog()
-                If nf.Text = "ok" Then
+                Dim dialog As New AlignmentForm
+                Dim format As StringFormat = selectedField.TextFormat
+                dialog.TextFormat = format
+                dialog.ShowDialog()
+                If dialog.Text = "ok" Then
                     IsModified = True ''设置文档已修改
-                    d1 = nf.TextFormat
-                    lt.TextFormat = d1
+                    format = dialog.TextFormat
+                    selectedField.TextFormat = format
                 End If
             Case 1
-                Dim nf As New AlignmentForm
-                Dim d1 As StringFormat = bgk.SelectedCell.TextFormat
-                nf.TextFormat = d1
-                nf.ShowDialog()
-                If nf.Text = "ok" Then
-                    d1 = nf.TextFormat
-                    Dim a As GridControl.GridCell = bgk.SelectedCell
-                    a.TextFormat = d1
-                    bgk.SelectedCell = a
+                Dim dialog As New AlignmentForm
+                Dim format As StringFormat = table.SelectedCell.TextFormat
+                dialog.TextFormat = format
+                dialog.ShowDialog()
+                If dialog.Text = "ok" Then
+                    format = dialog.TextFormat
+                    Dim cell As GridControl.GridCell = table.SelectedCell
+                    cell.TextFormat = format
+                    table.SelectedCell = cell
                 End If
         End Select
 
     End Sub
 
-    Private Sub Lan4_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FontColorButton.Click
-        Select Case tms
+    Private Sub FontColorButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FontColorButton.Click
+        Select Case selectionKind
             Case 0
-                Dim nf As New FontDialog
-                nf.ShowColor = True
-                Dim r1 As Rectangle = lt.Bounds
+                Dim dialog As New FontDialog
+                dialog.ShowColor = True
+                Dim bounds As Rectangle = selectedField.Bounds
 
-                nf.Font = New Font(lt.Font.FontFamily, lt.Font.Size / ScaleY, lt.Font.Style)
-                nf.Color = lt.ForeColor
-                Dim p1 As Point = lt.Location
-                Dim s1 As Size = lt.Size
-                If nf.ShowDialog() = DialogResult.OK Then
+                dialog.Font = New Font(selectedField.Font.FontFamily, selectedField.Font.Size / ScaleY, selectedField.Font.Style)
+                dialog.Color = selectedField.ForeColor
+                Dim location As Point = selectedField.Location
+                Dim size As Size = selectedField.Size
+                If dialog.ShowDialog() = DialogResult.OK Then
                     IsModified = True ''设置文档已修改
 
-                    lt.Font = New Font(nf.Font.FontFamily, nf.Font.Size * ScaleY, nf.Font.Style)
-                    lt.ForeColor = nf.Color
-                    lt.Location = p1
-                    lt.Size = s1
-                    lt.Bounds = r1
+                    selectedField.Font = New Font(dialog.Font.FontFamily, dialog.Font.Size * ScaleY, dialog.Font.Style)
+                    selectedField.ForeColor = dialog.Color
+                    selectedField.Location = location
+                    selectedField.Size = size
+                    selectedField.Bounds = bounds
 
                 End If
             Case 1
-                Dim nf As New FontDialog
-                nf.ShowColor = True
-                nf.Font = New Font(bgk.SelectedCell.font.FontFamily, bgk.SelectedCell.font.Size / ScaleY, bgk.SelectedCell.font.Style)
-                nf.Color = bgk.SelectedCell.forecolor
-                Dim p1 As Point = lt.Location
-                Dim s1 As Size = lt.Size
-                If nf.ShowDialog() = DialogResult.OK Then
-                    Dim a As GridControl.GridCell = bgk.SelectedCell
-                    a.font = New Font(nf.Font.FontFamily, nf.Font.Size * ScaleY, nf.Font.Style)
-                    a.forecolor = nf.Color
-                    bgk.SelectedCell = a
+                Dim dialog As New FontDialog
+                dialog.ShowColor = True
+                dialog.Font = New Font(table.SelectedCell.font.FontFamily, table.SelectedCell.font.Size / ScaleY, table.SelectedCell.font.Style)
+                dialog.Color = table.SelectedCell.forecolor
+                Dim location As Point = selectedField.Location
+                Dim size As Size = selectedField.Size
+                If dialog.ShowDialog() = DialogResult.OK Then
+                    Dim cell As GridControl.GridCell = table.SelectedCell
+                    cell.font = New Font(dialog.Font.FontFamily, dialog.Font.Size * ScaleY, dialog.Font.Style)
+                    cell.forecolor = dialog.Color
+                    table.SelectedCell = cell
 
                 End If
         End Select
 
     End Sub
 
-    Private Sub Lan2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FormatButton.Click
-        Select Case tms
+    Private Sub FormatButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FormatButton.Click
+        Select Case selectionKind
             Case 0
 
-                Dim nf As New Form9
-                nf.ContentKind = lt.ContentKind
-                nf.ContentVariant = lt.ContentVariant
-                nf.Digits = lt.Digits
-                nf.ShowDialog()
-                If nf.Text = "ok" Then
+                Dim dialog As New Form9
+                dialog.ContentKind = selectedField.ContentKind
+                dialog.ContentVariant = selectedField.ContentVariant
+                dialog.Digits = selectedField.Digits
+                dialog.ShowDialog()
+                If dialog.Text = "ok" Then
                     IsModified = True ''设置文档已修改
 
-                    lt.ContentKind = nf.ContentKind
-                    lt.ContentVariant = nf.ContentVariant
-                    lt.Digits = nf.Digits
+                    selectedField.ContentKind = dialog.ContentKind
+                    selectedField.ContentVariant = dialog.ContentVariant
+                    selectedField.Digits = dialog.Digits
                 End If
             Case 1
-                Dim nf As New Form9
-                nf.ContentKind = bgk.SelectedCell.ContentKind
-                nf.ContentVariant = bgk.SelectedCell.ContentVariant
-                nf.Digits = bgk.SelectedCell.Digits
-                nf.ShowDialog()
-                If nf.Text = "ok" Then
-                    Dim a As GridControl.GridCell = bgk.SelectedCell
-                    a.ContentKind = nf.ContentKind
-                    a.ContentVariant = nf.ContentVariant
-                    a.Digits = nf.Digits
-                    bgk.SelectedCell = a
+                Dim dialog As New Form9
+                dialog.ContentKind = table.SelectedCell.ContentKind
+                dialog.ContentVariant = table.SelectedCell.ContentVariant
+                dialog.Digits = table.SelectedCell.Digits
+                dialog.ShowDialog()
+                If dialog.Text = "ok" Then
+                    Dim cell As GridControl.GridCell = table.SelectedCell
+                    cell.ContentKind = dialog.ContentKind
+                    cell.ContentVariant = dialog.ContentVariant
+                    cell.Digits = dialog.Digits
+                    table.SelectedCell = cell
                 End If
         End Select
 
@@ -644,57 +644,57 @@ Public Class TemplateDesignerForm
 
     ''票据设置
     Private Sub ToolStripButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton2.Click
-        Dim nf As New Form1
+        Dim dialog As New Form1
 
-        nf.SavedWidth = Canvas.PageWidth
-        nf.SavedHeight = Canvas.PageHeight
-        nf.SavedTicketsPerSet = Canvas.TicketsPerSet
-        nf.SavedPrintHeader = Canvas.PrintHeader
-        nf.SavedHorizontalStack = Canvas.HorizontalStack
-        nf.BackgroundFileName = Canvas.DataFileName
-        nf.DefaultFontLabel.Font = Canvas.TextFont
-        nf.DefaultFontLabel.ForeColor = Canvas.TextColor
-        nf.SavedTemplateName = Canvas.NewTemplateName
-        nf.ShowDialog()
-        If nf.Text = "ok" Then
+        dialog.SavedWidth = Canvas.PageWidth
+        dialog.SavedHeight = Canvas.PageHeight
+        dialog.SavedTicketsPerSet = Canvas.TicketsPerSet
+        dialog.SavedPrintHeader = Canvas.PrintHeader
+        dialog.SavedHorizontalStack = Canvas.HorizontalStack
+        dialog.BackgroundFileName = Canvas.DataFileName
+        dialog.DefaultFontLabel.Font = Canvas.TextFont
+        dialog.DefaultFontLabel.ForeColor = Canvas.TextColor
+        dialog.SavedTemplateName = Canvas.NewTemplateName
+        dialog.ShowDialog()
+        If dialog.Text = "ok" Then
 
 
-            If nf.HasBackgroundFile Then
-                Canvas.ShowBitmap = nf.HasBackgroundFile
-                Canvas.Picture = nf.BackgroundImage
+            If dialog.HasBackgroundFile Then
+                Canvas.ShowBitmap = dialog.HasBackgroundFile
+                Canvas.Picture = dialog.BackgroundImage
 
             End If
-            Canvas.PageWidth = nf.SavedWidth
-            Canvas.PageHeight = nf.SavedHeight
-            Canvas.TicketsPerSet = nf.SavedTicketsPerSet
-            Canvas.PrintHeader = nf.SavedPrintHeader
-            Canvas.HorizontalStack = nf.SavedHorizontalStack
-            If nf.BackgroundFileName <> "" Then
+            Canvas.PageWidth = dialog.SavedWidth
+            Canvas.PageHeight = dialog.SavedHeight
+            Canvas.TicketsPerSet = dialog.SavedTicketsPerSet
+            Canvas.PrintHeader = dialog.SavedPrintHeader
+            Canvas.HorizontalStack = dialog.SavedHorizontalStack
+            If dialog.BackgroundFileName <> "" Then
                 Canvas.BitmapChanged = True
             End If
-            Canvas.TextFont = nf.DefaultFontLabel.Font
-            Canvas.TextColor = nf.DefaultFontLabel.ForeColor
-            Canvas.NewTemplateName = nf.SavedTemplateName
+            Canvas.TextFont = dialog.DefaultFontLabel.Font
+            Canvas.TextColor = dialog.DefaultFontLabel.ForeColor
+            Canvas.NewTemplateName = dialog.SavedTemplateName
             Canvas.Refresh()
             Canvas.ImagePanel.Refresh()
-            Me.Text = adt + Canvas.NewTemplateName
+            Me.Text = titlePrefix + Canvas.NewTemplateName
         End If
 
     End Sub
     ''保存
     Private Sub ToolStripButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton1.Click
-        sa()
+        Save()
     End Sub
-    Private Sub sa()
+    Private Sub Save()
         Try
             ReceiptData.CreateDataSheetIfMissing() ''如果文档不存在创建文档
-            setbmsa()
-            setbmsb()
-            If bjnew Then ''不是修改
-                ReceiptData.SaveNewReceiptData(Canvas.NewTemplateName, saxml())
-                bjnew = False
+            SaveBackgroundPicture()
+            SaveLogoPicture()
+            If isNew Then ''不是修改
+                ReceiptData.SaveNewReceiptData(Canvas.NewTemplateName, ToXml())
+                isNew = False
             Else
-                ReceiptData.SaveReceiptData(Canvas.NewTemplateName, Canvas.TemplateName, saxml())
+                ReceiptData.SaveReceiptData(Canvas.NewTemplateName, Canvas.TemplateName, ToXml())
             End If
             Canvas.TemplateName = Canvas.NewTemplateName ''以前时的名称
         Catch ex As Exception
@@ -704,14 +704,14 @@ Public Class TemplateDesignerForm
 
         prmenu.BuildTemplateMenu()
     End Sub
-    Private Sub setbmsa()
+    Private Sub SaveBackgroundPicture()
         Try
             If Canvas.BitmapChanged Then
                 ''保存图片 保存到指定的单元中
-                Dim sht1 As excel.Worksheet = ReceiptData.app.Worksheets("#$小菜鸟票据打印数据<请不要修改和删除它>#$")
-                sht1.Unprotect("SHEET_PASSWORD_PLACEHOLDER")
+                Dim sheet As excel.Worksheet = ReceiptData.app.Worksheets("#$小菜鸟票据打印数据<请不要修改和删除它>#$")
+                sheet.Unprotect("SHEET_PASSWORD_PLACEHOLDER")
                 If Canvas.DataFileName <> "" Then ''存在原图片
-                    For Each s As excel.Shape In sht1.Shapes
+                    For Each s As excel.Shape In sheet.Shapes
                         If s.Name = Canvas.DataFileName Then
                             s.Delete()
                             Exit For
@@ -719,82 +719,82 @@ Public Class TemplateDesignerForm
                     Next
                 End If
 
-                Dim bj As String = rfn()
-                Canvas.DataFileName = bj
-                Canvas.Picture.Save(bj)
-                Dim wi As Single = Canvas.Picture.Width
-                Dim hi As Single = Canvas.Picture.Height
-                Dim shp1 As excel.Shape = sht1.Shapes.AddPicture(bj, Microsoft.Office.Core.MsoTriState.msoTrue, Microsoft.Office.Core.MsoTriState.msoTrue, 100, 5800, wi, hi)
-                shp1.Name = bj
-                sht1.Protect("SHEET_PASSWORD_PLACEHOLDER")
-                IO.File.Delete(bj)
+                Dim fileName As String = NewPictureFileName()
+                Canvas.DataFileName = fileName
+                Canvas.Picture.Save(fileName)
+                Dim width As Single = Canvas.Picture.Width
+                Dim height As Single = Canvas.Picture.Height
+                Dim shape As excel.Shape = sheet.Shapes.AddPicture(fileName, Microsoft.Office.Core.MsoTriState.msoTrue, Microsoft.Office.Core.MsoTriState.msoTrue, 100, 5800, width, height)
+                shape.Name = fileName
+                sheet.Protect("SHEET_PASSWORD_PLACEHOLDER")
+                IO.File.Delete(fileName)
                 Canvas.BitmapChanged = False ''是新图片
             End If
         Catch ex As Exception
             MsgBox("错误：保存票据底图时出现错误。" + vbCrLf + "详情：" + ex.ToString + vbCrLf + "错误号：0X80002", MsgBoxStyle.Critical, "小菜鸟票据软件")
         End Try
     End Sub
-    Private Sub setbmsb()
+    Private Sub SaveLogoPicture()
         Try
-            Dim sht1 As excel.Worksheet = ReceiptData.app.Worksheets("#$小菜鸟票据打印数据<请不要修改和删除它>#$")
-            sht1.Unprotect("SHEET_PASSWORD_PLACEHOLDER")
-            If Lgk.DataFileName <> "" Then ''存在原图片
-                For Each s As excel.Shape In sht1.Shapes
-                    If s.Name = Lgk.DataFileName Then
+            Dim sheet As excel.Worksheet = ReceiptData.app.Worksheets("#$小菜鸟票据打印数据<请不要修改和删除它>#$")
+            sheet.Unprotect("SHEET_PASSWORD_PLACEHOLDER")
+            If logo.DataFileName <> "" Then ''存在原图片
+                For Each s As excel.Shape In sheet.Shapes
+                    If s.Name = logo.DataFileName Then
                         s.Delete()
                         Exit For
                     End If
                 Next
             End If
-            If Not Lgk.BackgroundImage Is Nothing Then
-                Dim bj As String = rfn()
-                Lgk.DataFileName = bj
-                Lgk.BackgroundImage.Save(bj)
-                Dim wi As Single = Lgk.Width
-                Dim hi As Single = Lgk.Height
-                Dim shp1 As excel.Shape = sht1.Shapes.AddPicture(bj, Microsoft.Office.Core.MsoTriState.msoTrue, Microsoft.Office.Core.MsoTriState.msoTrue, 100, 6800, wi, hi)
-                shp1.Name = bj
-                IO.File.Delete(bj)
+            If Not logo.BackgroundImage Is Nothing Then
+                Dim fileName As String = NewPictureFileName()
+                logo.DataFileName = fileName
+                logo.BackgroundImage.Save(fileName)
+                Dim width As Single = logo.Width
+                Dim height As Single = logo.Height
+                Dim shape As excel.Shape = sheet.Shapes.AddPicture(fileName, Microsoft.Office.Core.MsoTriState.msoTrue, Microsoft.Office.Core.MsoTriState.msoTrue, 100, 6800, width, height)
+                shape.Name = fileName
+                IO.File.Delete(fileName)
             End If
-            sht1.Protect("SHEET_PASSWORD_PLACEHOLDER")
+            sheet.Protect("SHEET_PASSWORD_PLACEHOLDER")
 
         Catch ex As Exception
             MsgBox("错误：保存票据LOGO时出现错误。" + vbCrLf + "详情：" + ex.ToString + vbCrLf + "错误号：0X80003", MsgBoxStyle.Critical, "小菜鸟票据软件")
         End Try
     End Sub
-    Private Function rfn() As String
-        Dim bj As String = IO.Path.GetTempFileName()
-        IO.File.Delete(bj)
+    Private Function NewPictureFileName() As String
+        Dim fileName As String = IO.Path.GetTempFileName()
+        IO.File.Delete(fileName)
 
-        bj = Mid(bj, 1, bj.Length - 4)
-        bj = bj + DateTime.Now.ToBinary.ToString + Rnd(1000).ToString + ".jpg"
-        Return bj
+        fileName = Mid(fileName, 1, fileName.Length - 4)
+        fileName = fileName + DateTime.Now.ToBinary.ToString + Rnd(1000).ToString + ".jpg"
+        Return fileName
     End Function
     ''保存模板的XML格式
-    Private Function saxml() As String
-        Dim sh As String
+    Private Function ToXml() As String
+        Dim xml As String
         Try
-            sh = "<pbzpr></pbzpr>"
+            xml = "<pbzpr></pbzpr>"
             Dim xmlDoc As New XmlDocument
-            Dim xmlnode As XmlNode
+            Dim root As XmlNode
             Dim elem As XmlElement
-            xmlDoc.Load(New StringReader(sh))
-            xmlnode = xmlDoc.SelectSingleNode("pbzpr") ' 定位票据根目录 pbzpr
+            xmlDoc.Load(New StringReader(xml))
+            root = xmlDoc.SelectSingleNode("pbzpr") ' 定位票据根目录 pbzpr
 
             elem = xmlDoc.CreateElement("bh") ''保存版本号等
             elem.SetAttribute("var", "2.0版") ''版本
             elem.SetAttribute("dh", "http://www.template-site.example") ''网址
-            xmlnode.AppendChild(elem)
+            root.AppendChild(elem)
 
             elem = xmlDoc.CreateElement("bj") ''保存背景信息
             elem.SetAttribute("bnm", Canvas.NewTemplateName) '背景名 
             elem.SetAttribute("ww", Canvas.PageWidth.ToString) '背景宽
             elem.SetAttribute("hh", Canvas.PageHeight.ToString) '背景高
             elem.SetAttribute("fs", BoolToFlag(Canvas.TicketsPerSet)) '是否分栏
-            Dim node0 As XmlElement
-            Dim ncvt As New FontConverter
-            Dim snctr As String = ncvt.ConvertToString(Canvas.TextFont) '字体
-            elem.SetAttribute("fnt", snctr)
+            Dim item As XmlElement
+            Dim converter As New FontConverter
+            Dim fontText As String = converter.ConvertToString(Canvas.TextFont) '字体
+            elem.SetAttribute("fnt", fontText)
 
 
             elem.SetAttribute("fntc", Canvas.TextColor.ToArgb.ToString)
@@ -809,45 +809,45 @@ Public Class TemplateDesignerForm
             Else
                 elem.SetAttribute("bm", "") ''背景工作表中的图片名称
             End If
-            'Lgk 保存LOGO信息
-            elem.SetAttribute("lodt", BoolToFlag(Lgk.Visible)) '是否显示LOGO
-            elem.SetAttribute("lotop", Lgk.Top * MmPerPixelX / Module1.ScaleY.ToString) ''logo的顶部
-            elem.SetAttribute("loleft", Lgk.Left * MmPerPixelX / Module1.ScaleY.ToString)
-            elem.SetAttribute("lowidth", Lgk.Width * MmPerPixelX / Module1.ScaleY.ToString)
-            elem.SetAttribute("loheight", Lgk.Height * MmPerPixelX / Module1.ScaleY.ToString)
-            elem.SetAttribute("lobm", Lgk.DataFileName) ''logo在工作表中的图片名称
-            xmlnode.AppendChild(elem)
+            'logo 保存LOGO信息
+            elem.SetAttribute("lodt", BoolToFlag(logo.Visible)) '是否显示LOGO
+            elem.SetAttribute("lotop", logo.Top * MmPerPixelX / Module1.ScaleY.ToString) ''logo的顶部
+            elem.SetAttribute("loleft", logo.Left * MmPerPixelX / Module1.ScaleY.ToString)
+            elem.SetAttribute("lowidth", logo.Width * MmPerPixelX / Module1.ScaleY.ToString)
+            elem.SetAttribute("loheight", logo.Height * MmPerPixelX / Module1.ScaleY.ToString)
+            elem.SetAttribute("lobm", logo.DataFileName) ''logo在工作表中的图片名称
+            root.AppendChild(elem)
 
 
             elem = xmlDoc.CreateElement("kjs") ''保存所有控件信息
 
-            For kz As Short = 0 To Canvas.ImagePanel.Controls.Count - 1
+            For index As Short = 0 To Canvas.ImagePanel.Controls.Count - 1
                 Try
-                    Dim lt0 As ResizableControl = Canvas.ImagePanel.Controls(kz)
-                    If lt0.Name <> "" Then
-                        node0 = xmlDoc.CreateElement("kj")
-                        node0.SetAttribute("name", lt0.Name)
-                        node0.SetAttribute("bg", lt0.BorderWidth.ToString)
-                        node0.SetAttribute("txt", lt0.DisplayText)
-                        node0.SetAttribute("ms", lt0.Mode.ToString)
-                        node0.SetAttribute("nm", lt0.KeyName)
-                        node0.SetAttribute("gnm", lt0.ColumnLink)
-                        node0.SetAttribute("ghs", lt0.RowLink.ToString)
-                        node0.SetAttribute("df", StringFormatToCode(lt0.TextFormat))
-                        node0.SetAttribute("ls", lt0.ContentKind.ToString)
-                        node0.SetAttribute("xs", lt0.Digits.ToString)
-                        node0.SetAttribute("lsa", lt0.ContentVariant.ToString)
-                        node0.SetAttribute("top", lt0.Top * MmPerPixelX / Module1.ScaleY.ToString) ''顶部
-                        node0.SetAttribute("left", lt0.Left * MmPerPixelX / Module1.ScaleY.ToString) ''左部
-                        node0.SetAttribute("width", lt0.Width * MmPerPixelX / Module1.ScaleY.ToString) ''宽度
-                        node0.SetAttribute("height", lt0.Height * MmPerPixelX / Module1.ScaleY.ToString) '高度
-                        ncvt = New FontConverter
-                        Dim nf As New Font(lt0.Font.FontFamily, lt0.Font.Size / Module1.ScaleY, lt0.Font.Style)
-                        snctr = ncvt.ConvertToString(nf) '字体
+                    Dim field As ResizableControl = Canvas.ImagePanel.Controls(index)
+                    If field.Name <> "" Then
+                        item = xmlDoc.CreateElement("kj")
+                        item.SetAttribute("name", field.Name)
+                        item.SetAttribute("bg", field.BorderWidth.ToString)
+                        item.SetAttribute("txt", field.DisplayText)
+                        item.SetAttribute("ms", field.Mode.ToString)
+                        item.SetAttribute("nm", field.KeyName)
+                        item.SetAttribute("gnm", field.ColumnLink)
+                        item.SetAttribute("ghs", field.RowLink.ToString)
+                        item.SetAttribute("df", StringFormatToCode(field.TextFormat))
+                        item.SetAttribute("ls", field.ContentKind.ToString)
+                        item.SetAttribute("xs", field.Digits.ToString)
+                        item.SetAttribute("lsa", field.ContentVariant.ToString)
+                        item.SetAttribute("top", field.Top * MmPerPixelX / Module1.ScaleY.ToString) ''顶部
+                        item.SetAttribute("left", field.Left * MmPerPixelX / Module1.ScaleY.ToString) ''左部
+                        item.SetAttribute("width", field.Width * MmPerPixelX / Module1.ScaleY.ToString) ''宽度
+                        item.SetAttribute("height", field.Height * MmPerPixelX / Module1.ScaleY.ToString) '高度
+                        converter = New FontConverter
+                        Dim scaledFont As New Font(field.Font.FontFamily, field.Font.Size / Module1.ScaleY, field.Font.Style)
+                        fontText = converter.ConvertToString(scaledFont) '字体
 
-                        node0.SetAttribute("font", snctr)
-                        node0.SetAttribute("color", lt0.ForeColor.ToArgb.ToString)
-                        elem.AppendChild(node0)
+                        item.SetAttribute("font", fontText)
+                        item.SetAttribute("color", field.ForeColor.ToArgb.ToString)
+                        elem.AppendChild(item)
 
                     End If
                 Catch ex As Exception
@@ -856,193 +856,193 @@ Public Class TemplateDesignerForm
 
             Next
 
-            xmlnode.AppendChild(elem) ''将子部分与实体合到一块
+            root.AppendChild(elem) ''将子部分与实体合到一块
             elem = xmlDoc.CreateElement("tab") '保存表格信息
-            elem.SetAttribute("tf", BoolToFlag(bgk.Visible))
-            elem.SetAttribute("bg", bgk.BorderKind.ToString)
-            elem.SetAttribute("bgi", bgk.LineStyle.ToString)
-            elem.SetAttribute("zl", bgk.ColumnCount.ToString) ''总列数
-            elem.SetAttribute("zh", bgk.RowCount.ToString) ''总行数
-            elem.SetAttribute("tsl", BoolToFlag(bgk.HasTitleRow)) '选择列
-            elem.SetAttribute("slh", bgk.TitleRowHeight * MmPerPixelX / Module1.ScaleY.ToString) ''选择列的宽 
-            elem.SetAttribute("tsj1", BoolToFlag(bgk.HasSubRow1)) '是否分页拆分
+            elem.SetAttribute("tf", BoolToFlag(table.Visible))
+            elem.SetAttribute("bg", table.BorderKind.ToString)
+            elem.SetAttribute("bgi", table.LineStyle.ToString)
+            elem.SetAttribute("zl", table.ColumnCount.ToString) ''总列数
+            elem.SetAttribute("zh", table.RowCount.ToString) ''总行数
+            elem.SetAttribute("tsl", BoolToFlag(table.HasTitleRow)) '选择列
+            elem.SetAttribute("slh", table.TitleRowHeight * MmPerPixelX / Module1.ScaleY.ToString) ''选择列的宽 
+            elem.SetAttribute("tsj1", BoolToFlag(table.HasSubRow1)) '是否分页拆分
 
-            elem.SetAttribute("sth1", bgk.SubRow1Height * MmPerPixelX / Module1.ScaleY.ToString) ''单页的顶部高度
-            elem.SetAttribute("sths1", bgk.SubRow1Columns.ToString) ''单页的顶部行数
-            elem.SetAttribute("tsj2", BoolToFlag(bgk.HasSubRow2)) ''是否第二页继续
-            elem.SetAttribute("sth2", bgk.SubRow2Height * MmPerPixelX / Module1.ScaleY.ToString) ''单页的顶部高度
-            elem.SetAttribute("sths2", bgk.SubRow2Columns.ToString) ''单页的顶部行数
+            elem.SetAttribute("sth1", table.SubRow1Height * MmPerPixelX / Module1.ScaleY.ToString) ''单页的顶部高度
+            elem.SetAttribute("sths1", table.SubRow1Columns.ToString) ''单页的顶部行数
+            elem.SetAttribute("tsj2", BoolToFlag(table.HasSubRow2)) ''是否第二页继续
+            elem.SetAttribute("sth2", table.SubRow2Height * MmPerPixelX / Module1.ScaleY.ToString) ''单页的顶部高度
+            elem.SetAttribute("sths2", table.SubRow2Columns.ToString) ''单页的顶部行数
             '保存表格的位置等信息
-            elem.SetAttribute("top", bgk.Top * MmPerPixelX / Module1.ScaleY.ToString) ''顶部
-            elem.SetAttribute("left", bgk.Left * MmPerPixelX / Module1.ScaleY.ToString) ''左部
-            elem.SetAttribute("width", bgk.Width * MmPerPixelX / Module1.ScaleY.ToString) ''宽度
-            elem.SetAttribute("height", bgk.Height * MmPerPixelX / Module1.ScaleY.ToString) '高度
+            elem.SetAttribute("top", table.Top * MmPerPixelX / Module1.ScaleY.ToString) ''顶部
+            elem.SetAttribute("left", table.Left * MmPerPixelX / Module1.ScaleY.ToString) ''左部
+            elem.SetAttribute("width", table.Width * MmPerPixelX / Module1.ScaleY.ToString) ''宽度
+            elem.SetAttribute("height", table.Height * MmPerPixelX / Module1.ScaleY.ToString) '高度
 
 
-            xmlnode.AppendChild(elem)
+            root.AppendChild(elem)
 
             elem = xmlDoc.CreateElement("bq") ''标签部分
-            For Each dz1 As GridControl.GridCell In bgk.TitleCells
-                node0 = xmlDoc.CreateElement("dz")
-                node0.SetAttribute("name", rst(dz1.name))
-                node0.SetAttribute("txt", rst(dz1.txt))
-                node0.SetAttribute("nm", rst(dz1.KeyName))
-                node0.SetAttribute("gnm", rst(dz1.ColumnLink))
-                node0.SetAttribute("gh", rst(dz1.BoundIndex))
-                node0.SetAttribute("ghs", rst(dz1.RowLink))
-                If dz1.TextFormat Is Nothing Then
-                    dz1.TextFormat = mdf
+            For Each cell As GridControl.GridCell In table.TitleCells
+                item = xmlDoc.CreateElement("dz")
+                item.SetAttribute("name", OrEmpty(cell.name))
+                item.SetAttribute("txt", OrEmpty(cell.txt))
+                item.SetAttribute("nm", OrEmpty(cell.KeyName))
+                item.SetAttribute("gnm", OrEmpty(cell.ColumnLink))
+                item.SetAttribute("gh", OrEmpty(cell.BoundIndex))
+                item.SetAttribute("ghs", OrEmpty(cell.RowLink))
+                If cell.TextFormat Is Nothing Then
+                    cell.TextFormat = defaultFormat
                 End If
-                node0.SetAttribute("df", StringFormatToCode(dz1.TextFormat))
-                node0.SetAttribute("ls", dz1.ContentKind.ToString)
-                node0.SetAttribute("xs", dz1.Digits.ToString)
-                node0.SetAttribute("lsa", dz1.ContentVariant.ToString)
-                node0.SetAttribute("ww", dz1.Width * MmPerPixelX / Module1.ScaleY.ToString)
-                If Not dz1.font Is Nothing Then
-                    ncvt = New FontConverter
-                    Dim nf As New Font(dz1.font.FontFamily, dz1.font.Size / Module1.ScaleY, dz1.font.Style)
-                    snctr = ncvt.ConvertToString(nf) '字体
-                    node0.SetAttribute("font", snctr)
+                item.SetAttribute("df", StringFormatToCode(cell.TextFormat))
+                item.SetAttribute("ls", cell.ContentKind.ToString)
+                item.SetAttribute("xs", cell.Digits.ToString)
+                item.SetAttribute("lsa", cell.ContentVariant.ToString)
+                item.SetAttribute("ww", cell.Width * MmPerPixelX / Module1.ScaleY.ToString)
+                If Not cell.font Is Nothing Then
+                    converter = New FontConverter
+                    Dim scaledFont As New Font(cell.font.FontFamily, cell.font.Size / Module1.ScaleY, cell.font.Style)
+                    fontText = converter.ConvertToString(scaledFont) '字体
+                    item.SetAttribute("font", fontText)
                 End If
 
-                node0.SetAttribute("color", dz1.forecolor.ToArgb.ToString)
-                elem.AppendChild(node0)
+                item.SetAttribute("color", cell.forecolor.ToArgb.ToString)
+                elem.AppendChild(item)
             Next
-            xmlnode.AppendChild(elem)
+            root.AppendChild(elem)
             elem = xmlDoc.CreateElement("cl") ''表头部分
-            For Each dz1 As GridControl.GridCell In bgk.ContentCells
-                node0 = xmlDoc.CreateElement("dz")
-                node0.SetAttribute("name", rst(dz1.name))
-                node0.SetAttribute("txt", rst(dz1.txt))
-                node0.SetAttribute("nm", rst(dz1.KeyName))
-                node0.SetAttribute("gnm", rst(dz1.ColumnLink))
-                node0.SetAttribute("gh", rst(dz1.BoundIndex))
-                node0.SetAttribute("ghs", rst(dz1.RowLink))
-                If dz1.TextFormat Is Nothing Then
-                    dz1.TextFormat = mdf
+            For Each cell As GridControl.GridCell In table.ContentCells
+                item = xmlDoc.CreateElement("dz")
+                item.SetAttribute("name", OrEmpty(cell.name))
+                item.SetAttribute("txt", OrEmpty(cell.txt))
+                item.SetAttribute("nm", OrEmpty(cell.KeyName))
+                item.SetAttribute("gnm", OrEmpty(cell.ColumnLink))
+                item.SetAttribute("gh", OrEmpty(cell.BoundIndex))
+                item.SetAttribute("ghs", OrEmpty(cell.RowLink))
+                If cell.TextFormat Is Nothing Then
+                    cell.TextFormat = defaultFormat
                 End If
-                node0.SetAttribute("df", StringFormatToCode(dz1.TextFormat))
-                node0.SetAttribute("ls", dz1.ContentKind.ToString)
-                node0.SetAttribute("xs", dz1.Digits.ToString)
-                node0.SetAttribute("lsa", dz1.ContentVariant.ToString)
-                node0.SetAttribute("ww", dz1.Width * MmPerPixelX / Module1.ScaleY.ToString)
-                If dz1.font Is Nothing Then
-                    dz1.font = mfont
+                item.SetAttribute("df", StringFormatToCode(cell.TextFormat))
+                item.SetAttribute("ls", cell.ContentKind.ToString)
+                item.SetAttribute("xs", cell.Digits.ToString)
+                item.SetAttribute("lsa", cell.ContentVariant.ToString)
+                item.SetAttribute("ww", cell.Width * MmPerPixelX / Module1.ScaleY.ToString)
+                If cell.font Is Nothing Then
+                    cell.font = defaultFont
                 End If
-                ncvt = New FontConverter
-                Dim nf As New Font(dz1.font.FontFamily, dz1.font.Size / Module1.ScaleY, dz1.font.Style)
-                snctr = ncvt.ConvertToString(nf) '字体
-                node0.SetAttribute("font", snctr)
-                node0.SetAttribute("color", dz1.forecolor.ToArgb.ToString)
-                elem.AppendChild(node0)
+                converter = New FontConverter
+                Dim scaledFont As New Font(cell.font.FontFamily, cell.font.Size / Module1.ScaleY, cell.font.Style)
+                fontText = converter.ConvertToString(scaledFont) '字体
+                item.SetAttribute("font", fontText)
+                item.SetAttribute("color", cell.forecolor.ToArgb.ToString)
+                elem.AppendChild(item)
             Next
-            xmlnode.AppendChild(elem)
+            root.AppendChild(elem)
 
             elem = xmlDoc.CreateElement("sj1") ''数据部分
-            For Each dz1 As GridControl.GridCell In bgk.SubRow1Cells
-                node0 = xmlDoc.CreateElement("dz")
-                node0.SetAttribute("name", rst(dz1.name))
-                node0.SetAttribute("txt", rst(dz1.txt))
-                node0.SetAttribute("nm", rst(dz1.KeyName))
-                node0.SetAttribute("gnm", rst(dz1.ColumnLink))
-                node0.SetAttribute("gh", rst(dz1.BoundIndex))
-                node0.SetAttribute("ghs", rst(dz1.RowLink))
-                If dz1.TextFormat Is Nothing Then
-                    dz1.TextFormat = mdf
+            For Each cell As GridControl.GridCell In table.SubRow1Cells
+                item = xmlDoc.CreateElement("dz")
+                item.SetAttribute("name", OrEmpty(cell.name))
+                item.SetAttribute("txt", OrEmpty(cell.txt))
+                item.SetAttribute("nm", OrEmpty(cell.KeyName))
+                item.SetAttribute("gnm", OrEmpty(cell.ColumnLink))
+                item.SetAttribute("gh", OrEmpty(cell.BoundIndex))
+                item.SetAttribute("ghs", OrEmpty(cell.RowLink))
+                If cell.TextFormat Is Nothing Then
+                    cell.TextFormat = defaultFormat
                 End If
-                node0.SetAttribute("df", StringFormatToCode(dz1.TextFormat))
-                node0.SetAttribute("ls", dz1.ContentKind.ToString)
-                node0.SetAttribute("xs", dz1.Digits.ToString)
-                node0.SetAttribute("lsa", dz1.ContentVariant.ToString)
-                node0.SetAttribute("ww", dz1.Width * MmPerPixelX / Module1.ScaleY.ToString)
-                If dz1.font Is Nothing Then
-                    dz1.font = mfont
+                item.SetAttribute("df", StringFormatToCode(cell.TextFormat))
+                item.SetAttribute("ls", cell.ContentKind.ToString)
+                item.SetAttribute("xs", cell.Digits.ToString)
+                item.SetAttribute("lsa", cell.ContentVariant.ToString)
+                item.SetAttribute("ww", cell.Width * MmPerPixelX / Module1.ScaleY.ToString)
+                If cell.font Is Nothing Then
+                    cell.font = defaultFont
                 End If
-                ncvt = New FontConverter
-                Dim nf As New Font(dz1.font.FontFamily, dz1.font.Size / Module1.ScaleY, dz1.font.Style)
-                snctr = ncvt.ConvertToString(nf) '字体
-                node0.SetAttribute("font", snctr)
-                node0.SetAttribute("color", dz1.forecolor.ToArgb.ToString)
-                elem.AppendChild(node0)
+                converter = New FontConverter
+                Dim scaledFont As New Font(cell.font.FontFamily, cell.font.Size / Module1.ScaleY, cell.font.Style)
+                fontText = converter.ConvertToString(scaledFont) '字体
+                item.SetAttribute("font", fontText)
+                item.SetAttribute("color", cell.forecolor.ToArgb.ToString)
+                elem.AppendChild(item)
             Next
-            xmlnode.AppendChild(elem)
+            root.AppendChild(elem)
 
             elem = xmlDoc.CreateElement("sj2") ''数据部分
-            For Each dz1 As GridControl.GridCell In bgk.SubRow2Cells
-                node0 = xmlDoc.CreateElement("dz")
-                node0.SetAttribute("name", rst(dz1.name))
-                node0.SetAttribute("txt", rst(dz1.txt))
-                node0.SetAttribute("nm", rst(dz1.KeyName))
-                node0.SetAttribute("gnm", rst(dz1.ColumnLink))
-                node0.SetAttribute("gh", rst(dz1.BoundIndex))
-                node0.SetAttribute("ghs", rst(dz1.RowLink))
-                If dz1.TextFormat Is Nothing Then
-                    dz1.TextFormat = mdf
+            For Each cell As GridControl.GridCell In table.SubRow2Cells
+                item = xmlDoc.CreateElement("dz")
+                item.SetAttribute("name", OrEmpty(cell.name))
+                item.SetAttribute("txt", OrEmpty(cell.txt))
+                item.SetAttribute("nm", OrEmpty(cell.KeyName))
+                item.SetAttribute("gnm", OrEmpty(cell.ColumnLink))
+                item.SetAttribute("gh", OrEmpty(cell.BoundIndex))
+                item.SetAttribute("ghs", OrEmpty(cell.RowLink))
+                If cell.TextFormat Is Nothing Then
+                    cell.TextFormat = defaultFormat
                 End If
-                node0.SetAttribute("df", StringFormatToCode(dz1.TextFormat))
-                node0.SetAttribute("ls", dz1.ContentKind.ToString)
-                node0.SetAttribute("xs", dz1.Digits.ToString)
-                node0.SetAttribute("lsa", dz1.ContentVariant.ToString)
-                node0.SetAttribute("ww", dz1.Width * MmPerPixelX / Module1.ScaleY.ToString)
-                If dz1.font Is Nothing Then
-                    dz1.font = mfont
+                item.SetAttribute("df", StringFormatToCode(cell.TextFormat))
+                item.SetAttribute("ls", cell.ContentKind.ToString)
+                item.SetAttribute("xs", cell.Digits.ToString)
+                item.SetAttribute("lsa", cell.ContentVariant.ToString)
+                item.SetAttribute("ww", cell.Width * MmPerPixelX / Module1.ScaleY.ToString)
+                If cell.font Is Nothing Then
+                    cell.font = defaultFont
                 End If
-                ncvt = New FontConverter
-                Dim nf As New Font(dz1.font.FontFamily, dz1.font.Size / Module1.ScaleY, dz1.font.Style)
-                snctr = ncvt.ConvertToString(nf) '字体
-                node0.SetAttribute("font", snctr)
-                node0.SetAttribute("color", dz1.forecolor.ToArgb.ToString)
-                elem.AppendChild(node0)
+                converter = New FontConverter
+                Dim scaledFont As New Font(cell.font.FontFamily, cell.font.Size / Module1.ScaleY, cell.font.Style)
+                fontText = converter.ConvertToString(scaledFont) '字体
+                item.SetAttribute("font", fontText)
+                item.SetAttribute("color", cell.forecolor.ToArgb.ToString)
+                elem.AppendChild(item)
             Next
-            xmlnode.AppendChild(elem)
+            root.AppendChild(elem)
 
             ''保存各打印属性
             elem = xmlDoc.CreateElement("bgs") '保存所有属性菜单
-            node0 = xmlDoc.CreateElement("bg") ''控件
-            node0.SetAttribute("name", "设置票据各属性")
-            elem.AppendChild(node0)
-            xmlnode.AppendChild(elem)
+            item = xmlDoc.CreateElement("bg") ''控件
+            item.SetAttribute("name", "设置票据各属性")
+            elem.AppendChild(item)
+            root.AppendChild(elem)
 
-            saxml = xmlDoc.OuterXml
+            ToXml = xmlDoc.OuterXml
         Catch ex As Exception
             MsgBox("错误：保存票据模板时出现错误。" + vbCrLf + "详情：" + ex.ToString + vbCrLf + "错误号：0X80003", MsgBoxStyle.Critical, "小菜鸟票据软件")
             Throw
         End Try
     End Function
-    Private Function rst(ByVal ST As String) As String
-        If ST Is Nothing Then
+    Private Function OrEmpty(ByVal text As String) As String
+        If text Is Nothing Then
             Return ""
         Else
-            Return ST
+            Return text
         End If
     End Function
     ''恢复票据模板的XML格式
     ''会有很多值，从模板中自动获取，并不是在模板中能设定的，如页数等
     Public Function LoadTemplateXml(ByVal xml As String) As String
-        Dim sh As String
+        Dim result As String
         Try
-            Dim xmlnode, nodec, node1 As XmlNode
+            Dim root, node, child As XmlNode
             Dim elem As XmlElement
             Dim xmlDoc As New XmlDocument
             xmlDoc.XmlResolver = Nothing
             xmlDoc.Load(New StringReader(xml))
-            xmlnode = xmlDoc.SelectSingleNode("pbzpr") ' 定位票据根目录 pbzpr
-            nodec = xmlnode.SelectSingleNode("bh") ''版本号
+            root = xmlDoc.SelectSingleNode("pbzpr") ' 定位票据根目录 pbzpr
+            node = root.SelectSingleNode("bh") ''版本号
 
-            elem = nodec
-            sh = elem.GetAttribute("var")
-            sh = elem.GetAttribute("dh")
-            nodec = xmlnode.SelectSingleNode("bj") ''背景信息
-            elem = nodec
+            elem = node
+            result = elem.GetAttribute("var")
+            result = elem.GetAttribute("dh")
+            node = root.SelectSingleNode("bj") ''背景信息
+            elem = node
             Canvas.TemplateName = elem.GetAttribute("bnm")
             Canvas.NewTemplateName = elem.GetAttribute("bnm")
             Canvas.PageWidth = Val(elem.GetAttribute("ww")) ''背景宽
             Canvas.PageHeight = Val(elem.GetAttribute("hh")) ''背景高
             Canvas.TicketsPerSet = FlagToBool(elem.GetAttribute("fs")) ''是否分栏
-            Dim tmp As Single = 0
-            Dim ncvt As New FontConverter
-            Dim nf As Font = ncvt.ConvertFromString(elem.GetAttribute("fnt")) '字体
-            Canvas.TextFont = nf
+            Dim value As Single = 0
+            Dim converter As New FontConverter
+            Dim textFont As Font = converter.ConvertFromString(elem.GetAttribute("fnt")) '字体
+            Canvas.TextFont = textFont
             Canvas.TextColor = Color.FromArgb(Val(elem.GetAttribute("fntc")))
 
             Canvas.HorizontalStack = FlagToBool(elem.GetAttribute("ft")) ''是否在打印前显示打印属性
@@ -1052,209 +1052,209 @@ Public Class TemplateDesignerForm
             Canvas.TopMargin = Val(elem.GetAttribute("sbj")) ''整体上边界
 
             If Canvas.ShowBitmap Then '与纸张模式和背景图片有关。
-                bmst = elem.GetAttribute("bm") ''背景工作表中的图片名称
-                Canvas.Picture = ReceiptData.LoadBackgroundImage(bmst)
-                Canvas.DataFileName = bmst
+                backgroundName = elem.GetAttribute("bm") ''背景工作表中的图片名称
+                Canvas.Picture = ReceiptData.LoadBackgroundImage(backgroundName)
+                Canvas.DataFileName = backgroundName
                 Canvas.PrintHeader = FlagToBool(elem.GetAttribute("dt")) '是否打印背景图片
             Else
             End If
 
-            'Lgk 保存LOGO信息
-            Lgk.Visible = FlagToBool(elem.GetAttribute("lodt")) '是否显示LOGO
-            tmp = Val(elem.GetAttribute("lotop")) / MmPerPixelX * ScaleY
-            If tmp <> 0 Then Lgk.Top = tmp ''logo的顶部
-            tmp = Val(elem.GetAttribute("loleft")) / MmPerPixelX * ScaleY
-            If tmp <> 0 Then Lgk.Left = tmp
-            tmp = Val(elem.GetAttribute("lowidth")) / MmPerPixelX * ScaleY
-            If tmp <> 0 Then Lgk.Width = tmp
-            tmp = Val(elem.GetAttribute("loheight")) / MmPerPixelX * ScaleY
-            If tmp <> 0 Then Lgk.Height = tmp
+            'logo 保存LOGO信息
+            logo.Visible = FlagToBool(elem.GetAttribute("lodt")) '是否显示LOGO
+            value = Val(elem.GetAttribute("lotop")) / MmPerPixelX * ScaleY
+            If value <> 0 Then logo.Top = value ''logo的顶部
+            value = Val(elem.GetAttribute("loleft")) / MmPerPixelX * ScaleY
+            If value <> 0 Then logo.Left = value
+            value = Val(elem.GetAttribute("lowidth")) / MmPerPixelX * ScaleY
+            If value <> 0 Then logo.Width = value
+            value = Val(elem.GetAttribute("loheight")) / MmPerPixelX * ScaleY
+            If value <> 0 Then logo.Height = value
 
-            Lgk.DataFileName = elem.GetAttribute("lobm") ''logo在工作表中的图片名称
-            If Lgk.DataFileName <> "" Then
-                Lgk.BackgroundImage = ReceiptData.LoadBackgroundImage(Lgk.DataFileName)
+            logo.DataFileName = elem.GetAttribute("lobm") ''logo在工作表中的图片名称
+            If logo.DataFileName <> "" Then
+                logo.BackgroundImage = ReceiptData.LoadBackgroundImage(logo.DataFileName)
             End If
 
-            nodec = xmlnode.SelectSingleNode("kjs") ''控件信息
-            For Each node1 In nodec.ChildNodes
-                Dim lt2 As New ResizableControl
-                elem = CType(node1, XmlElement)
-                lt2.Name = elem.GetAttribute("name")
+            node = root.SelectSingleNode("kjs") ''控件信息
+            For Each child In node.ChildNodes
+                Dim field As New ResizableControl
+                elem = CType(child, XmlElement)
+                field.Name = elem.GetAttribute("name")
 
-                Dim ncvt1 As New FontConverter
-                Dim nf1 As Font = ncvt1.ConvertFromString(elem.GetAttribute("font")) '字体
-                lt2.Font = nf1
-                lt2.ForeColor = Color.FromArgb(Val(elem.GetAttribute("color")))
-                lt2.BorderWidth = Val(elem.GetAttribute("bg"))
-                lt2.DisplayText = elem.GetAttribute("txt")
-                lt2.Mode = Val(elem.GetAttribute("ms"))
-                lt2.KeyName = elem.GetAttribute("nm")
-                lt2.ColumnLink = elem.GetAttribute("gnm")
-                lt2.GroupHeight = Val(elem.GetAttribute("gh"))
-                lt2.RowLink = elem.GetAttribute("ghs")
-                lt2.ContentKind = Val(elem.GetAttribute("ls"))
-                lt2.Digits = Val(elem.GetAttribute("xs"))
-                lt2.ContentVariant = Val(elem.GetAttribute("lsa"))
-                lt2.Top = Val(elem.GetAttribute("top")) / MmPerPixelX * ScaleY
-                lt2.Left = Val(elem.GetAttribute("left")) / MmPerPixelX * ScaleY
+                Dim fieldConverter As New FontConverter
+                Dim fieldFont As Font = fieldConverter.ConvertFromString(elem.GetAttribute("font")) '字体
+                field.Font = fieldFont
+                field.ForeColor = Color.FromArgb(Val(elem.GetAttribute("color")))
+                field.BorderWidth = Val(elem.GetAttribute("bg"))
+                field.DisplayText = elem.GetAttribute("txt")
+                field.Mode = Val(elem.GetAttribute("ms"))
+                field.KeyName = elem.GetAttribute("nm")
+                field.ColumnLink = elem.GetAttribute("gnm")
+                field.GroupHeight = Val(elem.GetAttribute("gh"))
+                field.RowLink = elem.GetAttribute("ghs")
+                field.ContentKind = Val(elem.GetAttribute("ls"))
+                field.Digits = Val(elem.GetAttribute("xs"))
+                field.ContentVariant = Val(elem.GetAttribute("lsa"))
+                field.Top = Val(elem.GetAttribute("top")) / MmPerPixelX * ScaleY
+                field.Left = Val(elem.GetAttribute("left")) / MmPerPixelX * ScaleY
 
-                lt2.Width = Val(elem.GetAttribute("width")) / MmPerPixelX * ScaleY
-                lt2.Height = Val(elem.GetAttribute("height")) / MmPerPixelX * ScaleY
-                Canvas.ImagePanel.Controls.Add(lt2)
+                field.Width = Val(elem.GetAttribute("width")) / MmPerPixelX * ScaleY
+                field.Height = Val(elem.GetAttribute("height")) / MmPerPixelX * ScaleY
+                Canvas.ImagePanel.Controls.Add(field)
 
-                lt2.TextFormat = ToStringFormat(elem.GetAttribute("df"))
-                lt2.Mode = 0
-                AddHandler lt2.BoundsChanged, AddressOf Ltx_rebr
-                AddHandler lt2.Click, AddressOf Ltx1_Load
-                AddHandler lt2.Enter, AddressOf Lan1_Enter
-                AddHandler lt2.Leave, AddressOf Lan1_Leave
-                lt2.BringToFront()
-                lt = lt2
+                field.TextFormat = ToStringFormat(elem.GetAttribute("df"))
+                field.Mode = 0
+                AddHandler field.BoundsChanged, AddressOf Field_BoundsChanged
+                AddHandler field.Click, AddressOf Field_Click
+                AddHandler field.Enter, AddressOf Field_Enter
+                AddHandler field.Leave, AddressOf Field_Leave
+                field.BringToFront()
+                selectedField = field
             Next
-            bgk.Visible = False
-            nodec = xmlnode.SelectSingleNode("tab") ''表格的信息
-            elem = nodec
-            Dim tf As Boolean = FlagToBool(elem.GetAttribute("tf"))
-            bgk.BorderKind = Val(elem.GetAttribute("bg"))
-            bgk.LineStyle = Val(elem.GetAttribute("bgi"))
-            bgk.ColumnCount = Val(elem.GetAttribute("zl")) ''总列数
-            bgk.RowCount = Val(elem.GetAttribute("zh")) ''总行数
-            bgk.HasTitleRow = FlagToBool(elem.GetAttribute("tsl"))
-            bgk.TitleRowHeight = Val(elem.GetAttribute("slh")) / MmPerPixelX * ScaleY
-            bgk.HasSubRow1 = FlagToBool(elem.GetAttribute("tsj1")) '是否分页拆分
-            bgk.SubRow1Height = Val(elem.GetAttribute("sth1")) / MmPerPixelX * ScaleY
-            bgk.SubRow1Columns = Val(elem.GetAttribute("sths1"))
-            bgk.HasSubRow2 = FlagToBool(elem.GetAttribute("tsj2"))
-            bgk.SubRow2Height = Val(elem.GetAttribute("sth2")) / MmPerPixelX * ScaleY
-            bgk.SubRow2Columns = Val(elem.GetAttribute("sths2"))
+            table.Visible = False
+            node = root.SelectSingleNode("tab") ''表格的信息
+            elem = node
+            Dim tableVisible As Boolean = FlagToBool(elem.GetAttribute("tf"))
+            table.BorderKind = Val(elem.GetAttribute("bg"))
+            table.LineStyle = Val(elem.GetAttribute("bgi"))
+            table.ColumnCount = Val(elem.GetAttribute("zl")) ''总列数
+            table.RowCount = Val(elem.GetAttribute("zh")) ''总行数
+            table.HasTitleRow = FlagToBool(elem.GetAttribute("tsl"))
+            table.TitleRowHeight = Val(elem.GetAttribute("slh")) / MmPerPixelX * ScaleY
+            table.HasSubRow1 = FlagToBool(elem.GetAttribute("tsj1")) '是否分页拆分
+            table.SubRow1Height = Val(elem.GetAttribute("sth1")) / MmPerPixelX * ScaleY
+            table.SubRow1Columns = Val(elem.GetAttribute("sths1"))
+            table.HasSubRow2 = FlagToBool(elem.GetAttribute("tsj2"))
+            table.SubRow2Height = Val(elem.GetAttribute("sth2")) / MmPerPixelX * ScaleY
+            table.SubRow2Columns = Val(elem.GetAttribute("sths2"))
 
-            bgk.Top = Val(elem.GetAttribute("top")) / MmPerPixelX * ScaleY
-            bgk.Left = Val(elem.GetAttribute("left")) / MmPerPixelX * ScaleY
-            bgk.Width = Val(elem.GetAttribute("width")) / MmPerPixelX * ScaleY
-            bgk.Height = Val(elem.GetAttribute("height")) / MmPerPixelX * ScaleY
+            table.Top = Val(elem.GetAttribute("top")) / MmPerPixelX * ScaleY
+            table.Left = Val(elem.GetAttribute("left")) / MmPerPixelX * ScaleY
+            table.Width = Val(elem.GetAttribute("width")) / MmPerPixelX * ScaleY
+            table.Height = Val(elem.GetAttribute("height")) / MmPerPixelX * ScaleY
 
-            Dim btt(bgk.ColumnCount - 1) As GridControl.GridCell
-            Dim clt(bgk.ColumnCount - 1) As GridControl.GridCell
-            Dim sj1t(bgk.SubRow1Columns - 1) As GridControl.GridCell
-            Dim sj2t(bgk.SubRow2Columns - 1) As GridControl.GridCell
+            Dim titleCells(table.ColumnCount - 1) As GridControl.GridCell
+            Dim contentCells(table.ColumnCount - 1) As GridControl.GridCell
+            Dim subRow1Cells(table.SubRow1Columns - 1) As GridControl.GridCell
+            Dim subRow2Cells(table.SubRow2Columns - 1) As GridControl.GridCell
             '标签
-            nodec = xmlnode.SelectSingleNode("bq") ''标签部分
-            Dim kz As Short = 0
-            For Each node1 In nodec.ChildNodes
-                elem = CType(node1, XmlElement)
-                btt(kz).name = elem.GetAttribute("name")
-                btt(kz).txt = elem.GetAttribute("txt")
-                btt(kz).KeyName = elem.GetAttribute("nm")
-                btt(kz).ColumnLink = elem.GetAttribute("gnm")
-                btt(kz).BoundIndex = elem.GetAttribute("gh")
-                btt(kz).RowLink = elem.GetAttribute("ghs")
-                btt(kz).TextFormat = ToStringFormat(elem.GetAttribute("df"))
-                btt(kz).ContentKind = Val(elem.GetAttribute("ls"))
-                btt(kz).Digits = Val(elem.GetAttribute("xs"))
-                btt(kz).ContentVariant = Val(elem.GetAttribute("lsa"))
-                btt(kz).Width = Val(elem.GetAttribute("ww")) / MmPerPixelX * ScaleY
-                ncvt = New FontConverter
-                Dim cellFont As Font = ncvt.ConvertFromString(elem.GetAttribute("font")) '字体
-                btt(kz).font = cellFont
-                btt(kz).forecolor = Color.FromArgb(Val(elem.GetAttribute("color")))
-                kz += 1
+            node = root.SelectSingleNode("bq") ''标签部分
+            Dim index As Short = 0
+            For Each child In node.ChildNodes
+                elem = CType(child, XmlElement)
+                titleCells(index).name = elem.GetAttribute("name")
+                titleCells(index).txt = elem.GetAttribute("txt")
+                titleCells(index).KeyName = elem.GetAttribute("nm")
+                titleCells(index).ColumnLink = elem.GetAttribute("gnm")
+                titleCells(index).BoundIndex = elem.GetAttribute("gh")
+                titleCells(index).RowLink = elem.GetAttribute("ghs")
+                titleCells(index).TextFormat = ToStringFormat(elem.GetAttribute("df"))
+                titleCells(index).ContentKind = Val(elem.GetAttribute("ls"))
+                titleCells(index).Digits = Val(elem.GetAttribute("xs"))
+                titleCells(index).ContentVariant = Val(elem.GetAttribute("lsa"))
+                titleCells(index).Width = Val(elem.GetAttribute("ww")) / MmPerPixelX * ScaleY
+                converter = New FontConverter
+                Dim cellFont As Font = converter.ConvertFromString(elem.GetAttribute("font")) '字体
+                titleCells(index).font = cellFont
+                titleCells(index).forecolor = Color.FromArgb(Val(elem.GetAttribute("color")))
+                index += 1
             Next
 
-            nodec = xmlnode.SelectSingleNode("cl") ''表头部分
+            node = root.SelectSingleNode("cl") ''表头部分
             ''使用自定义表头
-            kz = 0
-            For Each node1 In nodec.ChildNodes
-                elem = CType(node1, XmlElement)
-                clt(kz).name = elem.GetAttribute("name")
-                clt(kz).txt = elem.GetAttribute("txt")
-                clt(kz).KeyName = elem.GetAttribute("nm")
-                clt(kz).ColumnLink = elem.GetAttribute("gnm")
-                clt(kz).BoundIndex = elem.GetAttribute("gh")
-                clt(kz).RowLink = elem.GetAttribute("ghs")
-                clt(kz).TextFormat = ToStringFormat(elem.GetAttribute("df"))
-                clt(kz).ContentKind = Val(elem.GetAttribute("ls"))
-                clt(kz).Digits = Val(elem.GetAttribute("xs"))
-                clt(kz).ContentVariant = Val(elem.GetAttribute("lsa"))
-                clt(kz).Width = Val(elem.GetAttribute("ww")) / MmPerPixelX * ScaleY
-                ncvt = New FontConverter
-                Dim cellFont As Font = ncvt.ConvertFromString(elem.GetAttribute("font")) '字体
-                clt(kz).font = cellFont
-                clt(kz).forecolor = Color.FromArgb(Val(elem.GetAttribute("color")))
-                kz += 1
+            index = 0
+            For Each child In node.ChildNodes
+                elem = CType(child, XmlElement)
+                contentCells(index).name = elem.GetAttribute("name")
+                contentCells(index).txt = elem.GetAttribute("txt")
+                contentCells(index).KeyName = elem.GetAttribute("nm")
+                contentCells(index).ColumnLink = elem.GetAttribute("gnm")
+                contentCells(index).BoundIndex = elem.GetAttribute("gh")
+                contentCells(index).RowLink = elem.GetAttribute("ghs")
+                contentCells(index).TextFormat = ToStringFormat(elem.GetAttribute("df"))
+                contentCells(index).ContentKind = Val(elem.GetAttribute("ls"))
+                contentCells(index).Digits = Val(elem.GetAttribute("xs"))
+                contentCells(index).ContentVariant = Val(elem.GetAttribute("lsa"))
+                contentCells(index).Width = Val(elem.GetAttribute("ww")) / MmPerPixelX * ScaleY
+                converter = New FontConverter
+                Dim cellFont As Font = converter.ConvertFromString(elem.GetAttribute("font")) '字体
+                contentCells(index).font = cellFont
+                contentCells(index).forecolor = Color.FromArgb(Val(elem.GetAttribute("color")))
+                index += 1
             Next
-            nodec = xmlnode.SelectSingleNode("sj1") ''表内容部分
-            kz = 0
-            For Each node1 In nodec.ChildNodes
-                elem = CType(node1, XmlElement)
-                sj1t(kz).name = elem.GetAttribute("name")
-                sj1t(kz).txt = elem.GetAttribute("txt")
-                sj1t(kz).KeyName = elem.GetAttribute("nm")
-                sj1t(kz).ColumnLink = elem.GetAttribute("gnm")
-                sj1t(kz).BoundIndex = elem.GetAttribute("gh")
-                sj1t(kz).RowLink = elem.GetAttribute("ghs")
-                sj1t(kz).TextFormat = ToStringFormat(elem.GetAttribute("df"))
-                sj1t(kz).ContentKind = Val(elem.GetAttribute("ls"))
-                sj1t(kz).Digits = Val(elem.GetAttribute("xs"))
-                sj1t(kz).ContentVariant = Val(elem.GetAttribute("lsa"))
-                sj1t(kz).Width = Val(elem.GetAttribute("ww")) / MmPerPixelX * ScaleY
-                ncvt = New FontConverter
-                Dim cellFont As Font = ncvt.ConvertFromString(elem.GetAttribute("font")) '字体
-                sj1t(kz).font = cellFont
-                sj1t(kz).forecolor = Color.FromArgb(Val(elem.GetAttribute("color")))
-                kz += 1
+            node = root.SelectSingleNode("sj1") ''表内容部分
+            index = 0
+            For Each child In node.ChildNodes
+                elem = CType(child, XmlElement)
+                subRow1Cells(index).name = elem.GetAttribute("name")
+                subRow1Cells(index).txt = elem.GetAttribute("txt")
+                subRow1Cells(index).KeyName = elem.GetAttribute("nm")
+                subRow1Cells(index).ColumnLink = elem.GetAttribute("gnm")
+                subRow1Cells(index).BoundIndex = elem.GetAttribute("gh")
+                subRow1Cells(index).RowLink = elem.GetAttribute("ghs")
+                subRow1Cells(index).TextFormat = ToStringFormat(elem.GetAttribute("df"))
+                subRow1Cells(index).ContentKind = Val(elem.GetAttribute("ls"))
+                subRow1Cells(index).Digits = Val(elem.GetAttribute("xs"))
+                subRow1Cells(index).ContentVariant = Val(elem.GetAttribute("lsa"))
+                subRow1Cells(index).Width = Val(elem.GetAttribute("ww")) / MmPerPixelX * ScaleY
+                converter = New FontConverter
+                Dim cellFont As Font = converter.ConvertFromString(elem.GetAttribute("font")) '字体
+                subRow1Cells(index).font = cellFont
+                subRow1Cells(index).forecolor = Color.FromArgb(Val(elem.GetAttribute("color")))
+                index += 1
             Next
 
-            nodec = xmlnode.SelectSingleNode("sj2") ''表内容部分
-            kz = 0
-            For Each node1 In nodec.ChildNodes
-                elem = CType(node1, XmlElement)
-                sj2t(kz).name = elem.GetAttribute("name")
-                sj2t(kz).txt = elem.GetAttribute("txt")
-                sj2t(kz).KeyName = elem.GetAttribute("nm")
-                sj2t(kz).ColumnLink = elem.GetAttribute("gnm")
-                sj2t(kz).BoundIndex = elem.GetAttribute("gh")
-                sj2t(kz).RowLink = elem.GetAttribute("ghs")
-                sj2t(kz).TextFormat = ToStringFormat(elem.GetAttribute("df"))
-                sj2t(kz).ContentKind = Val(elem.GetAttribute("ls"))
-                sj2t(kz).Digits = Val(elem.GetAttribute("xs"))
-                sj2t(kz).ContentVariant = Val(elem.GetAttribute("lsa"))
-                sj2t(kz).Width = Val(elem.GetAttribute("ww")) / MmPerPixelX * ScaleY
-                ncvt = New FontConverter
-                Dim cellFont As Font = ncvt.ConvertFromString(elem.GetAttribute("font")) '字体
-                sj2t(kz).font = cellFont
-                sj2t(kz).forecolor = Color.FromArgb(Val(elem.GetAttribute("color")))
-                kz += 1
+            node = root.SelectSingleNode("sj2") ''表内容部分
+            index = 0
+            For Each child In node.ChildNodes
+                elem = CType(child, XmlElement)
+                subRow2Cells(index).name = elem.GetAttribute("name")
+                subRow2Cells(index).txt = elem.GetAttribute("txt")
+                subRow2Cells(index).KeyName = elem.GetAttribute("nm")
+                subRow2Cells(index).ColumnLink = elem.GetAttribute("gnm")
+                subRow2Cells(index).BoundIndex = elem.GetAttribute("gh")
+                subRow2Cells(index).RowLink = elem.GetAttribute("ghs")
+                subRow2Cells(index).TextFormat = ToStringFormat(elem.GetAttribute("df"))
+                subRow2Cells(index).ContentKind = Val(elem.GetAttribute("ls"))
+                subRow2Cells(index).Digits = Val(elem.GetAttribute("xs"))
+                subRow2Cells(index).ContentVariant = Val(elem.GetAttribute("lsa"))
+                subRow2Cells(index).Width = Val(elem.GetAttribute("ww")) / MmPerPixelX * ScaleY
+                converter = New FontConverter
+                Dim cellFont As Font = converter.ConvertFromString(elem.GetAttribute("font")) '字体
+                subRow2Cells(index).font = cellFont
+                subRow2Cells(index).forecolor = Color.FromArgb(Val(elem.GetAttribute("color")))
+                index += 1
             Next
             '各项生成后将其置入
-            bgk.TitleCells = btt
-            bgk.ContentCells = clt
-            bgk.SubRow1Cells = sj1t
-            bgk.SubRow2Cells = sj2t
-            bgk.Visible = tf
+            table.TitleCells = titleCells
+            table.ContentCells = contentCells
+            table.SubRow1Cells = subRow1Cells
+            table.SubRow2Cells = subRow2Cells
+            table.Visible = tableVisible
 
-            nodec = xmlnode.SelectSingleNode("bgs") ''属生信息
-            For Each node1 In xmlnode.ChildNodes
-                elem = CType(node1, XmlElement)
+            node = root.SelectSingleNode("bgs") ''属生信息
+            For Each child In root.ChildNodes
+                elem = CType(child, XmlElement)
 
             Next
 
 
-            sh = ""
+            result = ""
         Catch ex As Exception
             MsgBox("错误：读取票据模板时出现错误。" + vbCrLf + "详情：" + ex.ToString + vbCrLf + "错误号：0X80005", MsgBoxStyle.Critical, "小菜鸟票据软件")
-            sh = ""
+            result = ""
         End Try
-        Return sh
+        Return result
     End Function
-    Public Function repic(ByVal st As String) As Bitmap
+    Public Function PictureFromBase64(ByVal base64 As String) As Bitmap
         '恢复图片用
 
-        Dim bt() As Byte = Convert.FromBase64String(st)
+        Dim bytes() As Byte = Convert.FromBase64String(base64)
 
-        Dim ms1 As New MemoryStream(bt)
-        Dim bm As New Bitmap(ms1)
+        Dim stream As New MemoryStream(bytes)
+        Dim picture As New Bitmap(stream)
 
-        Return bm
+        Return picture
     End Function
 
     Private Sub 按控件名称显示ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 按控件名称显示ToolStripMenuItem.Click
@@ -1276,16 +1276,16 @@ Public Class TemplateDesignerForm
     End Sub
 
     Private Sub ToolStripButton6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton6.Click
-        sa() ''保存
-        Dim nf As New PrintForm
-        nf.BillName = Canvas.TemplateName
-        nf.ShowDialog()
+        Save() ''保存
+        Dim dialog As New PrintForm
+        dialog.BillName = Canvas.TemplateName
+        dialog.ShowDialog()
 
         ''启用打印测试
         PrintTestEnabled = True
-        If nf.BillPrinted Then
-            Canvas.LeftMargin = nf.LeftMarginBox.Value
-            Canvas.TopMargin = nf.TopMarginBox.Value
+        If dialog.BillPrinted Then
+            Canvas.LeftMargin = dialog.LeftMarginBox.Value
+            Canvas.TopMargin = dialog.TopMarginBox.Value
         End If
 
     End Sub
@@ -1295,7 +1295,7 @@ Public Class TemplateDesignerForm
     End Sub
     '属性测试
     Private Sub ToolStripButton7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim st As String = saxml()
+        Dim st As String = ToXml()
         TestProperties(st)
         MsgBox(st.Length.ToString)
     End Sub
@@ -1332,53 +1332,53 @@ Public Class TemplateDesignerForm
     Private Sub ToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem2.Click
         ScaleY = 0.5
         ToolStripSplitButton1.Text = "缩放比例0.5"
-        SETPI()
+        ApplyZoom()
     End Sub
 
     Private Sub ToolStripMenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem3.Click
         ScaleY = 0.75
         ToolStripSplitButton1.Text = "缩放比例0.75"
-        SETPI()
+        ApplyZoom()
     End Sub
 
     Private Sub ToolStripMenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem4.Click
         ScaleY = 1
         ToolStripSplitButton1.Text = "缩放比例1.0"
-        SETPI()
+        ApplyZoom()
     End Sub
 
     Private Sub ToolStripMenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem5.Click
         ScaleY = 1.5
         ToolStripSplitButton1.Text = "缩放比例1.5"
-        SETPI()
+        ApplyZoom()
     End Sub
 
     Private Sub ToolStripMenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem6.Click
         ScaleY = 2
         ToolStripSplitButton1.Text = "缩放比例2.0"
-        SETPI()
+        ApplyZoom()
     End Sub
 
     Private Sub 绽放比例20ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 绽放比例20ToolStripMenuItem.Click
         ScaleY = 3
         ToolStripSplitButton1.Text = "缩放比例3.0"
-        SETPI()
+        ApplyZoom()
     End Sub
-    Private Sub SETPI()
+    Private Sub ApplyZoom()
         HorizontalRuler.Scale = ScaleY
         VerticalRuler.Scale = ScaleY
         Canvas.Scale = ScaleY
-        Dim lt As ResizableControl
-        For kz As Short = 0 To Canvas.ImagePanel.Controls.Count
+        Dim field As ResizableControl
+        For index As Short = 0 To Canvas.ImagePanel.Controls.Count
             Try
-                lt = Canvas.ImagePanel.Controls(kz)
-                lt.ScaleFactor = ScaleY
+                field = Canvas.ImagePanel.Controls(index)
+                field.ScaleFactor = ScaleY
             Catch ex As Exception
 
             End Try
         Next
-        bgk.ScaleFactor = ScaleY
-        Lgk.Scale = ScaleY
+        table.ScaleFactor = ScaleY
+        logo.Scale = ScaleY
     End Sub
     ''启用智能对齐
     Private Sub ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem1.Click
@@ -1391,61 +1391,61 @@ Public Class TemplateDesignerForm
         Module1.IsAutoLayout = False
     End Sub
 
-    Private Sub adpr_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
-        sa()
+    Private Sub TemplateDesignerForm_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
+        Save()
     End Sub
 
     Private Sub ToolStripButton9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton9.Click
-        Dim f As New Form12
-        f.EnableLogoCheck.Checked = Lgk.Visible
-        f.LogoBitmap = Lgk.BackgroundImage
-        f.ShowDialog()
-        If f.Text = "" Then
-            Lgk.Visible = f.EnableLogoCheck.Checked
-            Lgk.BackgroundImage = f.LogoBitmap
+        Dim dialog As New Form12
+        dialog.EnableLogoCheck.Checked = logo.Visible
+        dialog.LogoBitmap = logo.BackgroundImage
+        dialog.ShowDialog()
+        If dialog.Text = "" Then
+            logo.Visible = dialog.EnableLogoCheck.Checked
+            logo.BackgroundImage = dialog.LogoBitmap
         End If
 
     End Sub
 
     Private Sub ToolStripButton3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton3.Click
         ' 表格设置
-        Dim f As New Form10
-        f.EnableTableCheckBox.Checked = bgk.Visible
-        f.TotalColumnCount.Value = bgk.ColumnCount
-        f.TotalRowCount.Value = bgk.RowCount
-        f.OuterBorderStyle.SelectedIndex = bgk.BorderKind
-        f.InnerBorderStyle.SelectedIndex = bgk.LineStyle
+        Dim dialog As New Form10
+        dialog.EnableTableCheckBox.Checked = table.Visible
+        dialog.TotalColumnCount.Value = table.ColumnCount
+        dialog.TotalRowCount.Value = table.RowCount
+        dialog.OuterBorderStyle.SelectedIndex = table.BorderKind
+        dialog.InnerBorderStyle.SelectedIndex = table.LineStyle
 
-        f.HasHeaderCheckBox.Checked = bgk.HasTitleRow
-        f.HasTotalRow1CheckBox.Checked = bgk.HasSubRow1 ''表格分页拆分
+        dialog.HasHeaderCheckBox.Checked = table.HasTitleRow
+        dialog.HasTotalRow1CheckBox.Checked = table.HasSubRow1 ''表格分页拆分
 
-        f.HasTotalRow2CheckBox.Checked = bgk.HasSubRow2 ''表格分页拆分
+        dialog.HasTotalRow2CheckBox.Checked = table.HasSubRow2 ''表格分页拆分
 
-        f.TotalRow1Columns.Value = bgk.SubRow1Columns
-        f.TotalRow2Columns.Value = bgk.SubRow2Columns
-        f.HasTotalRow2CheckBox.Enabled = f.HasTotalRow1CheckBox.Checked
-        f.ShowDialog()
-        If f.Text = "ok" Then
-            bgk.Visible = f.EnableTableCheckBox.Checked
-            bgk.ColumnCount = f.TotalColumnCount.Value
-            bgk.RowCount = f.TotalRowCount.Value
-            bgk.BorderKind = f.OuterBorderStyle.SelectedIndex
-            bgk.LineStyle = f.InnerBorderStyle.SelectedIndex
-            bgk.HasTitleRow = f.HasHeaderCheckBox.Checked
-            bgk.HasSubRow1 = f.HasTotalRow1CheckBox.Checked ''表格分页拆分
-            If bgk.HasSubRow1 Then ''表格分页拆分
-                bgk.HasSubRow2 = f.HasTotalRow2CheckBox.Checked ''表格分页拆分
+        dialog.TotalRow1Columns.Value = table.SubRow1Columns
+        dialog.TotalRow2Columns.Value = table.SubRow2Columns
+        dialog.HasTotalRow2CheckBox.Enabled = dialog.HasTotalRow1CheckBox.Checked
+        dialog.ShowDialog()
+        If dialog.Text = "ok" Then
+            table.Visible = dialog.EnableTableCheckBox.Checked
+            table.ColumnCount = dialog.TotalColumnCount.Value
+            table.RowCount = dialog.TotalRowCount.Value
+            table.BorderKind = dialog.OuterBorderStyle.SelectedIndex
+            table.LineStyle = dialog.InnerBorderStyle.SelectedIndex
+            table.HasTitleRow = dialog.HasHeaderCheckBox.Checked
+            table.HasSubRow1 = dialog.HasTotalRow1CheckBox.Checked ''表格分页拆分
+            If table.HasSubRow1 Then ''表格分页拆分
+                table.HasSubRow2 = dialog.HasTotalRow2CheckBox.Checked ''表格分页拆分
             Else
-                bgk.HasSubRow2 = False
+                table.HasSubRow2 = False
             End If
 
-            bgk.SubRow1Columns = f.TotalRow1Columns.Value
-            bgk.SubRow2Columns = f.TotalRow2Columns.Value
+            table.SubRow1Columns = dialog.TotalRow1Columns.Value
+            table.SubRow2Columns = dialog.TotalRow2Columns.Value
         End If
-        f.Dispose()
+        dialog.Dispose()
     End Sub
 
-    Private Sub P1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Canvas.Load
+    Private Sub Canvas_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Canvas.Load
 
     End Sub
 
@@ -1453,8 +1453,8 @@ Public Class TemplateDesignerForm
     Private Sub setgh()
 
     End Sub
-    Private Sub setgnm()
-        Select Case tms
+    Private Sub FillLinkBoxes()
+        Select Case selectionKind
             Case -1
                 ColumnLinkBox.Items.Clear()
                 ColumnLinkBox.Enabled = False
@@ -1545,7 +1545,7 @@ Public Class TemplateDesignerForm
                 RowLinkBox.Items.Add("第39行")
                 RowLinkBox.Enabled = True
             Case 1
-                Select Case bgk.SelectedGroup
+                Select Case table.SelectedGroup
                     Case 0 ''不管
                         ColumnLinkBox.Items.Clear()
                         ColumnLinkBox.Items.Add("无关联列   直接打印名称")
@@ -1681,6 +1681,6 @@ Public Class TemplateDesignerForm
 
     End Sub
 
-    Private Sub nma_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NameBox.TextChanged
+    Private Sub NameBox_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NameBox.TextChanged
     End Sub
 End Class

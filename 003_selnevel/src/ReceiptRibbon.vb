@@ -114,7 +114,7 @@ Partial Public Class ReceiptRibbon
                 frm.ShowDialog()
                 If frm.SelectedName <> "" Then
                     Dim fm As New TemplateDesignerForm
-                    fm._templateName = frm.SelectedName
+                    fm.TemplateName = frm.SelectedName
                     fm.ShowDialog()
                     fm.Dispose()
                 End If

@@ -27,7 +27,7 @@ Public Class TemplateTests
         f.ToolStripButton1.PerformClick()
         f.Close()
 
-        Dim g As New TemplateDesignerForm With {._templateName = "票据1"}
+        Dim g As New TemplateDesignerForm With {.TemplateName = "票据1"}
         g.Show()
         Assert.Equal("修改票据模板—票据1", g.Text)
         Dim b = Fields(g)
@@ -134,7 +134,7 @@ Public Class TemplateSettingsTests
         Assert.Empty(Answering(AddressOf f.Close))
         Assert.Equal({"收据"}, prmenu.TemplateMenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
 
-        Dim g As New TemplateDesignerForm With {._templateName = "收据"}
+        Dim g As New TemplateDesignerForm With {.TemplateName = "收据"}
         g.Show()
         Assert.Equal({20.0!, 10.0!}, {g.Canvas.PageWidth, g.Canvas.PageHeight})
         Assert.True(g.Canvas.ShowBitmap)
