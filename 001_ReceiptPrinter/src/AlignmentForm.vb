@@ -3,7 +3,7 @@ Public Class AlignmentForm
     ''' Chosen cell, 1 to 9, numbered left to right and top to bottom as on the buttons. It stays 0
     ''' until Load or a click sets it, and 0 makes OK keep the current alignment.
     ''' </summary>
-    Dim k As Short = 0
+    Dim selectedCell As Short = 0
     ''' <summary>
     ''' Public so the caller can pass in its own format before showing the form; OK changes this
     ''' same object rather than making a new one.
@@ -11,63 +11,63 @@ Public Class AlignmentForm
     Public TextFormat As New System.Drawing.StringFormat
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        k = "1"
-        setb()
+        selectedCell = 1
+        ClearHighlights()
         Button1.BackColor = Color.Red
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
-        k = "2"
-        setb()
+        selectedCell = 2
+        ClearHighlights()
         Button2.BackColor = Color.Red
     End Sub
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
-        k = "3"
-        setb()
+        selectedCell = 3
+        ClearHighlights()
         Button3.BackColor = Color.Red
     End Sub
 
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
-        k = "4"
-        setb()
+        selectedCell = 4
+        ClearHighlights()
         Button4.BackColor = Color.Red
     End Sub
 
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
-        k = "5"
-        setb()
+        selectedCell = 5
+        ClearHighlights()
         Button5.BackColor = Color.Red
     End Sub
 
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
-        k = "6"
-        setb()
+        selectedCell = 6
+        ClearHighlights()
         Button6.BackColor = Color.Red
     End Sub
 
     Private Sub Button7_Click(sender As Object, e As EventArgs) Handles Button7.Click
-        k = "7"
-        setb()
+        selectedCell = 7
+        ClearHighlights()
         Button7.BackColor = Color.Red
     End Sub
 
     Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click
-        k = "8"
-        setb()
+        selectedCell = 8
+        ClearHighlights()
         Button8.BackColor = Color.Red
     End Sub
 
     Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click
-        k = "9"
-        setb()
+        selectedCell = 9
+        ClearHighlights()
         Button9.BackColor = Color.Red
     End Sub
     ''' <summary>
     ''' Clears every highlight so that only the button the click handler paints red afterwards stays
     ''' marked.
     ''' </summary>
-    Private Sub setb()
+    Private Sub ClearHighlights()
         Button1.BackColor = Me.BackColor
         Button2.BackColor = Me.BackColor
         Button3.BackColor = Me.BackColor
@@ -90,7 +90,7 @@ Public Class AlignmentForm
         Me.Text = "ok"
         ' LineAlignment gives the row (Near top, Far bottom) and Alignment the column (Near left,
         ' Far right).
-        Select Case k
+        Select Case selectedCell
             Case 1
                 TextFormat.LineAlignment = Drawing.StringAlignment.Near
                 TextFormat.Alignment = Drawing.StringAlignment.Near
@@ -137,34 +137,34 @@ Public Class AlignmentForm
             TextFormat.LineAlignment = Drawing.StringAlignment.Center
             TextFormat.Alignment = Drawing.StringAlignment.Center
         End If
-        ' StringAlignment has just three values, so one branch always matches and k ends between 1
+        ' StringAlignment has just three values, so one branch always matches and selectedCell ends between 1
         ' and 9.
         If TextFormat.LineAlignment = Drawing.StringAlignment.Near And TextFormat.Alignment = Drawing.StringAlignment.Near Then
-            k = 1
+            selectedCell = 1
             Button1.BackColor = Color.Red
         ElseIf TextFormat.LineAlignment = Drawing.StringAlignment.Near And TextFormat.Alignment = Drawing.StringAlignment.Center Then
-            k = 2
+            selectedCell = 2
             Button2.BackColor = Color.Red
         ElseIf TextFormat.LineAlignment = Drawing.StringAlignment.Near And TextFormat.Alignment = Drawing.StringAlignment.Far Then
-            k = 3
+            selectedCell = 3
             Button3.BackColor = Color.Red
         ElseIf TextFormat.LineAlignment = Drawing.StringAlignment.Center And TextFormat.Alignment = Drawing.StringAlignment.Near Then
-            k = 4
+            selectedCell = 4
             Button4.BackColor = Color.Red
         ElseIf TextFormat.LineAlignment = Drawing.StringAlignment.Center And TextFormat.Alignment = Drawing.StringAlignment.Center Then
-            k = 5
+            selectedCell = 5
             Button5.BackColor = Color.Red
         ElseIf TextFormat.LineAlignment = Drawing.StringAlignment.Center And TextFormat.Alignment = Drawing.StringAlignment.Far Then
-            k = 6
+            selectedCell = 6
             Button6.BackColor = Color.Red
         ElseIf TextFormat.LineAlignment = Drawing.StringAlignment.Far And TextFormat.Alignment = Drawing.StringAlignment.Near Then
-            k = 7
+            selectedCell = 7
             Button7.BackColor = Color.Red
         ElseIf TextFormat.LineAlignment = Drawing.StringAlignment.Far And TextFormat.Alignment = Drawing.StringAlignment.Center Then
-            k = 8
+            selectedCell = 8
             Button8.BackColor = Color.Red
         ElseIf TextFormat.LineAlignment = Drawing.StringAlignment.Far And TextFormat.Alignment = Drawing.StringAlignment.Far Then
-            k = 9
+            selectedCell = 9
             Button9.BackColor = Color.Red
         End If
         ' Only flags exactly equal to LineLimit tick the box; any other set, even one including

@@ -12,7 +12,7 @@ Public Class Form1
         Me.Text = "ok"
        
     End Sub
-    Private Sub Lan3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BackgroundButton.Click
+    Private Sub BackgroundButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BackgroundButton.Click
         Dim form = New Form7
         form.ShowDialog()
         ' Form7 signals acceptance through its Text; an empty FileName counts as no choice.
@@ -29,11 +29,11 @@ Public Class Form1
         form.Dispose()
     End Sub
 
-    Private Sub Lan1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitButton.Click
+    Private Sub ExitButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitButton.Click
         Me.Close()
     End Sub
 
-    Private Sub Lan2_Load_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveButton.Click
+    Private Sub SaveButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveButton.Click
         If Me.TemplateNameBox.Text = "" Then
             MsgBox("票据模板名称不能为空，请输入票据模板名称", MsgBoxStyle.Information, "票据模板名称错误")
         ElseIf Val(WidthBox.Text) = 0 Then
@@ -42,7 +42,7 @@ Public Class Form1
             MsgBox("票据高度不能为0，请输入票据高度", MsgBoxStyle.Information, "票据高度设置错误")
         Else
             ' On a duplicate name nothing is saved and the dialog stays open.
-            If tnm() = False Then Exit Sub
+            If CheckNameUnique() = False Then Exit Sub
             SavedWidth = Val(WidthBox.Text)
             SavedHeight = Val(HeightBox.Text)
             SavedTicketsPerSet = TicketsPerSetBox.Value
@@ -55,16 +55,16 @@ Public Class Form1
         
     End Sub
 
-    Private Sub Lan4_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FontButton.Click
-        Dim fdl = New FontDialog
-        fdl.ShowColor = True
-        fdl.Font = Me.DefaultFontLabel.Font
-        fdl.Color = Me.DefaultFontLabel.ForeColor
-        If fdl.ShowDialog = DialogResult.OK Then
-            DefaultFontLabel.Font = fdl.Font
-            DefaultFontLabel.ForeColor = fdl.Color
+    Private Sub FontButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FontButton.Click
+        Dim dialog = New FontDialog
+        dialog.ShowColor = True
+        dialog.Font = Me.DefaultFontLabel.Font
+        dialog.Color = Me.DefaultFontLabel.ForeColor
+        If dialog.ShowDialog = DialogResult.OK Then
+            DefaultFontLabel.Font = dialog.Font
+            DefaultFontLabel.ForeColor = dialog.Color
         End If
-        fdl.Dispose()
+        dialog.Dispose()
     End Sub
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -84,25 +84,25 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub Lan3_Load_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BackgroundButton.Load
+    Private Sub BackgroundButton_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BackgroundButton.Load
        
     End Sub
     ''' <summary>
     ''' Returns True when the name equals SavedTemplateName, so an edited template never clashes
     ''' with itself; otherwise returns False, after a message, if a stored name matches.
     ''' </summary>
-    Private Function tnm() As Boolean
+    Private Function CheckNameUnique() As Boolean
         If SavedTemplateName <> Me.TemplateNameBox.Text Then
-            Dim ns = ReceiptData.ListReceiptNames
+            Dim names = ReceiptData.ListReceiptNames
             ' A Nothing list gives no names to compare, so any name is accepted.
-            If ns Is Nothing Then
+            If names Is Nothing Then
                 Return True
             Else
-                For Each n As String In ns
-                    If n Is Nothing Then
+                For Each name As String In names
+                    If name Is Nothing Then
                         Continue For
                     End If
-                    If n = Me.TemplateNameBox.Text Then
+                    If name = Me.TemplateNameBox.Text Then
                         MsgBox("不能有相同的票据模板名称，请修改票据模板名称", MsgBoxStyle.Information, "票据模板名称错误")
                         Return False
                     End If

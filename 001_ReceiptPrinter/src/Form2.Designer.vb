@@ -25,11 +25,11 @@ Partial Class Form2
 
         Dim StringFormat1 As System.Drawing.StringFormat = New System.Drawing.StringFormat
         Me.Panel1 = New System.Windows.Forms.Panel
-        Me.Cj1 = New ReceiptPrinter.ResizableLabel
+        Me.CropFrame = New ReceiptPrinter.ResizableLabel
         Me.PictureBox1 = New System.Windows.Forms.PictureBox
-        Me.Lan3 = New ReceiptPrinter.RoundedButton
-        Me.Lan2 = New ReceiptPrinter.RoundedButton
-        Me.Lan1 = New ReceiptPrinter.RoundedButton
+        Me.ConfirmButton = New ReceiptPrinter.RoundedButton
+        Me.CropButton = New ReceiptPrinter.RoundedButton
+        Me.OpenButton = New ReceiptPrinter.RoundedButton
         Me.CheckBox1 = New System.Windows.Forms.CheckBox
         Me.CheckBox2 = New System.Windows.Forms.CheckBox
         Me.Panel1.SuspendLayout()
@@ -43,36 +43,36 @@ Partial Class Form2
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.Panel1.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Zoom
         Me.Panel1.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.Panel1.Controls.Add(Me.Cj1)
+        Me.Panel1.Controls.Add(Me.CropFrame)
         Me.Panel1.Location = New System.Drawing.Point(15, 12)
         Me.Panel1.Name = "Panel1"
         Me.Panel1.Size = New System.Drawing.Size(603, 435)
         Me.Panel1.TabIndex = 1
         '
-        'Cj1
+        'CropFrame
         '
-        Me.Cj1.BackColor = System.Drawing.Color.Transparent
-        Me.Cj1.BorderWidth = CType(2, Short)
+        Me.CropFrame.BackColor = System.Drawing.Color.Transparent
+        Me.CropFrame.BorderWidth = CType(2, Short)
         StringFormat1.Alignment = System.Drawing.StringAlignment.Center
         StringFormat1.FormatFlags = System.Drawing.StringFormatFlags.NoWrap
         StringFormat1.HotkeyPrefix = System.Drawing.Text.HotkeyPrefix.None
         StringFormat1.LineAlignment = System.Drawing.StringAlignment.Center
         StringFormat1.Trimming = System.Drawing.StringTrimming.Character
-        Me.Cj1.TextFormat = StringFormat1
-        Me.Cj1.Font = New System.Drawing.Font("宋体", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
-        Me.Cj1.ForeColor = System.Drawing.Color.Red
-        Me.Cj1.ColumnLink = Nothing
-        Me.Cj1.Location = New System.Drawing.Point(69, 107)
-        Me.Cj1.ContentKind = CType(0, Short)
-        Me.Cj1.ContentVariant = CType(0, Long)
-        Me.Cj1.Margin = New System.Windows.Forms.Padding(4, 4, 4, 4)
-        Me.Cj1.SelectState = CType(0, Short)
-        Me.Cj1.Name = "Cj1"
-        Me.Cj1.KeyName = Nothing
-        Me.Cj1.Size = New System.Drawing.Size(447, 249)
-        Me.Cj1.TabIndex = 1
-        Me.Cj1.DisplayText = "请裁剪合适的图片大小"
-        Me.Cj1.Digits = CType(0, Short)
+        Me.CropFrame.TextFormat = StringFormat1
+        Me.CropFrame.Font = New System.Drawing.Font("宋体", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
+        Me.CropFrame.ForeColor = System.Drawing.Color.Red
+        Me.CropFrame.ColumnLink = Nothing
+        Me.CropFrame.Location = New System.Drawing.Point(69, 107)
+        Me.CropFrame.ContentKind = CType(0, Short)
+        Me.CropFrame.ContentVariant = CType(0, Long)
+        Me.CropFrame.Margin = New System.Windows.Forms.Padding(4, 4, 4, 4)
+        Me.CropFrame.SelectState = CType(0, Short)
+        Me.CropFrame.Name = "CropFrame"
+        Me.CropFrame.KeyName = Nothing
+        Me.CropFrame.Size = New System.Drawing.Size(447, 249)
+        Me.CropFrame.TabIndex = 1
+        Me.CropFrame.DisplayText = "请裁剪合适的图片大小"
+        Me.CropFrame.Digits = CType(0, Short)
         '
         'PictureBox1
         '
@@ -84,35 +84,35 @@ Partial Class Form2
         Me.PictureBox1.TabIndex = 2
         Me.PictureBox1.TabStop = False
         '
-        'Lan3
+        'ConfirmButton
         '
-        Me.Lan3.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Lan3.Location = New System.Drawing.Point(533, 453)
-        Me.Lan3.Name = "Lan3"
-        Me.Lan3.Size = New System.Drawing.Size(85, 31)
-        Me.Lan3.TabIndex = 0
-        Me.Lan3.Caption = "确认"
-        Me.Lan3.SubCaption = ""
+        Me.ConfirmButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.ConfirmButton.Location = New System.Drawing.Point(533, 453)
+        Me.ConfirmButton.Name = "ConfirmButton"
+        Me.ConfirmButton.Size = New System.Drawing.Size(85, 31)
+        Me.ConfirmButton.TabIndex = 0
+        Me.ConfirmButton.Caption = "确认"
+        Me.ConfirmButton.SubCaption = ""
         '
-        'Lan2
+        'CropButton
         '
-        Me.Lan2.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Lan2.Location = New System.Drawing.Point(110, 456)
-        Me.Lan2.Name = "Lan2"
-        Me.Lan2.Size = New System.Drawing.Size(85, 31)
-        Me.Lan2.TabIndex = 0
-        Me.Lan2.Caption = "裁剪图片大小"
-        Me.Lan2.SubCaption = ""
+        Me.CropButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.CropButton.Location = New System.Drawing.Point(110, 456)
+        Me.CropButton.Name = "CropButton"
+        Me.CropButton.Size = New System.Drawing.Size(85, 31)
+        Me.CropButton.TabIndex = 0
+        Me.CropButton.Caption = "裁剪图片大小"
+        Me.CropButton.SubCaption = ""
         '
-        'Lan1
+        'OpenButton
         '
-        Me.Lan1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Lan1.Location = New System.Drawing.Point(212, 456)
-        Me.Lan1.Name = "Lan1"
-        Me.Lan1.Size = New System.Drawing.Size(85, 31)
-        Me.Lan1.TabIndex = 0
-        Me.Lan1.Caption = "打开图片底图"
-        Me.Lan1.SubCaption = ""
+        Me.OpenButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.OpenButton.Location = New System.Drawing.Point(212, 456)
+        Me.OpenButton.Name = "OpenButton"
+        Me.OpenButton.Size = New System.Drawing.Size(85, 31)
+        Me.OpenButton.TabIndex = 0
+        Me.OpenButton.Caption = "打开图片底图"
+        Me.OpenButton.SubCaption = ""
         '
         'CheckBox1
         '
@@ -145,9 +145,9 @@ Partial Class Form2
         Me.Controls.Add(Me.CheckBox1)
         Me.Controls.Add(Me.PictureBox1)
         Me.Controls.Add(Me.Panel1)
-        Me.Controls.Add(Me.Lan3)
-        Me.Controls.Add(Me.Lan2)
-        Me.Controls.Add(Me.Lan1)
+        Me.Controls.Add(Me.ConfirmButton)
+        Me.Controls.Add(Me.CropButton)
+        Me.Controls.Add(Me.OpenButton)
         Me.Name = "Form2"
         Me.ShowIcon = False
         Me.Text = "打开图片底图"
@@ -157,12 +157,12 @@ Partial Class Form2
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents Lan1 As ReceiptPrinter.RoundedButton
-    Friend WithEvents Lan2 As ReceiptPrinter.RoundedButton
-    Friend WithEvents Lan3 As ReceiptPrinter.RoundedButton
+    Friend WithEvents OpenButton As ReceiptPrinter.RoundedButton
+    Friend WithEvents CropButton As ReceiptPrinter.RoundedButton
+    Friend WithEvents ConfirmButton As ReceiptPrinter.RoundedButton
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
-    Friend WithEvents Cj1 As ReceiptPrinter.ResizableLabel
+    Friend WithEvents CropFrame As ReceiptPrinter.ResizableLabel
     Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
     Friend WithEvents CheckBox2 As System.Windows.Forms.CheckBox
 End Class

@@ -5,36 +5,36 @@
 Public Class Form2
     Public CroppedImage As Bitmap
     Public HasCroppedImage As Boolean
-    Private fn As String = ""
+    Private fileName As String = ""
 
-    Private Sub Lan2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Lan2.Click
-        If fn = "" Then Exit Sub
-        Dim bm As Bitmap = New Bitmap(fn)
-        Dim bmw As Integer = CInt(bm.Width)
-        Dim bmh As Integer = CInt(bm.Height)
-        ' m is the smaller fit ratio, which is the scale of the Zoom-laid-out background.
-        Dim m1 As Single = Panel1.Width / bm.Width
-        Dim m2 As Single = Panel1.Height / bm.Height
-        Dim m As Single
-        If m1 > m2 Then m = m2 Else m = m1
-        ' jjx and jjy are the blank margin on each side, in image pixels, along the axis that does
+    Private Sub CropButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CropButton.Click
+        If fileName = "" Then Exit Sub
+        Dim picture As Bitmap = New Bitmap(fileName)
+        Dim bmw As Integer = CInt(picture.Width)
+        Dim bmh As Integer = CInt(picture.Height)
+        ' fit is the smaller fit ratio, which is the scale of the Zoom-laid-out background.
+        Dim fitX As Single = Panel1.Width / picture.Width
+        Dim fitY As Single = Panel1.Height / picture.Height
+        Dim fit As Single
+        If fitX > fitY Then fit = fitY Else fit = fitX
+        ' marginX and marginY are the blank margin on each side, in image pixels, along the axis that does
         ' not fill the panel.
-        Dim jjx As Single
-        If Panel1.Width / m > bm.Width Then
-            jjx = (Panel1.Width / m - bm.Width) / 2
+        Dim marginX As Single
+        If Panel1.Width / fit > picture.Width Then
+            marginX = (Panel1.Width / fit - picture.Width) / 2
         End If
-        Dim jjy As Single
-        If Panel1.Height / m > bm.Height Then
-            jjy = (Panel1.Height / m - bm.Height) / 2
+        Dim marginY As Single
+        If Panel1.Height / fit > picture.Height Then
+            marginY = (Panel1.Height / fit - picture.Height) / 2
         End If
-        ' Maps Cj1 from panel pixels to image pixels. A 1206x600 image gives m=0.5 and
-        ' jjy=(870-600)/2=135, so Cj1 at (69,107) becomes (138,79), sized 894x498. Clone needs
+        ' Maps CropFrame from panel pixels to image pixels. A 1206x600 image gives fit=0.5 and
+        ' marginY=(870-600)/2=135, so CropFrame at (69,107) becomes (138,79), sized 894x498. Clone needs
         ' this rectangle to lie inside the bitmap, so the part over the blank margin is cut off.
-        Dim re As Rectangle = New Rectangle((Cj1.Left / m) - jjx, (Cj1.Top / m) - jjy, Cj1.Width / m, Cj1.Height / m)
-        re.Intersect(New Rectangle(0, 0, bm.Width, bm.Height))
-        Dim bm_new As Bitmap = bm.Clone(re, Imaging.PixelFormat.Undefined)
-        bm.Dispose()
-        PictureBox1.BackgroundImage = bm_new
+        Dim crop As Rectangle = New Rectangle((CropFrame.Left / fit) - marginX, (CropFrame.Top / fit) - marginY, CropFrame.Width / fit, CropFrame.Height / fit)
+        crop.Intersect(New Rectangle(0, 0, picture.Width, picture.Height))
+        Dim cropped As Bitmap = picture.Clone(crop, Imaging.PixelFormat.Undefined)
+        picture.Dispose()
+        PictureBox1.BackgroundImage = cropped
     End Sub
 
     ''' <summary>
@@ -47,7 +47,7 @@ Public Class Form2
         Else
             CheckBox1.Checked = True
         End If
-        Cj1.Visible = CheckBox2.Checked
+        CropFrame.Visible = CheckBox2.Checked
     End Sub
 
     Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged
@@ -56,47 +56,43 @@ Public Class Form2
         Else
             CheckBox2.Checked = True
         End If
-        Cj1.Visible = CheckBox2.Checked
+        CropFrame.Visible = CheckBox2.Checked
     End Sub
 
-    Private Sub Lan3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Lan3.Click
-
-    End Sub
-
-    Private Sub Lan1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Lan1.Click
-        Dim op As OpenFileDialog = New OpenFileDialog
-        op.Filter = "图片文件|*.bmp;*.jpg;*.jpeg"
-        If op.ShowDialog = Windows.Forms.DialogResult.OK Then
-            fn = op.FileName
+    Private Sub OpenButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenButton.Click
+        Dim dialog As OpenFileDialog = New OpenFileDialog
+        dialog.Filter = "图片文件|*.bmp;*.jpg;*.jpeg"
+        If dialog.ShowDialog = Windows.Forms.DialogResult.OK Then
+            fileName = dialog.FileName
             If Panel1.BackgroundImage IsNot Nothing Then Panel1.BackgroundImage.Dispose()
-            Panel1.BackgroundImage = Image.FromFile(op.FileName)
+            Panel1.BackgroundImage = Image.FromFile(dialog.FileName)
         End If
     End Sub
 
-    Private Sub Lan3_Load_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Lan3.Click
-        If fn <> "" Then
+    Private Sub ConfirmButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConfirmButton.Click
+        If fileName <> "" Then
             If CheckBox2.Checked = True Then
-                Dim bm As Bitmap = New Bitmap(fn)
-                Dim bmw As Integer = CInt(bm.Width)
-                Dim bmh As Integer = CInt(bm.Height)
-                Dim m1 As Single = Panel1.Width / bm.Width
-                Dim m2 As Single = Panel1.Height / bm.Height
-                Dim m As Single
-                If m1 > m2 Then m = m2 Else m = m1
-                Dim jjx As Single
-                If Panel1.Width / m > bm.Width Then
-                    jjx = (Panel1.Width / m - bm.Width) / 2
+                Dim picture As Bitmap = New Bitmap(fileName)
+                Dim bmw As Integer = CInt(picture.Width)
+                Dim bmh As Integer = CInt(picture.Height)
+                Dim fitX As Single = Panel1.Width / picture.Width
+                Dim fitY As Single = Panel1.Height / picture.Height
+                Dim fit As Single
+                If fitX > fitY Then fit = fitY Else fit = fitX
+                Dim marginX As Single
+                If Panel1.Width / fit > picture.Width Then
+                    marginX = (Panel1.Width / fit - picture.Width) / 2
                 End If
-                Dim jjy As Single
-                If Panel1.Height / m > bm.Height Then
-                    jjy = (Panel1.Height / m - bm.Height) / 2
+                Dim marginY As Single
+                If Panel1.Height / fit > picture.Height Then
+                    marginY = (Panel1.Height / fit - picture.Height) / 2
                 End If
-                Dim re As Rectangle = New Rectangle((Cj1.Left / m) - jjx, (Cj1.Top / m) - jjy, Cj1.Width / m, Cj1.Height / m)
-                re.Intersect(New Rectangle(0, 0, bm.Width, bm.Height))
-                CroppedImage = bm.Clone(re, Imaging.PixelFormat.Undefined)
-                bm.Dispose()
+                Dim crop As Rectangle = New Rectangle((CropFrame.Left / fit) - marginX, (CropFrame.Top / fit) - marginY, CropFrame.Width / fit, CropFrame.Height / fit)
+                crop.Intersect(New Rectangle(0, 0, picture.Width, picture.Height))
+                CroppedImage = picture.Clone(crop, Imaging.PixelFormat.Undefined)
+                picture.Dispose()
             Else
-                CroppedImage = New Bitmap(fn)
+                CroppedImage = New Bitmap(fileName)
             End If
             HasCroppedImage = True
         Else

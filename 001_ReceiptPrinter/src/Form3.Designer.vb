@@ -23,10 +23,10 @@ Partial Class Form3
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.ListBox1 = New System.Windows.Forms.ListBox
-        Me.Lan1 = New ReceiptPrinter.RoundedButton
-        Me.Lan2 = New ReceiptPrinter.RoundedButton
+        Me.EditButton = New ReceiptPrinter.RoundedButton
+        Me.ExitButton = New ReceiptPrinter.RoundedButton
         Me.Label1 = New System.Windows.Forms.Label
-        Me.Lan3 = New ReceiptPrinter.RoundedButton
+        Me.DeleteButton = New ReceiptPrinter.RoundedButton
         Me.SuspendLayout()
         '
         'ListBox1
@@ -38,23 +38,23 @@ Partial Class Form3
         Me.ListBox1.Size = New System.Drawing.Size(243, 160)
         Me.ListBox1.TabIndex = 0
         '
-        'Lan1
+        'EditButton
         '
-        Me.Lan1.Location = New System.Drawing.Point(27, 224)
-        Me.Lan1.Name = "Lan1"
-        Me.Lan1.Size = New System.Drawing.Size(67, 31)
-        Me.Lan1.TabIndex = 1
-        Me.Lan1.Caption = "修改模板"
-        Me.Lan1.SubCaption = ""
+        Me.EditButton.Location = New System.Drawing.Point(27, 224)
+        Me.EditButton.Name = "EditButton"
+        Me.EditButton.Size = New System.Drawing.Size(67, 31)
+        Me.EditButton.TabIndex = 1
+        Me.EditButton.Caption = "修改模板"
+        Me.EditButton.SubCaption = ""
         '
-        'Lan2
+        'ExitButton
         '
-        Me.Lan2.Location = New System.Drawing.Point(203, 224)
-        Me.Lan2.Name = "Lan2"
-        Me.Lan2.Size = New System.Drawing.Size(67, 31)
-        Me.Lan2.TabIndex = 2
-        Me.Lan2.Caption = "退 出"
-        Me.Lan2.SubCaption = ""
+        Me.ExitButton.Location = New System.Drawing.Point(203, 224)
+        Me.ExitButton.Name = "ExitButton"
+        Me.ExitButton.Size = New System.Drawing.Size(67, 31)
+        Me.ExitButton.TabIndex = 2
+        Me.ExitButton.Caption = "退 出"
+        Me.ExitButton.SubCaption = ""
         '
         'Label1
         '
@@ -67,24 +67,24 @@ Partial Class Form3
         Me.Label1.TabIndex = 3
         Me.Label1.Text = "请选择要修改的票据模板"
         '
-        'Lan3
+        'DeleteButton
         '
-        Me.Lan3.Location = New System.Drawing.Point(118, 224)
-        Me.Lan3.Name = "Lan3"
-        Me.Lan3.Size = New System.Drawing.Size(67, 31)
-        Me.Lan3.TabIndex = 4
-        Me.Lan3.Caption = "删除模板"
-        Me.Lan3.SubCaption = ""
+        Me.DeleteButton.Location = New System.Drawing.Point(118, 224)
+        Me.DeleteButton.Name = "DeleteButton"
+        Me.DeleteButton.Size = New System.Drawing.Size(67, 31)
+        Me.DeleteButton.TabIndex = 4
+        Me.DeleteButton.Caption = "删除模板"
+        Me.DeleteButton.SubCaption = ""
         '
         'Form3
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(301, 280)
-        Me.Controls.Add(Me.Lan3)
+        Me.Controls.Add(Me.DeleteButton)
         Me.Controls.Add(Me.Label1)
-        Me.Controls.Add(Me.Lan2)
-        Me.Controls.Add(Me.Lan1)
+        Me.Controls.Add(Me.ExitButton)
+        Me.Controls.Add(Me.EditButton)
         Me.Controls.Add(Me.ListBox1)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
@@ -96,8 +96,8 @@ Partial Class Form3
 
     End Sub
     Friend WithEvents ListBox1 As System.Windows.Forms.ListBox
-    Friend WithEvents Lan1 As ReceiptPrinter.RoundedButton
-    Friend WithEvents Lan2 As ReceiptPrinter.RoundedButton
+    Friend WithEvents EditButton As ReceiptPrinter.RoundedButton
+    Friend WithEvents ExitButton As ReceiptPrinter.RoundedButton
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents Lan3 As ReceiptPrinter.RoundedButton
+    Friend WithEvents DeleteButton As ReceiptPrinter.RoundedButton
 End Class

@@ -4,42 +4,42 @@
 Public Class Form3
     Public SelectedName As String = ""
     Private Sub Form3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim mo() As String = ListReceiptNames()
+        Dim names() As String = ListReceiptNames()
         ListBox1.Items.Clear()
-        Dim s As String
-        For Each s In mo
+        Dim name As String
+        For Each name In names
             ' Nothing entries from ListReceiptNames are skipped.
-            If s Is Nothing = True Then
+            If name Is Nothing = True Then
             Else
-                ListBox1.Items.Add(s)
+                ListBox1.Items.Add(name)
             End If
 
-        Next s
+        Next name
     End Sub
 
-    Private Sub Lan1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Lan1.Click
+    Private Sub EditButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditButton.Click
         If ListBox1.SelectedIndex < 0 Then
             MsgBox("请选择要修改的票据", MsgBoxStyle.Information, "小菜鸟票据软件")
             Exit Sub
         End If
-        Dim s As String = CType(ListBox1.Items(ListBox1.SelectedIndex), String)
-        SelectedName = s
+        Dim name As String = CType(ListBox1.Items(ListBox1.SelectedIndex), String)
+        SelectedName = name
         Me.Close()
     End Sub
 
-    Private Sub Lan2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Lan2.Click
+    Private Sub ExitButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitButton.Click
         Me.Close()
     End Sub
 
-    Private Sub Lan3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Lan3.Click
+    Private Sub DeleteButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteButton.Click
         If ListBox1.SelectedIndex < 0 Then
             MsgBox("请选择要删除的票据", MsgBoxStyle.Information, "小菜鸟票据软件")
             Exit Sub
         End If
-        Dim s As String = CType(ListBox1.Items(ListBox1.SelectedIndex), String)
+        Dim name As String = CType(ListBox1.Items(ListBox1.SelectedIndex), String)
         ' The entry leaves the list only after DeleteReceiptData returns, so if DeleteReceiptData throws, the name stays
         ' listed.
-        Call DeleteReceiptData(s)
+        Call DeleteReceiptData(name)
         ListBox1.Items.RemoveAt(ListBox1.SelectedIndex)
         Call BuildTemplateMenu()
     End Sub

@@ -6,15 +6,15 @@ Public Class Form7
     Private Sub Form7_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The file dialog opens as soon as the form loads. If it is cancelled, FileName stays ""
         ' and PageBitmap stays Nothing.
-        openfn()
+        OpenPicture()
     End Sub
-    Private Sub openfn()
-        Dim ofd As New OpenFileDialog
-        ofd.Filter = "图片文件|*.bmp;*.jpg;*.jpeg"
-        If ofd.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            FileName = ofd.FileName
+    Private Sub OpenPicture()
+        Dim dialog As New OpenFileDialog
+        dialog.Filter = "图片文件|*.bmp;*.jpg;*.jpeg"
+        If dialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            FileName = dialog.FileName
             ' GDI+ keeps the file open for as long as the image loaded from it is alive.
-            PageBitmap = Drawing.Image.FromFile(ofd.FileName)
+            PageBitmap = Drawing.Image.FromFile(dialog.FileName)
             Panel1.BackgroundImage = PageBitmap
             ' A zero resolution would divide by zero. Pixels divided by DPI gives inches, and 2.54
             ' turns inches into centimetres, so 600 px at 300 DPI gives 2 in, or 5.08 cm.
@@ -31,13 +31,13 @@ Public Class Form7
         End If
     End Sub
 
-    Private Sub Lan2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConfirmButton.Click
+    Private Sub ConfirmButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConfirmButton.Click
         Me.Text = "ok"
         ScaleToImage = Me.CheckBox1.Checked
         Me.Close()
     End Sub
 
-    Private Sub Lan1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles RotateButton.Click
+    Private Sub RotateButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles RotateButton.Click
         ' An empty FileName means no image was loaded, so PageBitmap is Nothing.
         If FileName = "" Then
             MsgBox("请先选择图片")

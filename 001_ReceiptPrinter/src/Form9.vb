@@ -3,13 +3,13 @@ Public Class Form9
     Public ContentVariant As Short
     Public Digits As Short
     Public DataTypeLocked As Boolean
-    Private Sub Form3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub Form9_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         TextFormatCombo.SelectedIndex = 0
         NumberFormatCombo.SelectedIndex = 0
         CurrencyFormatCombo.SelectedIndex = 0
         DateFormatCombo.SelectedIndex = 0
         BooleanFormatCombo.SelectedIndex = 0
-        Call setcbv()
+        Call HideFormatBoxes()
         ' All format combos share one position, since only one is visible at a time.
         NumberFormatCombo.Top = TextFormatCombo.Top
         CurrencyFormatCombo.Top = TextFormatCombo.Top
@@ -30,10 +30,10 @@ Public Class Form9
 
         ' Restores the saved choices after the defaults above; a secondary value outside the
         ' up-down's range or the unit list throws.
-        Call setlsa(ContentKind, ContentVariant, Digits)
+        Call ShowSavedFormat(ContentKind, ContentVariant, Digits)
 
     End Sub
-    Private Sub setcbv()
+    Private Sub HideFormatBoxes()
         TextFormatCombo.Visible = False
         NumberFormatCombo.Visible = False
         CurrencyFormatCombo.Visible = False
@@ -47,7 +47,7 @@ Public Class Form9
 
     Private Sub ListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox1.SelectedIndexChanged
 
-        Call setcbv()
+        Call HideFormatBoxes()
         Select Case ListBox1.SelectedIndex
             Case 0
                 TextFormatCombo.Visible = True
@@ -67,24 +67,24 @@ Public Class Form9
 
     End Sub
 
-    Private Sub setlsa(ByVal k1 As Short, ByVal k2 As Short, ByVal xxs As Short)
-        Select Case k1
+    Private Sub ShowSavedFormat(ByVal kind As Short, ByVal formatIndex As Short, ByVal digits As Short)
+        Select Case kind
             Case 0
-                TextFormatCombo.SelectedIndex = k2
+                TextFormatCombo.SelectedIndex = formatIndex
             Case 1
-                NumberFormatCombo.SelectedIndex = k2
-                DecimalPlacesUpDown.Value = xxs
+                NumberFormatCombo.SelectedIndex = formatIndex
+                DecimalPlacesUpDown.Value = digits
             Case 2
-                CurrencyFormatCombo.SelectedIndex = k2
-                DigitUnitCombo.SelectedIndex = xxs
+                CurrencyFormatCombo.SelectedIndex = formatIndex
+                DigitUnitCombo.SelectedIndex = digits
             Case 3
-                DateFormatCombo.SelectedIndex = k2
+                DateFormatCombo.SelectedIndex = formatIndex
             Case 4
-                BooleanFormatCombo.SelectedIndex = k2
+                BooleanFormatCombo.SelectedIndex = formatIndex
         End Select
     End Sub
 
-    Private Sub Lan1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveButton.Click
+    Private Sub SaveButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveButton.Click
         ' The title becomes "ok" only on Save, so a Cancel close leaves the original title and the
         ' fields unchanged.
         Me.Text = "ok"
@@ -113,7 +113,7 @@ Public Class Form9
         Me.Close()
     End Sub
 
-    Private Sub Lan2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton.Click
+    Private Sub CancelButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton.Click
 
         Me.Close()
 

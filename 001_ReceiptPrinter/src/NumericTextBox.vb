@@ -1,5 +1,5 @@
 Public Class NumericTextBox
-    Private _ss As Short
+    Private _numericMode As Short
 
     Public Sub New()
         MyBase.New()
@@ -8,10 +8,10 @@ Public Class NumericTextBox
 
     Property NumericMode() As Short
         Get
-            Return _ss
+            Return _numericMode
         End Get
         Set(ByVal value As Short)
-            _ss = value
+            _numericMode = value
         End Set
     End Property
 

@@ -4,39 +4,35 @@ Imports Microsoft.Office.Interop.Excel
 
 Public Class ReceiptRibbon
 
-    ''' <summary>
-    ''' The Handles clause picks the button, not the method name. This runs for NewTemplateButton,
-    ''' and Button3_Click_1 is the one for Button3.
-    ''' </summary>
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles NewTemplateButton.Click
-        Dim pr As New TemplateDesignerForm()
-        pr.ShowDialog()
+    Private Sub NewTemplateButton_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles NewTemplateButton.Click
+        Dim designer As New TemplateDesignerForm()
+        designer.ShowDialog()
 
     End Sub
 
-    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles EditTemplateButton.Click
+    Private Sub EditTemplateButton_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles EditTemplateButton.Click
         ' Nothing means there are no saved templates, so the picker is never shown empty.
         If ReceiptData.ListReceiptNames() Is Nothing Then
             MsgBox("您还没有票据票据，请点新增票据。", 64, "小菜鸟票据软件")
             Exit Sub
         End If
-        Dim pnm As New Form3()
+        Dim picker As New Form3()
 
-        pnm.ShowDialog()
+        picker.ShowDialog()
 
         ' An empty name, which Nothing also equals here, opens no designer.
-        If pnm.SelectedName <> "" Then
-            Dim pr As New TemplateDesignerForm()
+        If picker.SelectedName <> "" Then
+            Dim designer As New TemplateDesignerForm()
             ' Set before ShowDialog, because the modal call returns only after the designer
             ' closes.
-            pr.TemplateName = pnm.SelectedName
-            pr.ShowDialog()
+            designer.TemplateName = picker.SelectedName
+            designer.ShowDialog()
         End If
 
 
     End Sub
 
-    Private Sub bn1_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles PrintButton.Click
+    Private Sub PrintButton_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles PrintButton.Click
         If prmenu.Templates Is Nothing Then
             MsgBox("提示：您没有票据模板。", 64, "小菜鸟票据软件")
             Exit Sub
@@ -99,22 +95,22 @@ Public Class ReceiptRibbon
         Return Nothing
     End Function
 
-    Private Sub xz_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles DownloadButton.Click
+    Private Sub DownloadButton_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles DownloadButton.Click
         System.Diagnostics.Process.Start("http://receipt-tool.example/mb.aspx")
     End Sub
 
-    Private Sub hlp_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles AboutButton.Click
-        Dim hl As New Form8
-        hl.ShowDialog()
-        hl.Dispose()
+    Private Sub AboutButton_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles AboutButton.Click
+        Dim about As New Form8
+        about.ShowDialog()
+        about.Dispose()
 
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles Button2.Click
+    Private Sub CustomizeButton_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles CustomizeButton.Click
         System.Diagnostics.Process.Start("http://receipt-tool.example/dzpr.aspx")
     End Sub
 
-    Private Sub Button3_Click_1(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles Button3.Click
+    Private Sub HelpButton_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles HelpButton.Click
         System.Diagnostics.Process.Start("http://receipt-tool.example/help/xclsy.aspx")
 
     End Sub

@@ -50,10 +50,10 @@ Partial Class ReceiptRibbon
         Me.EditTemplateButton = Me.Factory.CreateRibbonButton
         Me.Group3 = Me.Factory.CreateRibbonGroup
         Me.DownloadButton = Me.Factory.CreateRibbonButton
-        Me.Button2 = Me.Factory.CreateRibbonButton
+        Me.CustomizeButton = Me.Factory.CreateRibbonButton
         Me.Group5 = Me.Factory.CreateRibbonGroup
         Me.AboutButton = Me.Factory.CreateRibbonButton
-        Me.Button3 = Me.Factory.CreateRibbonButton
+        Me.HelpButton = Me.Factory.CreateRibbonButton
         Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
         Me.ReceiptTab.SuspendLayout()
         Me.Group1.SuspendLayout()
@@ -111,7 +111,7 @@ Partial Class ReceiptRibbon
         'Group3
         '
         Me.Group3.Items.Add(Me.DownloadButton)
-        Me.Group3.Items.Add(Me.Button2)
+        Me.Group3.Items.Add(Me.CustomizeButton)
         Me.Group3.Label = "模板下载与订制"
         Me.Group3.Name = "Group3"
         '
@@ -123,18 +123,18 @@ Partial Class ReceiptRibbon
         Me.DownloadButton.Name = "xz"
         Me.DownloadButton.ShowImage = True
         '
-        'Button2
+        'CustomizeButton
         '
-        Me.Button2.ControlSize = Microsoft.Office.Core.RibbonControlSize.RibbonControlSizeLarge
-        Me.Button2.Image = CType(resources.GetObject("Button2.Image"), System.Drawing.Image)
-        Me.Button2.Label = "模板订制"
-        Me.Button2.Name = "Button2"
-        Me.Button2.ShowImage = True
+        Me.CustomizeButton.ControlSize = Microsoft.Office.Core.RibbonControlSize.RibbonControlSizeLarge
+        Me.CustomizeButton.Image = CType(resources.GetObject("Button2.Image"), System.Drawing.Image)
+        Me.CustomizeButton.Label = "模板订制"
+        Me.CustomizeButton.Name = "Button2"
+        Me.CustomizeButton.ShowImage = True
         '
         'Group5
         '
         Me.Group5.Items.Add(Me.AboutButton)
-        Me.Group5.Items.Add(Me.Button3)
+        Me.Group5.Items.Add(Me.HelpButton)
         Me.Group5.Label = "帮助"
         Me.Group5.Name = "Group5"
         '
@@ -146,13 +146,13 @@ Partial Class ReceiptRibbon
         Me.AboutButton.Name = "hlp"
         Me.AboutButton.ShowImage = True
         '
-        'Button3
+        'HelpButton
         '
-        Me.Button3.ControlSize = Microsoft.Office.Core.RibbonControlSize.RibbonControlSizeLarge
-        Me.Button3.Image = CType(resources.GetObject("Button3.Image"), System.Drawing.Image)
-        Me.Button3.Label = "软件帮助"
-        Me.Button3.Name = "Button3"
-        Me.Button3.ShowImage = True
+        Me.HelpButton.ControlSize = Microsoft.Office.Core.RibbonControlSize.RibbonControlSizeLarge
+        Me.HelpButton.Image = CType(resources.GetObject("Button3.Image"), System.Drawing.Image)
+        Me.HelpButton.Label = "软件帮助"
+        Me.HelpButton.Name = "Button3"
+        Me.HelpButton.ShowImage = True
         '
         'Timer1
         '
@@ -187,9 +187,9 @@ Partial Class ReceiptRibbon
     Friend WithEvents AboutButton As Microsoft.Office.Tools.Ribbon.RibbonButton
     Friend WithEvents Timer1 As System.Windows.Forms.Timer
     Protected WithEvents ReceiptTab As Microsoft.Office.Tools.Ribbon.RibbonTab
-    Friend WithEvents Button2 As Microsoft.Office.Tools.Ribbon.RibbonButton
+    Friend WithEvents CustomizeButton As Microsoft.Office.Tools.Ribbon.RibbonButton
     Friend WithEvents Group5 As Microsoft.Office.Tools.Ribbon.RibbonGroup
-    Friend WithEvents Button3 As Microsoft.Office.Tools.Ribbon.RibbonButton
+    Friend WithEvents HelpButton As Microsoft.Office.Tools.Ribbon.RibbonButton
 End Class
 
 <System.Diagnostics.DebuggerNonUserCode()> _

@@ -46,11 +46,11 @@ Public Class DialogTests
         End Using
         Dim f As New Form2
         f.Show()
-        GetType(Form2).GetField("fn", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, file)
+        GetType(Form2).GetField("fileName", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, file)
         f.CheckBox2.Checked = True
-        Click(f.Lan2)
+        Click(f.CropButton)
         Assert.Equal(100, f.PictureBox1.BackgroundImage.Height)
-        Click(f.Lan3)
+        Click(f.ConfirmButton)
         Assert.True(f.HasCroppedImage)
         Assert.Equal(100, f.CroppedImage.Height)
         IO.File.Delete(file)
@@ -105,12 +105,12 @@ Public Class DialogTests
                                      Return
                                  End If
                                  Dim pick = DirectCast(d, Form3)
-                                 Click(pick.Lan1)
+                                 Click(pick.EditButton)
                                  pick.ListBox1.SelectedIndex = 1
-                                 Click(pick.Lan3)
-                                 Click(pick.Lan3)
+                                 Click(pick.DeleteButton)
+                                 Click(pick.DeleteButton)
                                  pick.ListBox1.SelectedIndex = 0
-                                 Click(pick.Lan1)
+                                 Click(pick.EditButton)
                              End Sub)
         Assert.Equal({"请选择要修改的票据", "请选择要删除的票据"}, said)
         Assert.Equal("修改票据模板—票据1", opened)
