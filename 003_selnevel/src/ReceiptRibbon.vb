@@ -263,7 +263,7 @@ Partial Public Class ReceiptRibbon
 
         loobbh = updcn()
         If sxbh.UpdateError = "" Then
-            If Val(loobbh.Version) < Val(sxbh.Title) Then
+            If Val(loobbh.Version) < Val(sxbh.Version) Then
                 My.Computer.FileSystem.CreateDirectory(yn)
                 If crxml(sxbh) Then
                     Try
@@ -293,7 +293,7 @@ Partial Public Class ReceiptRibbon
 
             Dim es As XmlElement = ele
 
-            es.SetAttribute("bb", sbh.Title)
+            es.SetAttribute("bb", sbh.Version)
             es.SetAttribute("sm", sbh.Summary)
 
 
@@ -303,7 +303,7 @@ Partial Public Class ReceiptRibbon
                 Dim ele5 As XmlElement = docx.CreateElement("cn")
                 ele5.SetAttribute("name", b.name)
                 ele5.SetAttribute("size", b.size)
-                ele5.SetAttribute("bb", b.Label)
+                ele5.SetAttribute("bb", b.Version)
                 ele5.SetAttribute("url", b.url)
                 ele.AppendChild(ele5)
 

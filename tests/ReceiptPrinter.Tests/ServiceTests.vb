@@ -81,9 +81,9 @@ Public Class ServiceTests
         Dim updates As New Remote.Update.UpdateClient
         Assert.Equal("2.5", updates.CheckUpdate())
         Dim info = updates.ListUpdates()
-        Assert.Equal({"2.5", "新版本"}, {info.Title, info.Summary})
+        Assert.Equal({"2.5", "新版本"}, {info.Version, info.Summary})
         Assert.Equal({"ReceiptPrinter.dll", "帮助.txt"}, info.Files.Select(Function(f) f.name))
-        Assert.Equal({"2.5", "1.0"}, info.Files.Select(Function(f) f.Label))
+        Assert.Equal({"2.5", "1.0"}, info.Files.Select(Function(f) f.Version))
         Assert.Equal({3L, 1L}, info.Files.Select(Function(f) f.size))
         Using web As New Net.WebClient
             For Each f In info.Files

@@ -177,7 +177,7 @@ Namespace Global.Remote.Update
         End Property
 
         <System.Xml.Serialization.XmlElementAttribute("bb")>  _
-        Public Property Title() As String
+        Public Property Version() As String
             Get
                 Return Me.bbField
             End Get
@@ -244,7 +244,7 @@ Namespace Global.Remote.Update
         End Property
 
         <System.Xml.Serialization.XmlElementAttribute("bb")>  _
-        Public Property Label() As String
+        Public Property Version() As String
             Get
                 Return Me.bbField
             End Get
