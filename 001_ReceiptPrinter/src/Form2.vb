@@ -10,8 +10,6 @@ Public Class Form2
     Private Sub CropButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CropButton.Click
         If fileName = "" Then Exit Sub
         Dim picture As Bitmap = New Bitmap(fileName)
-        Dim bmw As Integer = CInt(picture.Width)
-        Dim bmh As Integer = CInt(picture.Height)
         ' fit is the smaller fit ratio, which is the scale of the Zoom-laid-out background.
         Dim fitX As Single = Panel1.Width / picture.Width
         Dim fitY As Single = Panel1.Height / picture.Height
@@ -73,8 +71,6 @@ Public Class Form2
         If fileName <> "" Then
             If CheckBox2.Checked = True Then
                 Dim picture As Bitmap = New Bitmap(fileName)
-                Dim bmw As Integer = CInt(picture.Width)
-                Dim bmh As Integer = CInt(picture.Height)
                 Dim fitX As Single = Panel1.Width / picture.Width
                 Dim fitY As Single = Panel1.Height / picture.Height
                 Dim fit As Single

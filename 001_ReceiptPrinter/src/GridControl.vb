@@ -370,12 +370,12 @@ Public Class GridControl
     End Sub
     Private Sub DrawSelection(g As Graphics)
         If SelectedGroup < 0 Then Return
-        Dim _rf As RectangleF
-        _rf = SelectionBounds()
+        Dim selection As RectangleF
+        selection = SelectionBounds()
         ' Alpha 60 of 255 lets the text show through the selection.
-        Dim sbr As New SolidBrush(Color.FromArgb(60, 0, 0, 255))
-        g.FillRectangle(sbr, _rf)
-        sbr.Dispose()
+        Dim brush As New SolidBrush(Color.FromArgb(60, 0, 0, 255))
+        g.FillRectangle(brush, selection)
+        brush.Dispose()
     End Sub
     Private Sub DrawBorder(g As Graphics)
         Dim rf As Rectangle, linePen As Pen
@@ -1448,7 +1448,7 @@ Public Class GridControl
         End If
     End Sub
     ''' <summary>
-    ''' This is the sum of the widths of the cells before ix, which is the left x of cell ix.
+    ''' This is the sum of the widths of the cells before index, which is the left x of cell index.
     ''' </summary>
     Private Function LeftOfCell(cells() As GridCell, index As Short) As Single '原始记录宽
         LeftOfCell = 0
@@ -1758,7 +1758,7 @@ Public Class GridControl
     ''' <summary>
     ''' The handler receives a copy of the cell.
     ''' </summary>
-    Public Event CellSelected(ByVal dzi As GridCell)
+    Public Event CellSelected(ByVal cell As GridCell)
     Public SelectedIndex, SelectedGroup As Short
     ''' <summary>
     ''' Each band and cell is shrunk by 3 pressX on every side, so presses on a line, where splitters

@@ -373,7 +373,7 @@ Public Class ResizableControl
                             w = Me.Width
                             offsety = (Me.Height - Me.Width) / 2
                         End If
-                        Dim dp As New Pen(Me.ForeColor, 2)
+                        Dim markPen As New Pen(Me.ForeColor, 2)
                         Dim x1, x2, y1, y2 As Single
                         ' Draws a tick when ToYesNo gives "是"; every other result draws a cross.
                         ' For w 32 the tick runs from (4,16) to (12,24) to (28,8), plus the
@@ -383,21 +383,21 @@ Public Class ResizableControl
                             y1 = offsety + w / 2
                             x2 = offset + w / 2 - w / 8
                             y2 = offsety + w - w / 4
-                            g.DrawLine(dp, x1, y1, x2, y2)
+                            g.DrawLine(markPen, x1, y1, x2, y2)
                             x1 = offset + w - w / 8
                             y1 = offsety + w / 4
-                            g.DrawLine(dp, x1, y1, x2, y2)
+                            g.DrawLine(markPen, x1, y1, x2, y2)
                         Else
                             x1 = offset + w / 8
                             y1 = offsety + w / 8
                             x2 = offset + w - w / 8
                             y2 = offsety + w - w / 8
-                            g.DrawLine(dp, x1, y1, x2, y2)
+                            g.DrawLine(markPen, x1, y1, x2, y2)
                             x1 = offset + w / 8
                             y1 = offsety + w - w / 8
                             x2 = offset + w - w / 8
                             y2 = offsety + w / 8
-                            g.DrawLine(dp, x1, y1, x2, y2)
+                            g.DrawLine(markPen, x1, y1, x2, y2)
                         End If
                 End Select
         End Select
@@ -701,21 +701,21 @@ Public Class ResizableControl
         If IsAutoLayout = False Then
             Return rf
         End If
-        Dim rct As Rectangle = rf
+        Dim snapped As Rectangle = rf
         ' The first neighbour within tolerance wins; later ones are not checked.
-        For Each rz As LabelPosition In LabelPositions
-            If rf.Left < rz.X + snapDistance And rf.Left > rz.X - snapDistance Then
-                rct = New Rectangle(rz.X, rct.Top, rct.Width - (rz.X - rf.Left), rct.Height)
+        For Each target As LabelPosition In LabelPositions
+            If rf.Left < target.X + snapDistance And rf.Left > target.X - snapDistance Then
+                snapped = New Rectangle(target.X, snapped.Top, snapped.Width - (target.X - rf.Left), snapped.Height)
                 Exit For
-            ElseIf rf.Left < rz.Width + snapDistance And rf.Left > rz.Width - snapDistance Then
+            ElseIf rf.Left < target.Width + snapDistance And rf.Left > target.Width - snapDistance Then
                 ' Puts the left edge 0.1 mm short of the neighbour's right edge, converted to
                 ' pixels through PixelsPerMmX and ScaleFactor. When 0.1 mm is under half a pixel,
                 ' the offset rounds away.
-                rct = New Rectangle(rz.Width - 0.1 * PixelsPerMmX * ScaleFactor, rct.Top, rct.Width - (rz.Width - 0.1 * PixelsPerMmX * ScaleFactor - rf.Left), rct.Height)
+                snapped = New Rectangle(target.Width - 0.1 * PixelsPerMmX * ScaleFactor, snapped.Top, snapped.Width - (target.Width - 0.1 * PixelsPerMmX * ScaleFactor - rf.Left), snapped.Height)
                 Exit For
             End If
         Next
-        Return rct
+        Return snapped
     End Function
     ''' <summary>
     ''' Snaps the right edge while keeping Left fixed. Against a neighbour's left edge it stops 0.1
@@ -725,17 +725,17 @@ Public Class ResizableControl
         If IsAutoLayout = False Then
             Return rf
         End If
-        Dim rct As Rectangle = rf
-        For Each rz As LabelPosition In LabelPositions
-            If rf.Left + rf.Width < rz.X + snapDistance And rf.Left + rf.Width > rz.X - snapDistance Then
-                rct = New Rectangle(rf.Left, rct.Top, rz.X - rf.Left - 0.1 * PixelsPerMmX * ScaleFactor, rct.Height)
+        Dim snapped As Rectangle = rf
+        For Each target As LabelPosition In LabelPositions
+            If rf.Left + rf.Width < target.X + snapDistance And rf.Left + rf.Width > target.X - snapDistance Then
+                snapped = New Rectangle(rf.Left, snapped.Top, target.X - rf.Left - 0.1 * PixelsPerMmX * ScaleFactor, snapped.Height)
                 Exit For
-            ElseIf rf.Left + rf.Width < rz.Width + snapDistance And rf.Left + rf.Width > rz.Width - snapDistance Then
-                rct = New Rectangle(rf.Left, rct.Top, rz.Width - rf.Left, rct.Height)
+            ElseIf rf.Left + rf.Width < target.Width + snapDistance And rf.Left + rf.Width > target.Width - snapDistance Then
+                snapped = New Rectangle(rf.Left, snapped.Top, target.Width - rf.Left, snapped.Height)
                 Exit For
             End If
         Next
-        Return rct
+        Return snapped
     End Function
     ''' <summary>
     ''' Top-edge counterpart of SnapLeft; the bottom edge stays fixed.
@@ -744,17 +744,17 @@ Public Class ResizableControl
         If IsAutoLayout = False Then
             Return rf
         End If
-        Dim rct As Rectangle = rf
-        For Each rz As LabelPosition In LabelPositions
-            If rf.Top < rz.Y + snapDistance And rf.Top > rz.Y - snapDistance Then
-                rct = New Rectangle(rct.Left, rz.Y, rct.Width, rct.Height - (rz.Y - rf.Top))
+        Dim snapped As Rectangle = rf
+        For Each target As LabelPosition In LabelPositions
+            If rf.Top < target.Y + snapDistance And rf.Top > target.Y - snapDistance Then
+                snapped = New Rectangle(snapped.Left, target.Y, snapped.Width, snapped.Height - (target.Y - rf.Top))
                 Exit For
-            ElseIf rf.Top < rz.Height + snapDistance And rf.Top > rz.Height - snapDistance Then
-                rct = New Rectangle(rct.Left, rz.Height - 0.1 * PixelsPerMmX * ScaleFactor, rct.Width, rct.Height - (rz.Height - 0.1 * PixelsPerMmX * ScaleFactor - rf.Top))
+            ElseIf rf.Top < target.Height + snapDistance And rf.Top > target.Height - snapDistance Then
+                snapped = New Rectangle(snapped.Left, target.Height - 0.1 * PixelsPerMmX * ScaleFactor, snapped.Width, snapped.Height - (target.Height - 0.1 * PixelsPerMmX * ScaleFactor - rf.Top))
                 Exit For
             End If
         Next
-        Return rct
+        Return snapped
     End Function
     ''' <summary>
     ''' Bottom-edge counterpart of SnapRight; the top edge stays fixed.
@@ -763,17 +763,17 @@ Public Class ResizableControl
         If IsAutoLayout = False Then
             Return rf
         End If
-        Dim rct As Rectangle = rf
-        For Each rz As LabelPosition In LabelPositions
-            If rf.Top + rf.Height < rz.Y + snapDistance And rf.Top + rf.Height > rz.Y - snapDistance Then
-                rct = New Rectangle(rct.Left, rct.Top, rct.Width, rz.Y - 0.1 * PixelsPerMmX * ScaleFactor - rf.Top)
+        Dim snapped As Rectangle = rf
+        For Each target As LabelPosition In LabelPositions
+            If rf.Top + rf.Height < target.Y + snapDistance And rf.Top + rf.Height > target.Y - snapDistance Then
+                snapped = New Rectangle(snapped.Left, snapped.Top, snapped.Width, target.Y - 0.1 * PixelsPerMmX * ScaleFactor - rf.Top)
                 Exit For
-            ElseIf rf.Top + rf.Height < rz.Height + snapDistance And rf.Top + rf.Height > rz.Height - snapDistance Then
-                rct = New Rectangle(rct.Left, rct.Top, rct.Width, rz.Height - rf.Top)
+            ElseIf rf.Top + rf.Height < target.Height + snapDistance And rf.Top + rf.Height > target.Height - snapDistance Then
+                snapped = New Rectangle(snapped.Left, snapped.Top, snapped.Width, target.Height - rf.Top)
                 Exit For
             End If
         Next
-        Return rct
+        Return snapped
     End Function
     ''' <summary>
     ''' Moves the control without resizing it. Each of the eight edge alignments is applied at most
@@ -784,43 +784,43 @@ Public Class ResizableControl
         If IsAutoLayout = False Then
             Return rf
         End If
-        Dim rct As Rectangle = rf
+        Dim snapped As Rectangle = rf
         Dim leftOnLeft, leftOnRight, topOnTop, topOnBottom, rightOnLeft, rightOnRight, bottomOnTop, bottomOnBottom As Boolean
-        For Each rz As LabelPosition In LabelPositions
-            If rf.Left < rz.X + snapDistance And rf.Left > rz.X - snapDistance And leftOnLeft = False Then
-                rct = New Rectangle(rz.X, rct.Top, rct.Width, rct.Height)
+        For Each target As LabelPosition In LabelPositions
+            If rf.Left < target.X + snapDistance And rf.Left > target.X - snapDistance And leftOnLeft = False Then
+                snapped = New Rectangle(target.X, snapped.Top, snapped.Width, snapped.Height)
                 leftOnLeft = True
             End If
-            If rf.Left < rz.Width + snapDistance And rf.Left > rz.Width - snapDistance And leftOnRight = False Then
-                rct = New Rectangle(rz.Width - 0.1 * PixelsPerMmX * ScaleFactor, rct.Top, rct.Width, rf.Height)
+            If rf.Left < target.Width + snapDistance And rf.Left > target.Width - snapDistance And leftOnRight = False Then
+                snapped = New Rectangle(target.Width - 0.1 * PixelsPerMmX * ScaleFactor, snapped.Top, snapped.Width, rf.Height)
                 leftOnRight = True
             End If
-            If rf.Top < rz.Y + snapDistance And rf.Top > rz.Y - snapDistance And topOnTop = False Then
-                rct = New Rectangle(rct.Left, rz.Y, rct.Width, rct.Height)
+            If rf.Top < target.Y + snapDistance And rf.Top > target.Y - snapDistance And topOnTop = False Then
+                snapped = New Rectangle(snapped.Left, target.Y, snapped.Width, snapped.Height)
                 topOnTop = True
             End If
-            If rf.Top < rz.Height + snapDistance And rf.Top > rz.Height - snapDistance And topOnBottom = False Then
-                rct = New Rectangle(rct.Left, rz.Height - 0.1 * PixelsPerMmX * ScaleFactor, rct.Width, rct.Height)
+            If rf.Top < target.Height + snapDistance And rf.Top > target.Height - snapDistance And topOnBottom = False Then
+                snapped = New Rectangle(snapped.Left, target.Height - 0.1 * PixelsPerMmX * ScaleFactor, snapped.Width, snapped.Height)
                 topOnBottom = True
             End If
-            If rf.Left + rf.Width < rz.X + snapDistance And rf.Left + rf.Width > rz.X - snapDistance And rightOnLeft = False Then
-                rct = New Rectangle(rz.X - rct.Width + 0.1 * PixelsPerMmX * ScaleFactor, rct.Top, rct.Width, rct.Height)
+            If rf.Left + rf.Width < target.X + snapDistance And rf.Left + rf.Width > target.X - snapDistance And rightOnLeft = False Then
+                snapped = New Rectangle(target.X - snapped.Width + 0.1 * PixelsPerMmX * ScaleFactor, snapped.Top, snapped.Width, snapped.Height)
                 rightOnLeft = True
             End If
-            If rf.Left + rf.Width < rz.Width + snapDistance And rf.Left + rf.Width > rz.Width - snapDistance And rightOnRight = False Then
-                rct = New Rectangle(rz.Width - rct.Width, rct.Top, rct.Width, rf.Height)
+            If rf.Left + rf.Width < target.Width + snapDistance And rf.Left + rf.Width > target.Width - snapDistance And rightOnRight = False Then
+                snapped = New Rectangle(target.Width - snapped.Width, snapped.Top, snapped.Width, rf.Height)
                 rightOnRight = True
             End If
-            If rf.Top + rf.Height < rz.Y + snapDistance And rf.Top + rf.Height > rz.Y - snapDistance And bottomOnTop = False Then
-                rct = New Rectangle(rct.Left, rz.Y - rct.Height + 0.1 * PixelsPerMmX * ScaleFactor, rct.Width, rct.Height)
+            If rf.Top + rf.Height < target.Y + snapDistance And rf.Top + rf.Height > target.Y - snapDistance And bottomOnTop = False Then
+                snapped = New Rectangle(snapped.Left, target.Y - snapped.Height + 0.1 * PixelsPerMmX * ScaleFactor, snapped.Width, snapped.Height)
                 bottomOnTop = True
             End If
-            If rf.Top + rf.Height < rz.Height + snapDistance And rf.Top + rf.Height > rz.Height - snapDistance And bottomOnBottom = False Then
-                rct = New Rectangle(rct.Left, rz.Height - rct.Height, rct.Width, rct.Height)
+            If rf.Top + rf.Height < target.Height + snapDistance And rf.Top + rf.Height > target.Height - snapDistance And bottomOnBottom = False Then
+                snapped = New Rectangle(snapped.Left, target.Height - snapped.Height, snapped.Width, snapped.Height)
                 bottomOnBottom = True
             End If
         Next
-        Return rct
+        Return snapped
     End Function
     ''' <summary>
     ''' Takes a snapshot of the other controls on the panel for use as snap guides. Width and Height

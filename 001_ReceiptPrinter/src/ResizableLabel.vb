@@ -198,10 +198,10 @@ Public Class ResizableLabel
         If Module1.ShowSampleData = False Then
 
             Dim rectF As New RectangleF(0, 0, Me.Width, Me.Height)
-            Dim lff As New StringFormat
-            lff.Alignment = StringAlignment.Center
-            lff.LineAlignment = StringAlignment.Center
-            g.DrawString(DisplayText, Me.Font, New SolidBrush(Me.ForeColor), rectF, lff)
+            Dim centered As New StringFormat
+            centered.Alignment = StringAlignment.Center
+            centered.LineAlignment = StringAlignment.Center
+            g.DrawString(DisplayText, Me.Font, New SolidBrush(Me.ForeColor), rectF, centered)
         Else
             DrawValue(g)
         End If
@@ -209,9 +209,9 @@ Public Class ResizableLabel
     End Sub
     Private Sub DrawValue(ByVal g As Graphics)
         Dim rectF As New RectangleF(0, 0, Me.Width, Me.Height)
-        Dim lff As New StringFormat
-        lff.Alignment = StringAlignment.Center
-        lff.LineAlignment = StringAlignment.Center
+        Dim centered As New StringFormat
+        centered.Alignment = StringAlignment.Center
+        centered.LineAlignment = StringAlignment.Center
 
         g.DrawString(DisplayText, Me.Font, New SolidBrush(Me.ForeColor), rectF, TextFormat)
     End Sub

@@ -404,12 +404,12 @@ Public Class ResizablePanel
     Private Function SnapLeft(ByVal rf As Rectangle) As Rectangle
         If Not IsAutoLayout Then Return rf
         SnapLeft = rf
-        For Each rt As LabelPosition In LabelPositions
-            If rf.Left < rt.X + snapDistance And rf.Left > rt.X - snapDistance Then
-                SnapLeft = New Rectangle(rt.X, SnapLeft.Top, SnapLeft.Width - (rt.X - rf.Left), SnapLeft.Height)
+        For Each target As LabelPosition In LabelPositions
+            If rf.Left < target.X + snapDistance And rf.Left > target.X - snapDistance Then
+                SnapLeft = New Rectangle(target.X, SnapLeft.Top, SnapLeft.Width - (target.X - rf.Left), SnapLeft.Height)
                 Return SnapLeft
-            ElseIf rf.Left < rt.Width + snapDistance And rf.Left > rt.Width - snapDistance Then
-                SnapLeft = New Rectangle(rt.Width - 0.1 * PixelsPerMmX * Scale, SnapLeft.Top, SnapLeft.Width - (rt.Width - 0.1 * PixelsPerMmX * Scale - rf.Left), SnapLeft.Height)
+            ElseIf rf.Left < target.Width + snapDistance And rf.Left > target.Width - snapDistance Then
+                SnapLeft = New Rectangle(target.Width - 0.1 * PixelsPerMmX * Scale, SnapLeft.Top, SnapLeft.Width - (target.Width - 0.1 * PixelsPerMmX * Scale - rf.Left), SnapLeft.Height)
                 Return SnapLeft
             End If
         Next
@@ -421,12 +421,12 @@ Public Class ResizablePanel
     Private Function SnapRight(ByVal rf As Rectangle) As Rectangle
         If Not IsAutoLayout Then Return rf
         SnapRight = rf
-        For Each rt As LabelPosition In LabelPositions
-            If (rf.Left + rf.Width) < rt.X + snapDistance And (rf.Left + rf.Width) > rt.X - snapDistance Then
-                SnapRight = New Rectangle(rf.Left, SnapRight.Top, rt.X - rf.Left - 0.1 * PixelsPerMmX * Scale, SnapRight.Height)
+        For Each target As LabelPosition In LabelPositions
+            If (rf.Left + rf.Width) < target.X + snapDistance And (rf.Left + rf.Width) > target.X - snapDistance Then
+                SnapRight = New Rectangle(rf.Left, SnapRight.Top, target.X - rf.Left - 0.1 * PixelsPerMmX * Scale, SnapRight.Height)
                 Return SnapRight
-            ElseIf (rf.Left + rf.Width) < rt.Width + snapDistance And (rf.Left + rf.Width) > rt.Width - snapDistance Then
-                SnapRight = New Rectangle(rf.Left, SnapRight.Top, rt.Width - rf.Left, SnapRight.Height)
+            ElseIf (rf.Left + rf.Width) < target.Width + snapDistance And (rf.Left + rf.Width) > target.Width - snapDistance Then
+                SnapRight = New Rectangle(rf.Left, SnapRight.Top, target.Width - rf.Left, SnapRight.Height)
                 Return SnapRight
             End If
         Next
@@ -439,12 +439,12 @@ Public Class ResizablePanel
     Private Function SnapTop(ByVal rf As Rectangle) As Rectangle
         If Not IsAutoLayout Then Return rf
         SnapTop = rf
-        For Each rt As LabelPosition In LabelPositions
-            If rf.Top < rt.Y + snapDistance And rf.Top > rt.Y - snapDistance Then
-                SnapTop = New Rectangle(SnapTop.Left, rt.Y, SnapTop.Width, SnapTop.Height - (rt.Y - rf.Top))
+        For Each target As LabelPosition In LabelPositions
+            If rf.Top < target.Y + snapDistance And rf.Top > target.Y - snapDistance Then
+                SnapTop = New Rectangle(SnapTop.Left, target.Y, SnapTop.Width, SnapTop.Height - (target.Y - rf.Top))
                 Return SnapTop
-            ElseIf rf.Top < rt.Height + snapDistance And rf.Top > rt.Height - snapDistance Then
-                SnapTop = New Rectangle(SnapTop.Left, rt.Height - 0.1 * PixelsPerMmX * Scale, SnapTop.Width, SnapTop.Height - (rt.Height - 0.1 * PixelsPerMmX * Scale - rf.Top))
+            ElseIf rf.Top < target.Height + snapDistance And rf.Top > target.Height - snapDistance Then
+                SnapTop = New Rectangle(SnapTop.Left, target.Height - 0.1 * PixelsPerMmX * Scale, SnapTop.Width, SnapTop.Height - (target.Height - 0.1 * PixelsPerMmX * Scale - rf.Top))
                 Return SnapTop
             End If
         Next
@@ -456,12 +456,12 @@ Public Class ResizablePanel
     Private Function SnapBottom(ByVal rf As Rectangle) As Rectangle
         If Not IsAutoLayout Then Return rf
         SnapBottom = rf
-        For Each rt As LabelPosition In LabelPositions
-            If (rf.Top + rf.Height) < rt.Y + snapDistance And (rf.Top + rf.Height) > rt.Y - snapDistance Then
-                SnapBottom = New Rectangle(SnapBottom.Left, SnapBottom.Top, SnapBottom.Width, rt.Y - 0.1 * PixelsPerMmX * Scale - rf.Top)
+        For Each target As LabelPosition In LabelPositions
+            If (rf.Top + rf.Height) < target.Y + snapDistance And (rf.Top + rf.Height) > target.Y - snapDistance Then
+                SnapBottom = New Rectangle(SnapBottom.Left, SnapBottom.Top, SnapBottom.Width, target.Y - 0.1 * PixelsPerMmX * Scale - rf.Top)
                 Return SnapBottom
-            ElseIf (rf.Top + rf.Height) < rt.Height + snapDistance And (rf.Top + rf.Height) > rt.Height - snapDistance Then
-                SnapBottom = New Rectangle(SnapBottom.Left, SnapBottom.Top, SnapBottom.Width, rt.Height - rf.Top)
+            ElseIf (rf.Top + rf.Height) < target.Height + snapDistance And (rf.Top + rf.Height) > target.Height - snapDistance Then
+                SnapBottom = New Rectangle(SnapBottom.Left, SnapBottom.Top, SnapBottom.Width, target.Height - rf.Top)
                 Return SnapBottom
             End If
         Next
@@ -475,30 +475,30 @@ Public Class ResizablePanel
         If Not IsAutoLayout Then Return rf
         Dim leftOnLeft, leftOnRight, topOnTop, topOnBottom, rightOnLeft, rightOnRight, bottomOnTop, bottomOnBottom As Boolean
         SnapMove = rf
-        For Each rt As LabelPosition In LabelPositions
-            If rf.Left < rt.X + snapDistance And rf.Left > rt.X - snapDistance And leftOnLeft = 0 Then   '左靠 ->||  1
-                SnapMove = New Rectangle(rt.X, SnapMove.Top, SnapMove.Width, SnapMove.Height) : leftOnLeft = 1
+        For Each target As LabelPosition In LabelPositions
+            If rf.Left < target.X + snapDistance And rf.Left > target.X - snapDistance And leftOnLeft = 0 Then   '左靠 ->||  1
+                SnapMove = New Rectangle(target.X, SnapMove.Top, SnapMove.Width, SnapMove.Height) : leftOnLeft = 1
             End If
-            If rf.Left < rt.Width + snapDistance And rf.Left > rt.Width - snapDistance And leftOnRight = 0 Then   '左靠->
-                SnapMove = New Rectangle(rt.Width - 0.1 * PixelsPerMmX * Scale, SnapMove.Top, SnapMove.Width, rf.Height) : leftOnRight = 1
+            If rf.Left < target.Width + snapDistance And rf.Left > target.Width - snapDistance And leftOnRight = 0 Then   '左靠->
+                SnapMove = New Rectangle(target.Width - 0.1 * PixelsPerMmX * Scale, SnapMove.Top, SnapMove.Width, rf.Height) : leftOnRight = 1
             End If
-            If rf.Top < rt.Y + snapDistance And rf.Top > rt.Y - snapDistance And topOnTop = 0 Then   '上靠 ^ 3
-                SnapMove = New Rectangle(SnapMove.Left, rt.Y, SnapMove.Width, SnapMove.Height) : topOnTop = 1
+            If rf.Top < target.Y + snapDistance And rf.Top > target.Y - snapDistance And topOnTop = 0 Then   '上靠 ^ 3
+                SnapMove = New Rectangle(SnapMove.Left, target.Y, SnapMove.Width, SnapMove.Height) : topOnTop = 1
             End If
-            If rf.Top < rt.Height + snapDistance And rf.Top > rt.Height - snapDistance And topOnBottom = 0 Then   '上靠 v   4
-                SnapMove = New Rectangle(SnapMove.Left, rt.Height - 0.1 * PixelsPerMmX * Scale, SnapMove.Width, SnapMove.Height) : topOnBottom = 1
+            If rf.Top < target.Height + snapDistance And rf.Top > target.Height - snapDistance And topOnBottom = 0 Then   '上靠 v   4
+                SnapMove = New Rectangle(SnapMove.Left, target.Height - 0.1 * PixelsPerMmX * Scale, SnapMove.Width, SnapMove.Height) : topOnBottom = 1
             End If
-            If (rf.Left + rf.Width) < rt.X + snapDistance And (rf.Left + rf.Width) > rt.X - snapDistance And rightOnLeft = 0 Then   '右靠 -> | 5
-                SnapMove = New Rectangle(rt.X - SnapMove.Width + 0.1 * PixelsPerMmX * Scale, SnapMove.Top, SnapMove.Width, SnapMove.Height) : rightOnLeft = 1
+            If (rf.Left + rf.Width) < target.X + snapDistance And (rf.Left + rf.Width) > target.X - snapDistance And rightOnLeft = 0 Then   '右靠 -> | 5
+                SnapMove = New Rectangle(target.X - SnapMove.Width + 0.1 * PixelsPerMmX * Scale, SnapMove.Top, SnapMove.Width, SnapMove.Height) : rightOnLeft = 1
             End If
-            If (rf.Left + rf.Width) < rt.Width + snapDistance And (rf.Left + rf.Width) > rt.Width - snapDistance And rightOnRight = 0 Then   '右靠->  6
-                SnapMove = New Rectangle(rt.Width - SnapMove.Width, SnapMove.Top, SnapMove.Width, rf.Height) : rightOnRight = 1
+            If (rf.Left + rf.Width) < target.Width + snapDistance And (rf.Left + rf.Width) > target.Width - snapDistance And rightOnRight = 0 Then   '右靠->  6
+                SnapMove = New Rectangle(target.Width - SnapMove.Width, SnapMove.Top, SnapMove.Width, rf.Height) : rightOnRight = 1
             End If
-            If (rf.Top + rf.Height) < rt.Y + snapDistance And (rf.Top + rf.Height) > rt.Y - snapDistance And bottomOnTop = 0 Then   '下靠 ^ 7
-                SnapMove = New Rectangle(SnapMove.Left, rt.Y - SnapMove.Height + 0.1 * PixelsPerMmX * Scale, SnapMove.Width, SnapMove.Height) : bottomOnTop = 1
+            If (rf.Top + rf.Height) < target.Y + snapDistance And (rf.Top + rf.Height) > target.Y - snapDistance And bottomOnTop = 0 Then   '下靠 ^ 7
+                SnapMove = New Rectangle(SnapMove.Left, target.Y - SnapMove.Height + 0.1 * PixelsPerMmX * Scale, SnapMove.Width, SnapMove.Height) : bottomOnTop = 1
             End If
-            If (rf.Top + rf.Height) < rt.Height + snapDistance And (rf.Top + rf.Height) > rt.Height - snapDistance And bottomOnBottom = 0 Then   '下靠 v 8
-                SnapMove = New Rectangle(SnapMove.Left, rt.Height - SnapMove.Height, SnapMove.Width, SnapMove.Height) : bottomOnBottom = 1
+            If (rf.Top + rf.Height) < target.Height + snapDistance And (rf.Top + rf.Height) > target.Height - snapDistance And bottomOnBottom = 0 Then   '下靠 v 8
+                SnapMove = New Rectangle(SnapMove.Left, target.Height - SnapMove.Height, SnapMove.Width, SnapMove.Height) : bottomOnBottom = 1
             End If
 
         Next

@@ -1299,7 +1299,7 @@ Public Class TemplateDesignerForm
         TestProperties(st)
         MsgBox(st.Length.ToString)
     End Sub
-    Private Sub TestProperties(ByVal xm As String)
+    Private Sub TestProperties(ByVal xml As String)
         Dim app As Microsoft.Office.Interop.Excel.Application = ReceiptData.app
         Dim docprops As Microsoft.Office.Core.DocumentProperties
         docprops = app.ActiveWorkbook.CustomDocumentProperties
@@ -1309,7 +1309,7 @@ Public Class TemplateDesignerForm
             docprops("Project Name").Delete()
         End If
 
-        docprops.Add("Project Name", False, Microsoft.Office.Core.MsoDocProperties.msoPropertyTypeString, xm)
+        docprops.Add("Project Name", False, Microsoft.Office.Core.MsoDocProperties.msoPropertyTypeString, xml)
     End Sub
     Private Function ReadDocumentProperty(ByVal propertyName As String) As String
         ' Get value of requested custom property
