@@ -25,248 +25,247 @@ Module ExcelReceiptHelper
         Dim LastRow As Integer
     End Structure
 
-    Public Function ResolvePrintValue(ByVal gnm As String, ByVal ghs As String, ByVal h As Long, ByVal hs As Long, ByVal nm As String) As String
-        Dim vl As String = ""
-        Dim zv As Double
-        Dim fv As Double
-        Dim nxn As RowSpan = GetSelectionRange()
-        If gnm Is Nothing Then
-            Return nm                        '返回列名称
+    Public Function ResolvePrintValue(ByVal columnLink As String, ByVal rowLink As String, ByVal row As Long, ByVal rowsPerPage As Long, ByVal text As String) As String
+        Dim sum As Double
+        Dim pageSum As Double
+        Dim selection As RowSpan = GetSelectionRange()
+        If columnLink Is Nothing Then
+            Return text                        '返回列名称
         End If
-        Select Case gnm
+        Select Case columnLink
             Case ""
-                Return nm
+                Return text
             Case "无关联列   直接打印名称"
-                Return nm
+                Return text
             Case "行统计     打印选择的行数"
-                Return CStr(nxn.LastRow - nxn.FirstRow + 1)
+                Return CStr(selection.LastRow - selection.FirstRow + 1)
             Case "行分页统计 打印分页行数"
-                If h \ hs = h / hs Then
-                    Return CStr(hs)
+                If row \ rowsPerPage = row / rowsPerPage Then
+                    Return CStr(rowsPerPage)
                 End If
-                Return CStr(h - (h \ hs) * hs)
+                Return CStr(row - (row \ rowsPerPage) * rowsPerPage)
             Case "页码       如打印第1页共几页"
-                Dim hz As Integer = nxn.LastRow - nxn.FirstRow + 1
-                Dim ys As Integer
-                Dim ye As Integer
-                If hz \ hs = hz / hs Then
-                    ys = hz \ hs
+                Dim rowTotal As Integer = selection.LastRow - selection.FirstRow + 1
+                Dim pageCount As Integer
+                Dim page As Integer
+                If rowTotal \ rowsPerPage = rowTotal / rowsPerPage Then
+                    pageCount = rowTotal \ rowsPerPage
                 Else
-                    ys = hz \ hs + 1
+                    pageCount = rowTotal \ rowsPerPage + 1
                 End If
-                If h \ hs = h / hs Then
-                    ye = h \ hs
+                If row \ rowsPerPage = row / rowsPerPage Then
+                    page = row \ rowsPerPage
                 Else
-                    ye = h \ hs + 1
+                    page = row \ rowsPerPage + 1
                 End If
-                Return "第" & CStr(ye) & "页 共" & CStr(ys) & "页"
+                Return "第" & CStr(page) & "页 共" & CStr(pageCount) & "页"
             Case "序号填充1  如在表格中打印 1 2 3"
-                If h > nxn.LastRow - nxn.FirstRow + 1 Then Return ""
-                Return CStr(h)
+                If row > selection.LastRow - selection.FirstRow + 1 Then Return ""
+                Return CStr(row)
             Case "序号填充2  如在表格中打印 1. 2. 3."
-                If h > nxn.LastRow - nxn.FirstRow + 1 Then Return ""
-                Return CStr(h) & "."
+                If row > selection.LastRow - selection.FirstRow + 1 Then Return ""
+                Return CStr(row) & "."
         End Select
-        Dim gi As Long = ParseColumnName(gnm)
-        If gi = 0 Then Return ""
-        Select Case ghs
+        Dim column As Long = ParseColumnName(columnLink)
+        If column = 0 Then Return ""
+        Select Case rowLink
             Case "列总求和   打印总合计"
-                For i As Long = nxn.FirstRow To nxn.LastRow
-                    zv = zv + Val(ReadCellText(i, gi))
+                For i As Long = selection.FirstRow To selection.LastRow
+                    sum = sum + Val(ReadCellText(i, column))
                 Next
-                Return CStr(zv)
+                Return CStr(sum)
             Case "列分页求和 打印分页合计"
-                For i As Long = 0 To hs - 1
-                    If nxn.LastRow >= nxn.FirstRow + h - hs + i Then
-                        fv = fv + Val(ReadCellText(nxn.FirstRow + h - hs + i, gi))
+                For i As Long = 0 To rowsPerPage - 1
+                    If selection.LastRow >= selection.FirstRow + row - rowsPerPage + i Then
+                        pageSum = pageSum + Val(ReadCellText(selection.FirstRow + row - rowsPerPage + i, column))
                     End If
                 Next
-                Return CStr(fv)
+                Return CStr(pageSum)
             Case "表格行填充 在表格内容中行数递增填充"
-                If nxn.LastRow + 1 < nxn.FirstRow + h Then Return ""                  '行数超过范围
-                Return ReadCellText(nxn.FirstRow + h - 1, gi)
+                If selection.LastRow + 1 < selection.FirstRow + row Then Return ""                  '行数超过范围
+                Return ReadCellText(selection.FirstRow + row - 1, column)
             Case Else
-                Dim gh As Long = ParseRowOption(ghs)
-                If gh > 0 And nxn.LastRow >= nxn.FirstRow - 1 + gh Then
-                    Return ReadCellText(nxn.FirstRow - 1 + gh, gi)
+                Dim rowIndex As Long = ParseRowOption(rowLink)
+                If rowIndex > 0 And selection.LastRow >= selection.FirstRow - 1 + rowIndex Then
+                    Return ReadCellText(selection.FirstRow - 1 + rowIndex, column)
                 Else
                     Return ""
                 End If
         End Select
     End Function
 
-    Public Function ResolveCellValue(ByVal x As Integer, ByVal y As String) As String
-        Dim vl As String = ""
-        Dim nxn As RowSpan = GetSelectionRange()
-        If nxn.LastRow < nxn.FirstRow + x - 1 Then Return ""
-        Dim cx, cy As Integer
-        Dim sz As Double
-        cx = nxn.FirstRow
-        cy = ParseColumnName(y)
-        If x = 0 Then
-            For i As Long = nxn.FirstRow To nxn.LastRow
-                sz = sz + Val(ReadCellText(i, cy))
+    Public Function ResolveCellValue(ByVal row As Integer, ByVal columnName As String) As String
+        Dim result As String = ""
+        Dim selection As RowSpan = GetSelectionRange()
+        If selection.LastRow < selection.FirstRow + row - 1 Then Return ""
+        Dim firstRow, column As Integer
+        Dim sum As Double
+        firstRow = selection.FirstRow
+        column = ParseColumnName(columnName)
+        If row = 0 Then
+            For i As Long = selection.FirstRow To selection.LastRow
+                sum = sum + Val(ReadCellText(i, column))
             Next
-            vl = CStr(sz)
+            result = CStr(sum)
         Else
-            vl = ReadCellText(cx + x - 1, cy)
+            result = ReadCellText(firstRow + row - 1, column)
         End If
-        Return vl
+        Return result
     End Function
 
 
     Public Function ParseRowOption(ByVal st As String) As Short
-        Dim vl As Short = 0
+        Dim result As Short = 0
         Select Case st
             Case "第1行      打印当前选择列中的第1行数据"
-                vl = 1
+                result = 1
             Case "第1行"
-                vl = 1
+                result = 1
             Case "第2行"
-                vl = 2
+                result = 2
             Case "第3行"
-                vl = 3
+                result = 3
             Case "第4行"
-                vl = 4
+                result = 4
             Case "第5行"
-                vl = 5
+                result = 5
             Case "第6行"
-                vl = 6
+                result = 6
             Case "第7行"
-                vl = 7
+                result = 7
             Case "第8行"
-                vl = 8
+                result = 8
             Case "第9行"
-                vl = 9
+                result = 9
             Case "第10行"
-                vl = 10
+                result = 10
             Case "第11行"
-                vl = 11
+                result = 11
             Case "第12行"
-                vl = 12
+                result = 12
             Case "第13行"
-                vl = 13
+                result = 13
             Case "第14行"
-                vl = 14
+                result = 14
             Case "第15行"
-                vl = 15
+                result = 15
             Case "第16行"
-                vl = 16
+                result = 16
             Case "第17行"
-                vl = 17
+                result = 17
             Case "第18行"
-                vl = 18
+                result = 18
             Case "第19行"
-                vl = 19
+                result = 19
             Case "第20行"
-                vl = 20
+                result = 20
             Case "第21行"
-                vl = 21
+                result = 21
             Case "第22行"
-                vl = 22
+                result = 22
             Case "第23行"
-                vl = 23
+                result = 23
             Case "第24行"
-                vl = 24
+                result = 24
             Case "第25行"
-                vl = 25
+                result = 25
             Case "第26行"
-                vl = 26
+                result = 26
             Case "第27行"
-                vl = 27
+                result = 27
             Case "第28行"
-                vl = 28
+                result = 28
             Case "第29行"
-                vl = 29
+                result = 29
             Case "第30行"
-                vl = 30
+                result = 30
             Case "第31行"
-                vl = 31
+                result = 31
             Case "第32行"
-                vl = 32
+                result = 32
             Case "第33行"
-                vl = 33
+                result = 33
             Case "第34行"
-                vl = 34
+                result = 34
             Case "第35行"
-                vl = 35
+                result = 35
             Case "第36行"
-                vl = 36
+                result = 36
             Case "第37行"
-                vl = 37
+                result = 37
             Case "第38行"
-                vl = 38
+                result = 38
             Case "第39行"
-                vl = 39
+                result = 39
         End Select
-        Return vl
+        Return result
     End Function
 
     Public Function ParseColumnName(ByVal st As String) As Short
-        Dim vl As Short = 0
+        Dim result As Short = 0
         Select Case st
             Case "  无关联的列"
-                vl = 0
+                result = 0
             Case "A列"
-                vl = 1
+                result = 1
             Case "B列"
-                vl = 2
+                result = 2
             Case "C列"
-                vl = 3
+                result = 3
             Case "D列"
-                vl = 4
+                result = 4
             Case "E列"
-                vl = 5
+                result = 5
             Case "F列"
-                vl = 6
+                result = 6
             Case "G列"
-                vl = 7
+                result = 7
             Case "H列"
-                vl = 8
+                result = 8
             Case "I列"
-                vl = 9
+                result = 9
             Case "J列"
-                vl = 10
+                result = 10
             Case "K列"
-                vl = 11
+                result = 11
             Case "L列"
-                vl = 12
+                result = 12
             Case "M列"
-                vl = 13
+                result = 13
             Case "N列"
-                vl = 14
+                result = 14
             Case "O列"
-                vl = 15
+                result = 15
             Case "P列"
-                vl = 16
+                result = 16
             Case "Q列"
-                vl = 17
+                result = 17
             Case "R列"
-                vl = 18
+                result = 18
             Case "S列"
-                vl = 19
+                result = 19
             Case "T列"
-                vl = 20
+                result = 20
             Case "U列"
-                vl = 21
+                result = 21
             Case "V列"
-                vl = 22
+                result = 22
             Case "W列"
-                vl = 23
+                result = 23
             Case "X列"
-                vl = 24
+                result = 24
             Case "Y列"
-                vl = 25
+                result = 25
             Case "Z列"
-                vl = 26
+                result = 26
         End Select
-        Return vl
+        Return result
     End Function
 
-    Public Function ReadCellText(ByVal x As Integer, ByVal y As Integer) As String
+    Public Function ReadCellText(ByVal row As Integer, ByVal column As Integer) As String
         Try
-            Dim cel As Excel.Range = app.Cells(x, y)
-            Return cel.Value.ToString
+            Dim cell As Excel.Range = app.Cells(row, column)
+            Return cell.Value.ToString
         Catch ex As Exception
 
         End Try
@@ -274,49 +273,49 @@ Module ExcelReceiptHelper
     End Function
 
     Public Function GetSelectionRange() As RowSpan
-        Dim nxn As RowSpan
-        nxn.FirstRow = 0
-        Dim cel As Excel.Range
-        cel = app.Selection
-        Dim adr As String
-        If cel Is Nothing Then
-            adr = app.ActiveCell.Address(, , Excel.XlReferenceStyle.xlA1).ToString
+        Dim range As RowSpan
+        range.FirstRow = 0
+        Dim selected As Excel.Range
+        selected = app.Selection
+        Dim address As String
+        If selected Is Nothing Then
+            address = app.ActiveCell.Address(, , Excel.XlReferenceStyle.xlA1).ToString
         Else
-            adr = cel.Address(, , Excel.XlReferenceStyle.xlA1).ToString
+            address = selected.Address(, , Excel.XlReferenceStyle.xlA1).ToString
         End If
-        Dim os As Short = InStr(adr, ":")
+        Dim colon As Short = InStr(address, ":")
         '例"B1:D180"    bd1:aaa1
-        If os > 0 Then
-            Dim r1 As String = Mid(adr, 1, os - 1)
-            Dim r2 As String = Mid(adr, os + 1, adr.Length)
-            nxn.FirstRow = RowOfAddress(r1)
-            nxn.LastRow = RowOfAddress(r2)
+        If colon > 0 Then
+            Dim firstCell As String = Mid(address, 1, colon - 1)
+            Dim lastCell As String = Mid(address, colon + 1, address.Length)
+            range.FirstRow = RowOfAddress(firstCell)
+            range.LastRow = RowOfAddress(lastCell)
         Else
-            nxn.FirstRow = RowOfAddress(adr)
-            nxn.LastRow = nxn.FirstRow
+            range.FirstRow = RowOfAddress(address)
+            range.LastRow = range.FirstRow
         End If
-        Return nxn
+        Return range
     End Function
 
     '返回条目数量
     Public Function GetSelectedRowCount() As Integer
-        Dim nxn As RowSpan = GetSelectionRange()
-        Return nxn.LastRow - nxn.FirstRow + 1
+        Dim selection As RowSpan = GetSelectionRange()
+        Return selection.LastRow - selection.FirstRow + 1
     End Function
 
-    Private Function RowOfAddress(ByVal st As String) As Integer
-        Dim kos As Short
-        For k As Short = st.Length To 1 Step -1
-            kos = InStr(k, st, "$")
-            If kos > 0 Then Exit For
+    Private Function RowOfAddress(ByVal address As String) As Integer
+        Dim dollar As Short
+        For k As Short = address.Length To 1 Step -1
+            dollar = InStr(k, address, "$")
+            If dollar > 0 Then Exit For
         Next
-        Return Val(Mid(st, kos + 1, st.Length))
+        Return Val(Mid(address, dollar + 1, address.Length))
     End Function
 
-    Private Function ColumnOfAddress(ByVal st As String) As Integer
-        Dim kos As Short
-        kos = InStr(2, st, "$")
-        Return Val(Mid(st, kos + 1, st.Length))
+    Private Function ColumnOfAddress(ByVal address As String) As Integer
+        Dim dollar As Short
+        dollar = InStr(2, address, "$")
+        Return Val(Mid(address, dollar + 1, address.Length))
     End Function
     '创建xml存储信息
     Public Function GetOrCreateReceiptSheet() As Excel.Worksheet
@@ -325,12 +324,12 @@ Module ExcelReceiptHelper
                 Return sh
             End If
         Next
-        Dim xsh As Excel.Worksheet = app.Worksheets.Add
-        xsh.Name = SheetName
-        xsh.Visible = Excel.XlSheetVisibility.xlSheetVeryHidden
-        xsh.Cells(1, 2) = "小菜鸟票据软件存储数据 请不要修改和删除它 "
-        xsh.Protect(SheetPassword)
-        Return xsh
+        Dim newSheet As Excel.Worksheet = app.Worksheets.Add
+        newSheet.Name = SheetName
+        newSheet.Visible = Excel.XlSheetVisibility.xlSheetVeryHidden
+        newSheet.Cells(1, 2) = "小菜鸟票据软件存储数据 请不要修改和删除它 "
+        newSheet.Protect(SheetPassword)
+        Return newSheet
     End Function
 
     Public Function ReceiptSheetExists() As Boolean
@@ -359,141 +358,141 @@ Module ExcelReceiptHelper
         End Try
     End Function
 
-    Public Function SaveReceiptData(ByVal nbjnm As String, ByVal bjnm As String, ByVal xml As String) As Boolean
+    Public Function SaveReceiptData(ByVal newName As String, ByVal name As String, ByVal xml As String) As Boolean
         xml = encrypt(xml)
-        Dim xsh As Excel.Worksheet
+        Dim sheet As Excel.Worksheet
         Try
-            xsh = app.Worksheets(SheetName)
+            sheet = app.Worksheets(SheetName)
         Catch ex As Exception
             err.ErrorMessage = "读取票据数据时出现错误：错误号0x00602。" & vbCr & ex.ToString
             Return False
         End Try
-        xsh.Unprotect(SheetPassword)
-        Dim vs As Boolean
+        sheet.Unprotect(SheetPassword)
+        Dim found As Boolean
         Try
-            Dim hs As Integer = Val(ReadSheetCell(xsh, 2, 2).ToString)
-            For i As Integer = 1 To hs
-                If ReadSheetCell(xsh, i + 2, 1) = bjnm Then
-                    xsh.Cells(i + 2, 1) = nbjnm
-                    Dim asi As Integer = 1
-                    For ac As Integer = 2 To 10000
-                        xsh.Cells(i + 2, ac) = Mid(xml, asi, 32000)
-                        If asi > xml.Length Then Exit For
-                        asi += 32000
+            Dim count As Integer = Val(ReadSheetCell(sheet, 2, 2).ToString)
+            For i As Integer = 1 To count
+                If ReadSheetCell(sheet, i + 2, 1) = name Then
+                    sheet.Cells(i + 2, 1) = newName
+                    Dim start As Integer = 1
+                    For column As Integer = 2 To 10000
+                        sheet.Cells(i + 2, column) = Mid(xml, start, 32000)
+                        If start > xml.Length Then Exit For
+                        start += 32000
                     Next
-                    vs = True
+                    found = True
                     Exit For
                 End If
             Next
-            If vs = False Then
+            If found = False Then
                 err.ErrorMessage = "保存票据数据时出现错误：错误号0x00603。" & vbCr & "找不到原有的票据。"
-                xsh.Protect(SheetPassword)
+                sheet.Protect(SheetPassword)
                 Return False
             End If
-            xsh.Protect(SheetPassword)
+            sheet.Protect(SheetPassword)
         Catch ex As Exception
             err.ErrorMessage = "保存票据数据时出现错误：错误号0x00604。" & vbCr & ex.ToString
-            xsh.Protect(SheetPassword)
+            sheet.Protect(SheetPassword)
             Return False
         End Try
-        xsh.Protect(SheetPassword)
+        sheet.Protect(SheetPassword)
         Return True
     End Function
 
-    Public Function SaveNewReceiptData(ByVal bjnm As String, ByVal xml As String) As Boolean
+    Public Function SaveNewReceiptData(ByVal name As String, ByVal xml As String) As Boolean
         xml = encrypt(xml)
-        Dim xsh As Excel.Worksheet
+        Dim sheet As Excel.Worksheet
         If ReceiptSheetExists() = False Then
             Try
-                xsh = app.Worksheets.Add
-                xsh.Name = SheetName
-                xsh.Visible = Excel.XlSheetVisibility.xlSheetVeryHidden
-                xsh.Cells(1, 2) = "小菜鸟票据软件存储数据 请不要修改和删除它 "
-                xsh.Cells(2, 1) = "票据数量："
-                xsh.Cells(2, 2) = "0"
-                xsh.Protect(SheetPassword)
+                sheet = app.Worksheets.Add
+                sheet.Name = SheetName
+                sheet.Visible = Excel.XlSheetVisibility.xlSheetVeryHidden
+                sheet.Cells(1, 2) = "小菜鸟票据软件存储数据 请不要修改和删除它 "
+                sheet.Cells(2, 1) = "票据数量："
+                sheet.Cells(2, 2) = "0"
+                sheet.Protect(SheetPassword)
             Catch ex As Exception
                 err.ErrorMessage = "建立票据数据时出现错误：错误号0x00605。" & vbCr & ex.ToString
                 Return False
             End Try
         Else
             Try
-                xsh = app.Worksheets(SheetName)
+                sheet = app.Worksheets(SheetName)
             Catch ex As Exception
                 err.ErrorMessage = "读取票据数据时出现错误：错误号0x00606。" & vbCr & ex.ToString
                 Return False
             End Try
         End If
-        xsh.Unprotect(SheetPassword)
+        sheet.Unprotect(SheetPassword)
         Try
-            Dim hs As Integer = Val(ReadSheetCell(xsh, 2, 2)) + 1
-            xsh.Cells(2, 2) = hs
-            xsh.Cells(hs + 2, 1) = bjnm
-            Dim asi As Long = 1
-            For ac As Integer = 2 To 10000
-                xsh.Cells(hs + 2, ac) = Mid(xml, asi, 32000)
-                If asi > xml.Length Then Exit For
-                asi += 32000
+            Dim count As Integer = Val(ReadSheetCell(sheet, 2, 2)) + 1
+            sheet.Cells(2, 2) = count
+            sheet.Cells(count + 2, 1) = name
+            Dim start As Long = 1
+            For column As Integer = 2 To 10000
+                sheet.Cells(count + 2, column) = Mid(xml, start, 32000)
+                If start > xml.Length Then Exit For
+                start += 32000
             Next
         Catch ex As Exception
             err.ErrorMessage = "新建票据数据时出现错误：错误号0x00607。" & vbCr & ex.ToString
-            xsh.Protect(SheetPassword)
+            sheet.Protect(SheetPassword)
             Return False
         End Try
-        xsh.Protect(SheetPassword)
+        sheet.Protect(SheetPassword)
         Return True
     End Function
 
     '删除票据
-    Public Function DeleteReceiptData(ByVal bjnm As String) As Boolean
+    Public Function DeleteReceiptData(ByVal name As String) As Boolean
         Try
-            Dim xsh As Excel.Worksheet = app.Worksheets(SheetName)
-            xsh.Unprotect(SheetPassword)
-            Dim hs As Integer = Val(ReadSheetCell(xsh, 2, 2).ToString)
-            For i As Integer = 1 To hs
-                If ReadSheetCell(xsh, i + 2, 1) = bjnm Then
-                    xsh.Rows(i + 2).Delete
-                    xsh.Cells(2, 2) = Val(ReadSheetCell(xsh, 2, 2).ToString) - 1            '行数  
+            Dim sheet As Excel.Worksheet = app.Worksheets(SheetName)
+            sheet.Unprotect(SheetPassword)
+            Dim count As Integer = Val(ReadSheetCell(sheet, 2, 2).ToString)
+            For i As Integer = 1 To count
+                If ReadSheetCell(sheet, i + 2, 1) = name Then
+                    sheet.Rows(i + 2).Delete
+                    sheet.Cells(2, 2) = Val(ReadSheetCell(sheet, 2, 2).ToString) - 1            '行数  
                 End If
             Next
-            xsh.Protect(SheetPassword)
+            sheet.Protect(SheetPassword)
         Catch ex As Exception
             Return False
         End Try
         Return True
     End Function
 
-    Public Function ReadReceiptData(ByVal bjnm As String) As String
-        Dim wl As String = ""
+    Public Function ReadReceiptData(ByVal name As String) As String
+        Dim xml As String = ""
         Try
-            Dim xsh As Excel.Worksheet = app.Worksheets(SheetName)
-            Dim hs As Integer = Val(ReadSheetCell(xsh, 2, 2).ToString)
-            For i As Integer = 1 To hs
-                If ReadSheetCell(xsh, i + 2, 1) = bjnm Then
-                    For ac As Integer = 2 To 10000
-                        If ReadSheetCell(xsh, i + 2, ac).ToString = "" Then Exit For
-                        wl = wl & ReadSheetCell(xsh, i + 2, ac).ToString
+            Dim sheet As Excel.Worksheet = app.Worksheets(SheetName)
+            Dim count As Integer = Val(ReadSheetCell(sheet, 2, 2).ToString)
+            For i As Integer = 1 To count
+                If ReadSheetCell(sheet, i + 2, 1) = name Then
+                    For column As Integer = 2 To 10000
+                        If ReadSheetCell(sheet, i + 2, column).ToString = "" Then Exit For
+                        xml = xml & ReadSheetCell(sheet, i + 2, column).ToString
                     Next
-                    Return decrypt(wl)
+                    Return decrypt(xml)
                 End If
             Next
         Catch ex As Exception
             Return ""
         End Try
-        Return wl
+        Return xml
     End Function
 
     Public Function ListReceiptNames() As String()
         If ReceiptSheetExists() = False Then Return Nothing
         Try
-            Dim xsh As Excel.Worksheet = app.Worksheets(SheetName)
-            Dim hs As Integer = Val(ReadSheetCell(xsh, 2, 2).ToString)
-            If hs = 0 Then Return Nothing
-            Dim js(hs - 1) As String
-            For i As Integer = 1 To hs
-                js(i - 1) = ReadSheetCell(xsh, i + 2, 1)
+            Dim sheet As Excel.Worksheet = app.Worksheets(SheetName)
+            Dim count As Integer = Val(ReadSheetCell(sheet, 2, 2).ToString)
+            If count = 0 Then Return Nothing
+            Dim names(count - 1) As String
+            For i As Integer = 1 To count
+                names(i - 1) = ReadSheetCell(sheet, i + 2, 1)
             Next
-            Return js
+            Return names
         Catch ex As Exception
             err.ErrorMessage = "读取票据数据时出现错误：错误号0x00610。" & vbCr & ex.ToString
         End Try
@@ -501,25 +500,25 @@ Module ExcelReceiptHelper
     End Function
 
     '输入序号读取名称
-    Public Function ReadSheetCell(ByVal sh As Excel.Worksheet, ByVal x As Integer, ByVal y As Integer) As String
+    Public Function ReadSheetCell(ByVal sh As Excel.Worksheet, ByVal row As Integer, ByVal column As Integer) As String
         Try
-            Dim cel As Excel.Range = sh.Cells(x, y)
-            Return cel.Value.ToString
+            Dim cell As Excel.Range = sh.Cells(row, column)
+            Return cell.Value.ToString
         Catch ex As Exception
 
         End Try
         Return ""
     End Function
 
-    Public Function ReadTemplateBitmap(ByVal fn As String) As Bitmap
+    Public Function ReadTemplateBitmap(ByVal shapeName As String) As Bitmap
         Try
-            Dim xsh As Excel.Worksheet = app.Worksheets(SheetName)
-            For Each shape As Excel.Shape In xsh.Shapes
-                If shape.Name = fn Then
+            Dim sheet As Excel.Worksheet = app.Worksheets(SheetName)
+            For Each shape As Excel.Shape In sheet.Shapes
+                If shape.Name = shapeName Then
                     shape.Copy()
-                    Dim cbm As Bitmap = Clipboard.GetImage
+                    Dim picture As Bitmap = Clipboard.GetImage
                     Clipboard.Clear()
-                    Return cbm
+                    Return picture
                 End If
             Next
         Catch ex As Exception

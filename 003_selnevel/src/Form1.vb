@@ -2,9 +2,9 @@ Public Class Form1
     Public ReceiptWidth As Single
     Public ReceiptHeight As Single '票据宽度与高度
     Public TemplateName As String '票据模板名称
-    Public FontSize As Short '每份票据几张票据
+    Public TicketsPerSet As Short '每份票据几张票据
     Public HorizontalStack As Boolean '横向打印
-    Public PrintBackground As Boolean '是否打印票据底图 
+    Public PrintHeader As Boolean
     Public BackgroundFileName As String '票据底图名称
     Public BackgroundBitmap As Bitmap  '票据模板底图
     Public HasBackgroundFile As Boolean '票据模板底图是否被修改
@@ -12,24 +12,24 @@ Public Class Form1
         Me.Text = "ok"
     End Sub
 
-    Private Sub Lan3_Load(sender As Object, e As EventArgs) Handles BackgroundButton.Click
-        Dim qq As New Form7
-        qq.ShowDialog()
-        If qq.Text = "ok" And qq.FileName <> "" Then
-            BackgroundFileName = qq.FileName
+    Private Sub BackgroundButton_Click(sender As Object, e As EventArgs) Handles BackgroundButton.Click
+        Dim dialog As New Form7
+        dialog.ShowDialog()
+        If dialog.Text = "ok" And dialog.FileName <> "" Then
+            BackgroundFileName = dialog.FileName
             HasBackgroundFile = True
             ' Without ScaleToImage, only the file name is taken from Form7. The size boxes and bitmap stay
             ' as they were.
-            If qq.ScaleToImage Then
-                WidthTextBox.Text = qq.WidthCm.ToString
-                HeightTextBox.Text = qq.HeightCm.ToString
-                BackgroundBitmap = qq.PageBitmap
+            If dialog.ScaleToImage Then
+                WidthTextBox.Text = dialog.WidthCm.ToString
+                HeightTextBox.Text = dialog.HeightCm.ToString
+                BackgroundBitmap = dialog.PageBitmap
             End If
         End If
-        qq.Dispose()
+        dialog.Dispose()
     End Sub
 
-    Private Sub Lan1_Load(sender As Object, e As EventArgs) Handles ExitButton.Click  '退出
+    Private Sub ExitButton_Click(sender As Object, e As EventArgs) Handles ExitButton.Click  '退出
         Me.Close()
     End Sub
 
@@ -37,7 +37,7 @@ Public Class Form1
     ''' Fields are copied only after every check passes, so a refused save leaves the public fields
     ''' as they were.
     ''' </summary>
-    Private Sub Lan2_Load_1(sender As Object, e As EventArgs) Handles SaveButton.Click
+    Private Sub SaveButton_Click(sender As Object, e As EventArgs) Handles SaveButton.Click
         If NameTextBox.Text = "" Then
             MsgBox("票据模板名称不能为空，请输入票据模板名称", MsgBoxStyle.Information, "票据模板名称错误")
             Exit Sub
@@ -55,35 +55,33 @@ Public Class Form1
         If CheckNameUnique() = False Then Exit Sub
         ReceiptWidth = Val(WidthTextBox.Text)
         ReceiptHeight = Val(HeightTextBox.Text)
-        FontSize = ReceiptsPerSet.Value
+        TicketsPerSet = ReceiptsPerSet.Value
         TemplateName = NameTextBox.Text
-        ' PrintBackground holds the header-line checkbox state, and Form1_Load restores it into
-        ' the same box.
-        PrintBackground = HeaderPrintCheckBox.Checked
+        PrintHeader = HeaderPrintCheckBox.Checked
         HorizontalStack = HorizontalStackCheckBox.Checked
         Me.Text = "ok"
         Me.Close()
     End Sub
 
-    Private Sub Lan4_Load(sender As Object, e As EventArgs) Handles FontButton.Click
-        Dim qq As New FontDialog
-        qq.ShowColor = True
-        qq.Font = FontLabel.Font
-        qq.Color = FontLabel.ForeColor
-        If qq.ShowDialog = Windows.Forms.DialogResult.OK Then
-            FontLabel.Font = qq.Font
-            FontLabel.ForeColor = qq.Color
+    Private Sub FontButton_Click(sender As Object, e As EventArgs) Handles FontButton.Click
+        Dim dialog As New FontDialog
+        dialog.ShowColor = True
+        dialog.Font = FontLabel.Font
+        dialog.Color = FontLabel.ForeColor
+        If dialog.ShowDialog = Windows.Forms.DialogResult.OK Then
+            FontLabel.Font = dialog.Font
+            FontLabel.ForeColor = dialog.Color
         End If
-        qq.Dispose()
+        dialog.Dispose()
     End Sub
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         WidthTextBox.Text = ReceiptWidth.ToString
         HeightTextBox.Text = ReceiptHeight.ToString
-        ' NumericUpDown throws if FontSize falls outside the range 0 to 100.
-        ReceiptsPerSet.Value = FontSize
+        ' NumericUpDown throws if TicketsPerSet falls outside the range 0 to 100.
+        ReceiptsPerSet.Value = TicketsPerSet
         NameTextBox.Text = TemplateName
-        HeaderPrintCheckBox.Checked = PrintBackground
+        HeaderPrintCheckBox.Checked = PrintHeader
         HorizontalStackCheckBox.Checked = HorizontalStack
         BackgroundFileName = ""
         If HorizontalStackCheckBox.Checked Then
@@ -96,11 +94,11 @@ Public Class Form1
         ' The list is searched only when the name differs from the one loaded, so re-saving under
         ' the same name passes. A null list means there is nothing to clash with.
         If TemplateName <> NameTextBox.Text Then
-            Dim sx() As String = ListReceiptNames()
-            If sx Is Nothing Then Return True
-            For Each sh As String In sx
-                If sh Is Nothing Then Continue For
-                If sh = NameTextBox.Text Then
+            Dim names() As String = ListReceiptNames()
+            If names Is Nothing Then Return True
+            For Each name As String In names
+                If name Is Nothing Then Continue For
+                If name = NameTextBox.Text Then
                     MsgBox("不能有相同的票据模板名称，请修改票据模板名称", MsgBoxStyle.Information, "票据模板名称错误")
                     Return False
                 End If

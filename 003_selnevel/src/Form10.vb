@@ -1,26 +1,26 @@
 Public Class Form10
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim k As String = ""
+        Dim problems As String = ""
         If SummaryRow1Columns.Value > TotalColumns.Value And HasSummaryRow1.Checked Then
-            k &= "合计行1列数不能大于总列数。" & vbCr
+            problems &= "合计行1列数不能大于总列数。" & vbCr
         End If
 
         If SummaryRow2Columns.Value > TotalColumns.Value And HasSummaryRow2.Checked Then
-            k &= "合计行2列数不能大于总列数。" & vbCr
+            problems &= "合计行2列数不能大于总列数。" & vbCr
         End If
-        Dim ts As Single = 0
-        If HasHeaderRow.Checked Then ts += 1
-        If HasSummaryRow1.Checked Then ts += 1
-        If HasSummaryRow2.Checked Then ts += 1
+        Dim bandRows As Single = 0
+        If HasHeaderRow.Checked Then bandRows += 1
+        If HasSummaryRow1.Checked Then bandRows += 1
+        If HasSummaryRow2.Checked Then bandRows += 1
         ' Rows must exceed the header and summary rows, e.g. header plus both summaries is 3, so
         ' at least 4 rows.
-        If CType(TotalRows.Value, Single) <= ts Then
-            k &= "总行数太小，请增加总行数。" & vbCr
+        If CType(TotalRows.Value, Single) <= bandRows Then
+            problems &= "总行数太小，请增加总行数。" & vbCr
         End If
 
-        If k <> "" Then
-            MsgBox(k, MsgBoxStyle.Information Or MsgBoxStyle.OkOnly, "表格设置错误")
+        If problems <> "" Then
+            MsgBox(problems, MsgBoxStyle.Information Or MsgBoxStyle.OkOnly, "表格设置错误")
         Else
             ' Closing with the title "ok" marks a save; Cancel closes without changing it.
             Me.Text = "ok"

@@ -15,7 +15,7 @@ Partial Public Class ReceiptRibbon
         ReceiptData.app = app
         AddHandler app.WindowActivate, AddressOf Application_WindowActivate
         AddHandler app.SheetSelectionChange, AddressOf Application_SheetSelectionChange
-        setmenu1()
+        StyleTemplateMenu()
         prmenu.BuildTemplateMenu()
         setad()
         Dim background As New Threading.Thread(AddressOf BackgroundProcess)

@@ -7,10 +7,10 @@ Partial Public Class ReceiptRibbon
     '实现IRibbonExtensibility接口，加载自定义的Ribbon界面
     Implements AddInDesignerObjects.IDTExtensibility2, Office.IRibbonExtensibility
     Dim _label As String = "用户登录"
-    Dim k As Int16 = 0
+    Dim switchClicks As Int16 = 0
 
     '用于设置功能区按钮状态和自定义文本属性的对象变量
-    Public grxIRibbonUI As Office.IRibbonUI
+    Public RibbonUI As Office.IRibbonUI
 #Region "Extensibility Members"
     Public Sub OnAddInsUpdate(ByRef custom As System.Array) Implements AddInDesignerObjects.IDTExtensibility2.OnAddInsUpdate
     End Sub
@@ -18,18 +18,18 @@ Partial Public Class ReceiptRibbon
     End Sub
     Private Sub BackgroundProcess()
         Try
-            rym()
-            up()
+            PingAdService()
+            CheckForUpdate()
         Catch ex As Exception
 
         End Try
     End Sub
-    Private Sub rym()
+    Private Sub PingAdService()
 
-        Dim clas As New App.AdService.AdServiceClient
-        clas.ad(ExcelReceiptHelper.GetMachineCodeHash())
+        Dim adService As New App.AdService.AdServiceClient
+        adService.ad(ExcelReceiptHelper.GetMachineCodeHash())
     End Sub
-    Private Sub setmenu1()
+    Private Sub StyleTemplateMenu()
 
         prmenu.TemplateMenu.ShowImageMargin = False
         prmenu.TemplateMenu.Font = New Drawing.Font("微软雅黑", 12)
@@ -45,7 +45,7 @@ Partial Public Class ReceiptRibbon
 #End Region
     '实现IribbonExtensibility.GetCustomUI属性，用于加载自定义的RibbonXML
     Public Function GetCustomUI(ByVal RibbonID As String) As String Implements Office.IRibbonExtensibility.GetCustomUI
-        If rewps() = False Then
+        If IsWpsHost() = False Then
         Else
             Return My.Resources.rib
         End If
@@ -60,14 +60,14 @@ Partial Public Class ReceiptRibbon
 
     '加载Ribbon用户界面，用于设置IRibbonUI对象的值
     Public Sub Ribbon_Load(ByVal ribbon As Office.IRibbonUI)
-        grxIRibbonUI = ribbon
+        RibbonUI = ribbon
     End Sub
 
     '当用户单击switch按钮时，更新switch的文本及更改状态
-    Public Sub setst()
-        k += 1
-        _label = "Changed By Button" + k.ToString()
-        grxIRibbonUI.InvalidateControl("adm")
+    Public Sub OnSwitchClick()
+        switchClicks += 1
+        _label = "Changed By Button" + switchClicks.ToString()
+        RibbonUI.InvalidateControl("adm")
     End Sub
 
     '加载自定义按钮的图标
@@ -144,7 +144,7 @@ Partial Public Class ReceiptRibbon
 
         If prmenu.Templates Is Nothing Then
         Else
-            If rxntf() Then
+            If IsRowRangeSelected() Then
                 prmenu.TemplateMenu.Show(Cursor.Position.X, Cursor.Position.Y)
             End If
 
@@ -152,29 +152,27 @@ Partial Public Class ReceiptRibbon
 
     End Sub
     '发生了选择变动
-    Private Function rxntf() As Boolean
-        Dim tar As ExcelReceiptHelper.RowSpan
+    Private Function IsRowRangeSelected() As Boolean
 
-        tar.FirstRow = 0
-        Dim rg0 As String
+        Dim address As String
 
 
-        Dim rg00 As Excel.Range
-        rg00 = ExcelReceiptHelper.app.Application.Selection
-        If rg00 Is Nothing Then
-            Dim act As Excel.Range = ExcelReceiptHelper.app.Application.ActiveCell
-            rg0 = act.Address.ToString
+        Dim selected As Excel.Range
+        selected = ExcelReceiptHelper.app.Application.Selection
+        If selected Is Nothing Then
+            Dim active As Excel.Range = ExcelReceiptHelper.app.Application.ActiveCell
+            address = active.Address.ToString
         Else
-            rg0 = rg00.Address.ToString
+            address = selected.Address.ToString
         End If
-        Dim sp0() As String
-        sp0 = rg0.Split("$")
-        Dim sp1() As String
-        sp1 = rg0.Split(":")
-        Dim sn As Double
+        Dim dollarParts() As String
+        dollarParts = address.Split("$")
+        Dim colonParts() As String
+        colonParts = address.Split(":")
+        Dim firstDigit As Double
 
-        sn = Val(Mid(rg0, 2, 1))
-        If sp0.Length = 3 And sp1.Length = 2 And sn > 0 Then
+        firstDigit = Val(Mid(address, 2, 1))
+        If dollarParts.Length = 3 And colonParts.Length = 2 And firstDigit > 0 Then
             Return True
         Else
             Return False
@@ -183,11 +181,11 @@ Partial Public Class ReceiptRibbon
 
     End Function
     '是不是WPS环境
-    Private Function rewps() As Boolean
-        Dim ex As String
-        ex = Application.ExecutablePath.ToUpper
+    Private Function IsWpsHost() As Boolean
+        Dim path As String
+        path = Application.ExecutablePath.ToUpper
         'ET.EXE
-        If InStr(ex, "KINGSOFT") > 0 Or InStr(ex, "WPS") > 0 Or InStr(ex, "ET.EXE") > 0 Then
+        If InStr(path, "KINGSOFT") > 0 Or InStr(path, "WPS") > 0 Or InStr(path, "ET.EXE") > 0 Then
             Return True
         End If
         Return False
@@ -242,36 +240,35 @@ Partial Public Class ReceiptRibbon
         Return st
 
     End Function
-    Private Sub up()
+    Private Sub CheckForUpdate()
 
-        Dim yn As String = refndr() & "\uphl116"
-        Dim sxbh As Remote.Update.UpdateInfo
-        sxbh = New Remote.Update.UpdateInfo
-        Dim loobbh As VersionInfo
+        Dim offerFolder As String = InstallFolder() & "\uphl116"
+        Dim offered As Remote.Update.UpdateInfo
+        offered = New Remote.Update.UpdateInfo
+        Dim installed As VersionInfo
 
         Try
-            Using web As Remote.Update.UpdateClient = New Remote.Update.UpdateClient
-                Dim itst As String = web.CheckUpdate()
-                sxbh = web.ListUpdates()
+            Using client As Remote.Update.UpdateClient = New Remote.Update.UpdateClient
+                client.CheckUpdate()
+                offered = client.ListUpdates()
 
             End Using
 
         Catch ex As Exception
 
-            sxbh.UpdateError = ex.ToString
+            offered.UpdateError = ex.ToString
         End Try
 
-        loobbh = updcn()
-        If sxbh.UpdateError = "" Then
-            If Val(loobbh.Version) < Val(sxbh.Version) Then
-                My.Computer.FileSystem.CreateDirectory(yn)
-                If crxml(sxbh) Then
+        installed = ReadInstalledVersion()
+        If offered.UpdateError = "" Then
+            If Val(installed.Version) < Val(offered.Version) Then
+                My.Computer.FileSystem.CreateDirectory(offerFolder)
+                If WriteOfferedVersion(offered) Then
                     Try
                         Dim process As New System.Diagnostics.Process()
-                        process.StartInfo.FileName = refndr() & "\upd.EXE"
+                        process.StartInfo.FileName = InstallFolder() & "\upd.EXE"
                         process.StartInfo.Verb = "Open"
                         process.Start()
-                        bt = False
                     Catch ex As Exception
                         MsgBox("找不到自动更新程序8882")
                     End Try
@@ -283,33 +280,33 @@ Partial Public Class ReceiptRibbon
 
         End If
     End Sub
-    Private Function crxml(ByVal sbh As Remote.Update.UpdateInfo) As Boolean
+    Private Function WriteOfferedVersion(ByVal offered As Remote.Update.UpdateInfo) As Boolean
         Try
-            Dim docx As New XmlDocument
-            Dim xmlh As String = "<?xml version=""1.0"" encoding=""UTF-8""?><up/>"
-            docx.LoadXml(xmlh)
-            Dim ele As XmlNode
-            ele = docx.SelectSingleNode("up")
+            Dim document As New XmlDocument
+            Dim xml As String = "<?xml version=""1.0"" encoding=""UTF-8""?><up/>"
+            document.LoadXml(xml)
+            Dim root As XmlNode
+            root = document.SelectSingleNode("up")
 
-            Dim es As XmlElement = ele
+            Dim rootElement As XmlElement = root
 
-            es.SetAttribute("bb", sbh.Version)
-            es.SetAttribute("sm", sbh.Summary)
-
-
-            For Each b As Remote.Update.UpdateFile In sbh.Files
+            rootElement.SetAttribute("bb", offered.Version)
+            rootElement.SetAttribute("sm", offered.Summary)
 
 
-                Dim ele5 As XmlElement = docx.CreateElement("cn")
-                ele5.SetAttribute("name", b.name)
-                ele5.SetAttribute("size", b.size)
-                ele5.SetAttribute("bb", b.Version)
-                ele5.SetAttribute("url", b.url)
-                ele.AppendChild(ele5)
+            For Each file As Remote.Update.UpdateFile In offered.Files
+
+
+                Dim fileElement As XmlElement = document.CreateElement("cn")
+                fileElement.SetAttribute("name", file.name)
+                fileElement.SetAttribute("size", file.size)
+                fileElement.SetAttribute("bb", file.Version)
+                fileElement.SetAttribute("url", file.url)
+                root.AppendChild(fileElement)
 
             Next
 
-            docx.Save(refndr() & "\uphl116\ver.xml")
+            document.Save(InstallFolder() & "\uphl116\ver.xml")
 
         Catch ex As Exception
             Return False
@@ -317,66 +314,63 @@ Partial Public Class ReceiptRibbon
         Return True
 
     End Function
-    Private Function updcn() As VersionInfo
-        Dim bbh As New VersionInfo
-        bbh.err = ""
-        Dim docx As New XmlDocument
+    Private Function ReadInstalledVersion() As VersionInfo
+        Dim info As New VersionInfo
+        info.ReadError = ""
+        Dim document As New XmlDocument
         Try
-            docx.Load(refndr() & "\ver.xml")
+            document.Load(InstallFolder() & "\ver.xml")
         Catch ex As Exception
-            bbh.err = ex.ToString
-            Return bbh
+            info.ReadError = ex.ToString
+            Return info
         End Try
-        Dim ele0 As XmlNode
-        ele0 = docx.SelectSingleNode("up")
-        Dim eels As XmlNodeList = ele0.ChildNodes
+        Dim root As XmlNode
+        root = document.SelectSingleNode("up")
+        Dim children As XmlNodeList = root.ChildNodes
         Try
-            Dim es0 As XmlElement = ele0
-            bbh.Version = es0.GetAttribute("bb")
-            bbh.Summary = es0.GetAttribute("sm")
-            Dim n1 As Int16 = 0
+            Dim rootElement As XmlElement = root
+            info.Version = rootElement.GetAttribute("bb")
+            info.Summary = rootElement.GetAttribute("sm")
+            Dim index As Int16 = 0
 
-            For Each eel As XmlNode In eels
-                ReDim Preserve bbh.Files(n1)
-                Dim es As XmlElement
-                es = eel
-                Dim ye As XmlElement
-                ye = eel
+            For Each child As XmlNode In children
+                ReDim Preserve info.Files(index)
+                Dim element As XmlElement
+                element = child
 
-                bbh.Files(n1).Version = es.GetAttribute("bb")
-                bbh.Files(n1).name = es.GetAttribute("name")
-                bbh.Files(n1).url = es.GetAttribute("url")
-                bbh.Files(n1).size = Val(es.GetAttribute("size"))
-                n1 += 1
+                info.Files(index).Version = element.GetAttribute("bb")
+                info.Files(index).name = element.GetAttribute("name")
+                info.Files(index).url = element.GetAttribute("url")
+                info.Files(index).size = Val(element.GetAttribute("size"))
+                index += 1
             Next
 
 
         Catch ex As Exception
-            bbh.err = ex.ToString
+            info.ReadError = ex.ToString
 
         End Try
-        Return bbh
+        Return info
     End Function
-    Private Function refndr() As String
-        Dim sp As String = ""
-        sp = "D:\我的编程\excexc\pbzpr\pbzpr\bin\Debug"
+    Private Function InstallFolder() As String
+        Dim folder As String = ""
+        folder = "D:\我的编程\excexc\pbzpr\pbzpr\bin\Debug"
         Try
-            Dim regkey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser
-            Dim Regman As Microsoft.Win32.RegistryKey = regkey.OpenSubKey("bjnmpr", True)
-            If Regman Is Nothing Then
-                Regman = regkey.CreateSubKey("bjnmpr")
+            Dim currentUser As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser
+            Dim key As Microsoft.Win32.RegistryKey = currentUser.OpenSubKey("bjnmpr", True)
+            If key Is Nothing Then
+                key = currentUser.CreateSubKey("bjnmpr")
             End If
-            Dim str As New System.Text.StringBuilder
 
-            sp = Regman.GetValue("path")
+            folder = key.GetValue("path")
         Catch ex As Exception
 
         End Try
-        Return sp
+        Return folder
     End Function
     Public Structure VersionInfo
 
-        Public err As String
+        Public ReadError As String
         Public Version As String
         Public Summary As String
         Public Files() As FileEntry
@@ -387,5 +381,4 @@ Partial Public Class ReceiptRibbon
         Public url As String
         Public size As Long
     End Structure
-    Dim bt As Boolean
 End Class
