@@ -13,7 +13,7 @@ Public Class PrintForm
         Dim OffsetY As Single
     End Structure
     Dim offset As PageOffset
-    Dim template As prmenu.BillTemplate
+    Dim template As PrintMenu.BillTemplate
 
     Dim previewing As Boolean
     Dim copies As Short
@@ -40,7 +40,7 @@ Public Class PrintForm
 
         ' If no template matches BillName, template stays Nothing. BillName has to be set before the
         ' form loads.
-        For Each pr As prmenu.BillTemplate In prmenu.Templates
+        For Each pr As PrintMenu.BillTemplate In PrintMenu.Templates
             If pr.TemplateName = BillName Then
                 template = pr
                 Exit For
@@ -189,7 +189,7 @@ Public Class PrintForm
         sf1.LineAlignment = StringAlignment.Center
 
         DrawCells(g)
-        Dim field As prmenu.FieldDefinition
+        Dim field As PrintMenu.FieldDefinition
         If template.Fields IsNot Nothing Then
         For Each field In template.Fields
             ' page * DataRowCount is the last row index of the current page. On page 2 with 5 rows per page

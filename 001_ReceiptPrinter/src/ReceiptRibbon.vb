@@ -33,12 +33,12 @@ Public Class ReceiptRibbon
     End Sub
 
     Private Sub PrintButton_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles PrintButton.Click
-        If prmenu.Templates Is Nothing Then
+        If PrintMenu.Templates Is Nothing Then
             MsgBox("提示：您没有票据模板。", 64, "小菜鸟票据软件")
             Exit Sub
         End If
         ' The menu opens at the mouse's screen position at the time of the click.
-        prmenu.TemplateMenu.Show(System.Windows.Forms.Cursor.Position.X, System.Windows.Forms.Cursor.Position.Y)
+        PrintMenu.TemplateMenu.Show(System.Windows.Forms.Cursor.Position.X, System.Windows.Forms.Cursor.Position.Y)
 
 
     End Sub

@@ -702,7 +702,7 @@ Public Class TemplateDesignerForm
             Exit Sub
         End Try
 
-        prmenu.BuildTemplateMenu()
+        PrintMenu.BuildTemplateMenu()
     End Sub
     Private Sub SaveBackgroundPicture()
         Try

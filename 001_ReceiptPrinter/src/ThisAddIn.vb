@@ -15,7 +15,7 @@ Public Class ThisAddIn
 
     Public Function Startup() As RibbonBase
         Globals.Factory = New Microsoft.Office.Tools.Excel.ApplicationFactory
-        prmenu.BuildTemplateMenu()
+        PrintMenu.BuildTemplateMenu()
         Return New ThisRibbonCollection(Globals.Factory.GetRibbonFactory()).ReceiptRibbon
     End Function
 End Class

@@ -16,7 +16,7 @@ Partial Public Class ReceiptRibbon
         AddHandler app.WindowActivate, AddressOf Application_WindowActivate
         AddHandler app.SheetSelectionChange, AddressOf Application_SheetSelectionChange
         StyleTemplateMenu()
-        prmenu.BuildTemplateMenu()
+        PrintMenu.BuildTemplateMenu()
         setad()
         Dim background As New Threading.Thread(AddressOf BackgroundProcess)
         background.IsBackground = True

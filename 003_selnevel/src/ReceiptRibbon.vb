@@ -31,10 +31,10 @@ Partial Public Class ReceiptRibbon
     End Sub
     Private Sub StyleTemplateMenu()
 
-        prmenu.TemplateMenu.ShowImageMargin = False
-        prmenu.TemplateMenu.Font = New Drawing.Font("微软雅黑", 12)
-        prmenu.TemplateMenu.BackColor = Color.SteelBlue
-        prmenu.TemplateMenu.ForeColor = Color.White
+        PrintMenu.TemplateMenu.ShowImageMargin = False
+        PrintMenu.TemplateMenu.Font = New Drawing.Font("微软雅黑", 12)
+        PrintMenu.TemplateMenu.BackColor = Color.SteelBlue
+        PrintMenu.TemplateMenu.ForeColor = Color.White
 
     End Sub
     Public Sub OnDisconnection(ByVal RemoveMode As AddInDesignerObjects.ext_DisconnectMode, ByRef custom As System.Array) Implements AddInDesignerObjects.IDTExtensibility2.OnDisconnection
@@ -98,7 +98,7 @@ Partial Public Class ReceiptRibbon
     Public Sub GetRibbonOnAction(ByVal ctrl As Office.IRibbonControl)
         Select Case ctrl.Id
             Case "bn1"
-                prmenu.TemplateMenu.Show(Cursor.Position.X, Cursor.Position.Y)
+                PrintMenu.TemplateMenu.Show(Cursor.Position.X, Cursor.Position.Y)
             Case "adbj"
                 Dim frm As New TemplateDesignerForm
 
@@ -137,15 +137,15 @@ Partial Public Class ReceiptRibbon
     End Sub
 
     Private Sub Application_WindowActivate(ByVal Wb As Excel.Workbook, ByVal Wn As Excel.Window)
-        prmenu.BuildTemplateMenu()
+        PrintMenu.BuildTemplateMenu()
     End Sub
 
     Private Sub Application_SheetSelectionChange(ByVal Sh As Object, ByVal Target As Excel.Range)
 
-        If prmenu.Templates Is Nothing Then
+        If PrintMenu.Templates Is Nothing Then
         Else
             If IsRowRangeSelected() Then
-                prmenu.TemplateMenu.Show(Cursor.Position.X, Cursor.Position.Y)
+                PrintMenu.TemplateMenu.Show(Cursor.Position.X, Cursor.Position.Y)
             End If
 
         End If

@@ -32,7 +32,7 @@ Module Book
         Next
         Dim addIn As New ThisAddIn(app)
         ReceiptData.app = app
-        prmenu.BuildTemplateMenu()
+        PrintMenu.BuildTemplateMenu()
         Return app
     End Function
 

@@ -94,7 +94,7 @@ Public Class DialogTests
         Dim buttons = ribbon.Tabs(0).Groups.SelectMany(Function(g) g.Items).OfType(Of RibbonButton).ToDictionary(Function(b) b.Label)
         Answering(AddressOf buttons("新增模板").PerformClick)
         Answering(AddressOf buttons("新增模板").PerformClick)
-        Assert.Equal({"票据1", "票据2"}, prmenu.TemplateMenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
+        Assert.Equal({"票据1", "票据2"}, PrintMenu.TemplateMenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
 
         Dim opened As String = Nothing
         Dim said = Answering(AddressOf buttons("修改模板").PerformClick,
@@ -115,7 +115,7 @@ Public Class DialogTests
         Assert.Equal({"请选择要修改的票据", "请选择要删除的票据"}, said)
         Assert.Equal("修改票据模板—票据1", opened)
         Assert.Equal({"票据1"}, ReceiptData.ListReceiptNames())
-        Assert.Equal({"票据1"}, prmenu.TemplateMenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
+        Assert.Equal({"票据1"}, PrintMenu.TemplateMenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
     End Sub
 End Class
 

@@ -46,7 +46,7 @@ Public Class PrintTests
     Sub EachPageShowsItsOwnRowsAndPageNumber()
         SelectRows()
         SaveTemplate()
-        Dim t = prmenu.Templates(0)
+        Dim t = PrintMenu.Templates(0)
         Dim pageField = t.Fields(0)
         Dim pages As New PreviewPrintController
         Dim p As New PrintForm With {.BillName = "票据1"}
@@ -107,7 +107,7 @@ Public Class PrintTests
         Answering(AddressOf d.Close)
         Dim pages = Print("票据2", 2, asked)
         Assert.Equal({7, 2}, {pages.Length, asked})
-        Dim printed = prmenu.Templates.Single(Function(t) t.TemplateName = "票据2").Fields.Single(Function(x) x.KeyName = "2024-01-05")
+        Dim printed = PrintMenu.Templates.Single(Function(t) t.TemplateName = "票据2").Fields.Single(Function(x) x.KeyName = "2024-01-05")
         Assert.Contains("#", Band(pages(0).Image, printed.top + 1, printed.top + printed.height - 1))
     End Sub
 
@@ -127,7 +127,7 @@ Public Class PrintTests
                       Click(p.PrintButton)
                   End Sub)
         Assert.Equal({2.0!, 1.5!}, {d.Canvas.LeftMargin, d.Canvas.TopMargin})
-        Assert.Equal({"票据1"}, prmenu.TemplateMenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
+        Assert.Equal({"票据1"}, PrintMenu.TemplateMenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
         d.Dispose()
     End Sub
 

@@ -59,13 +59,13 @@ Public Class SelnevelTests
         Assert.Same(app, selnevel.ExcelReceiptHelper.app)
         Assert.Same(app, ReceiptData.app)
         Assert.False(selnevel.LoginState.adtf)
-        Assert.Equal(Color.SteelBlue, prmenu.TemplateMenu.BackColor)
+        Assert.Equal(Color.SteelBlue, PrintMenu.TemplateMenu.BackColor)
         Assert.EndsWith("cpu=" & selnevel.ExcelReceiptHelper.GetMachineCodeHash(), File.ReadAllLines(stand.Log).Last())
         Assert.Equal(selnevel.ExcelReceiptHelper.GetMachineCodeHash(), selnevel.ExcelReceiptHelper.GetMachineCodeHash())
 
         ReceiptData.SaveNewReceiptData("票据1", "<a/>")
         app.OnWindowActivate()
-        Assert.Equal({"票据1"}, prmenu.TemplateMenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
+        Assert.Equal({"票据1"}, PrintMenu.TemplateMenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
         Assert.False(Directory.Exists(Path.Combine(install, "uphl116")))
     End Sub
 
@@ -75,8 +75,8 @@ Public Class SelnevelTests
         Dim shown As New List(Of Boolean)
         Dim pick = Sub(r As Excel.Range)
                        r.Select()
-                       shown.Add(prmenu.TemplateMenu.Visible)
-                       prmenu.TemplateMenu.Hide()
+                       shown.Add(PrintMenu.TemplateMenu.Visible)
+                       PrintMenu.TemplateMenu.Hide()
                    End Sub
         pick(Excel.Range.Of(app.ActiveSheet, 2, 1, 5, 1).EntireRow)
         ReceiptData.SaveNewReceiptData("票据1", "<a/>")

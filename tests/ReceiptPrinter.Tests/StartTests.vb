@@ -12,7 +12,7 @@ Public Class StartTests
         Assert.Equal("小菜鸟票据", ribbon.Tabs(0).Label)
         Dim labels = ribbon.Tabs(0).Groups.SelectMany(Function(g) g.Items).Select(Function(b) b.Label)
         Assert.Equal({"打印票据", "新增模板", "修改模板", "下载模板", "模板订制", "关于小菜鸟", "软件帮助"}, labels)
-        Assert.Equal({"票据1"}, prmenu.TemplateMenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
+        Assert.Equal({"票据1"}, PrintMenu.TemplateMenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
     End Sub
 
     <Fact>

@@ -41,7 +41,7 @@ Public Class TemplateTests
         Assert.Equal("31", StringFormatToCode(b(0).TextFormat))
         g.Close()
 
-        Dim t = prmenu.Templates(0)
+        Dim t = PrintMenu.Templates(0)
         Assert.Equal("票据1", t.TemplateName)
         Assert.Equal(18.0!, t.PageWidth)
         Dim sum = t.Fields.Single(Function(x) x.name = "打印1")
@@ -132,7 +132,7 @@ Public Class TemplateSettingsTests
                       l.Button3.PerformClick()
                   End Sub)
         Assert.Empty(Answering(AddressOf f.Close))
-        Assert.Equal({"收据"}, prmenu.TemplateMenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
+        Assert.Equal({"收据"}, PrintMenu.TemplateMenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
 
         Dim g As New TemplateDesignerForm With {.TemplateName = "收据"}
         g.Show()
@@ -155,7 +155,7 @@ Public Class TemplateSettingsTests
         Assert.Equal("收据 20x10", shown)
         Assert.Empty(Answering(AddressOf g.Close))
 
-        Dim t = prmenu.Templates(0)
+        Dim t = PrintMenu.Templates(0)
         Assert.True(t.HasBackground)
         Assert.True(t.ShowLogo)
         Assert.NotNull(t.LogoImage)

@@ -1,6 +1,6 @@
 Imports System.Xml
 
-Module prmenu
+Module PrintMenu
     Public Templates() As BillTemplate
     Public Structure BillTemplate
         Public Fields() As FieldDefinition
