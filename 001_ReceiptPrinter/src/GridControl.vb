@@ -1705,8 +1705,8 @@ Public Class GridControl
                     Case 3
                         g.DrawString(ToChineseDate(cell.txt), cell.font, New SolidBrush(cell.forecolor), rf, cell.TextFormat)
                     Case 4 '显示成拆分的16年 4月12日
-                        Dim chineseDate As ChineseDate
-                        chineseDate = SplitChineseDate(cell.txt)
+                        Dim dateParts As ChineseDate
+                        dateParts = SplitChineseDate(cell.txt)
                         Dim x, w As Single
                         Dim ts As RectangleF
                         x = rf.Left
@@ -1714,13 +1714,13 @@ Public Class GridControl
                         w = rf.Width / 12
                         '------------------------
                         ts = New RectangleF(x, rf.Top, w * 4, rf.Height)
-                        g.DrawString(chineseDate.Year, cell.font, New SolidBrush(cell.forecolor), ts, centered)
+                        g.DrawString(dateParts.Year, cell.font, New SolidBrush(cell.forecolor), ts, centered)
                         x += w * 5
                         ts = New RectangleF(x, rf.Top, w * 3, rf.Height)
-                        g.DrawString(chineseDate.Month, cell.font, New SolidBrush(cell.forecolor), ts, centered)
+                        g.DrawString(dateParts.Month, cell.font, New SolidBrush(cell.forecolor), ts, centered)
                         x += w * 4
                         ts = New RectangleF(x, rf.Top, w * 3, rf.Height)
-                        g.DrawString(chineseDate.Day, cell.font, New SolidBrush(cell.forecolor), ts, centered)
+                        g.DrawString(dateParts.Day, cell.font, New SolidBrush(cell.forecolor), ts, centered)
                     Case 5 '显2012年3月
                         Dim dateValue As Date
                         Try

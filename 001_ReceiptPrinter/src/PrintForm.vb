@@ -289,7 +289,7 @@ Public Class PrintForm
                             Case 3
                                 g.DrawString(ToChineseDate(field.txt), field.font, New SolidBrush(Me.ForeColor), rf, field.TextFormat)
                             Case 4
-                                Dim chineseDate As ChineseDate = SplitChineseDate(field.txt)
+                                Dim dateParts As ChineseDate = SplitChineseDate(field.txt)
                                 Dim rf1 As RectangleF
                                 Dim x1, x2 As Single
 
@@ -298,13 +298,13 @@ Public Class PrintForm
                                 ' day 3.
                                 x2 = rf.Width / 12
                                 rf1 = New RectangleF(x1, rf.Top, x2 * 4, rf.Height)
-                                g.DrawString(chineseDate.Year, Me.Font, New SolidBrush(Me.ForeColor), rf1, sf1)
+                                g.DrawString(dateParts.Year, Me.Font, New SolidBrush(Me.ForeColor), rf1, sf1)
                                 x1 = x1 + x2 * 5
                                 rf1 = New RectangleF(x1, rf.Top, x2 * 3, rf.Height)
-                                g.DrawString(chineseDate.Month, Me.Font, New SolidBrush(Me.ForeColor), rf1, sf1)
+                                g.DrawString(dateParts.Month, Me.Font, New SolidBrush(Me.ForeColor), rf1, sf1)
                                 x1 = x1 + x2 * 4
                                 rf1 = New RectangleF(x1, rf.Top, x2 * 3, rf.Height)
-                                g.DrawString(chineseDate.Day, Me.Font, New SolidBrush(Me.ForeColor), rf1, sf1)
+                                g.DrawString(dateParts.Day, Me.Font, New SolidBrush(Me.ForeColor), rf1, sf1)
                             Case 5
                                 Dim dateValue As Date
                                 Dim rf1 As RectangleF
@@ -723,7 +723,7 @@ Public Class PrintForm
 
                         g.DrawString(ToChineseDate(cell.txt), cell.font, New SolidBrush(cell.forecolor), rf, cell.TextFormat)
                     Case 4
-                        Dim chineseDate As ChineseDate = SplitChineseDate(cell.txt)
+                        Dim dateParts As ChineseDate = SplitChineseDate(cell.txt)
 
 
                         Dim rf1 As RectangleF
@@ -732,13 +732,13 @@ Public Class PrintForm
                         x1 = rf.Left
                         x2 = rf.Width / 12
                         rf1 = New RectangleF(x1, rf.Top, x2 * 4, rf.Height)
-                        g.DrawString(chineseDate.Year, cell.font, New SolidBrush(cell.forecolor), rf1, sf)
+                        g.DrawString(dateParts.Year, cell.font, New SolidBrush(cell.forecolor), rf1, sf)
                         x1 = x1 + x2 * 5
                         rf1 = New RectangleF(x1, rf.Top, x2 * 3, rf.Height)
-                        g.DrawString(chineseDate.Month, cell.font, New SolidBrush(cell.forecolor), rf1, sf)
+                        g.DrawString(dateParts.Month, cell.font, New SolidBrush(cell.forecolor), rf1, sf)
                         x1 = x1 + x2 * 4
                         rf1 = New RectangleF(x1, rf.Top, x2 * 3, rf.Height)
-                        g.DrawString(chineseDate.Day, cell.font, New SolidBrush(cell.forecolor), rf1, sf)
+                        g.DrawString(dateParts.Day, cell.font, New SolidBrush(cell.forecolor), rf1, sf)
                     Case 5
 
                         Dim dateValue As Date

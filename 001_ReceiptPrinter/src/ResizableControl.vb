@@ -323,20 +323,20 @@ Public Class ResizableControl
                     Case 3
                         g.DrawString(ToChineseDate(DisplayText), Me.Font, New SolidBrush(Me.ForeColor), rf, TextFormat)
                     Case 4
-                        Dim cb As ChineseDate = SplitChineseDate(DisplayText)
+                        Dim dateParts As ChineseDate = SplitChineseDate(DisplayText)
                         Dim rfm As RectangleF
                         Dim left As Single = 0
                         ' Twelve cells: year in 4, a gap, month in 3, a gap, day in 3, filling the
                         ' whole width.
                         Dim wm As Single = rf.Width / 12
                         rfm = New RectangleF(left, rf.Top, wm * 4, rf.Height)
-                        g.DrawString(cb.Year, Me.Font, New SolidBrush(Me.ForeColor), rfm, sf1)
+                        g.DrawString(dateParts.Year, Me.Font, New SolidBrush(Me.ForeColor), rfm, sf1)
                         left += wm * 5
                         rfm = New RectangleF(left, rf.Top, wm * 3, rf.Height)
-                        g.DrawString(cb.Month, Me.Font, New SolidBrush(Me.ForeColor), rfm, sf1)
+                        g.DrawString(dateParts.Month, Me.Font, New SolidBrush(Me.ForeColor), rfm, sf1)
                         left += wm * 4
                         rfm = New RectangleF(left, rf.Top, wm * 3, rf.Height)
-                        g.DrawString(cb.Day, Me.Font, New SolidBrush(Me.ForeColor), rfm, sf1)
+                        g.DrawString(dateParts.Day, Me.Font, New SolidBrush(Me.ForeColor), rfm, sf1)
                     Case 5
                         Dim dv As Date
                         Try

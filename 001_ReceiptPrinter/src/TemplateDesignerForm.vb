@@ -575,20 +575,20 @@ Public Class TemplateDesignerForm
             Case 0
                 Dim dialog As New FontDialog
                 dialog.ShowColor = True
-                Dim bounds As Rectangle = selectedField.Bounds
+                Dim fieldBounds As Rectangle = selectedField.Bounds
 
                 dialog.Font = New Font(selectedField.Font.FontFamily, selectedField.Font.Size / ScaleY, selectedField.Font.Style)
                 dialog.Color = selectedField.ForeColor
-                Dim location As Point = selectedField.Location
-                Dim size As Size = selectedField.Size
+                Dim fieldLocation As Point = selectedField.Location
+                Dim fieldSize As Size = selectedField.Size
                 If dialog.ShowDialog() = DialogResult.OK Then
                     IsModified = True ''设置文档已修改
 
                     selectedField.Font = New Font(dialog.Font.FontFamily, dialog.Font.Size * ScaleY, dialog.Font.Style)
                     selectedField.ForeColor = dialog.Color
-                    selectedField.Location = location
-                    selectedField.Size = size
-                    selectedField.Bounds = bounds
+                    selectedField.Location = fieldLocation
+                    selectedField.Size = fieldSize
+                    selectedField.Bounds = fieldBounds
 
                 End If
             Case 1
@@ -596,8 +596,8 @@ Public Class TemplateDesignerForm
                 dialog.ShowColor = True
                 dialog.Font = New Font(table.SelectedCell.font.FontFamily, table.SelectedCell.font.Size / ScaleY, table.SelectedCell.font.Style)
                 dialog.Color = table.SelectedCell.forecolor
-                Dim location As Point = selectedField.Location
-                Dim size As Size = selectedField.Size
+                Dim fieldLocation As Point = selectedField.Location
+                Dim fieldSize As Size = selectedField.Size
                 If dialog.ShowDialog() = DialogResult.OK Then
                     Dim cell As GridControl.GridCell = table.SelectedCell
                     cell.font = New Font(dialog.Font.FontFamily, dialog.Font.Size * ScaleY, dialog.Font.Style)
@@ -722,9 +722,9 @@ Public Class TemplateDesignerForm
                 Dim fileName As String = NewPictureFileName()
                 Canvas.DataFileName = fileName
                 Canvas.Picture.Save(fileName)
-                Dim width As Single = Canvas.Picture.Width
-                Dim height As Single = Canvas.Picture.Height
-                Dim shape As excel.Shape = sheet.Shapes.AddPicture(fileName, Microsoft.Office.Core.MsoTriState.msoTrue, Microsoft.Office.Core.MsoTriState.msoTrue, 100, 5800, width, height)
+                Dim pictureWidth As Single = Canvas.Picture.Width
+                Dim pictureHeight As Single = Canvas.Picture.Height
+                Dim shape As excel.Shape = sheet.Shapes.AddPicture(fileName, Microsoft.Office.Core.MsoTriState.msoTrue, Microsoft.Office.Core.MsoTriState.msoTrue, 100, 5800, pictureWidth, pictureHeight)
                 shape.Name = fileName
                 sheet.Protect("SHEET_PASSWORD_PLACEHOLDER")
                 IO.File.Delete(fileName)
@@ -750,9 +750,9 @@ Public Class TemplateDesignerForm
                 Dim fileName As String = NewPictureFileName()
                 logo.DataFileName = fileName
                 logo.BackgroundImage.Save(fileName)
-                Dim width As Single = logo.Width
-                Dim height As Single = logo.Height
-                Dim shape As excel.Shape = sheet.Shapes.AddPicture(fileName, Microsoft.Office.Core.MsoTriState.msoTrue, Microsoft.Office.Core.MsoTriState.msoTrue, 100, 6800, width, height)
+                Dim pictureWidth As Single = logo.Width
+                Dim pictureHeight As Single = logo.Height
+                Dim shape As excel.Shape = sheet.Shapes.AddPicture(fileName, Microsoft.Office.Core.MsoTriState.msoTrue, Microsoft.Office.Core.MsoTriState.msoTrue, 100, 6800, pictureWidth, pictureHeight)
                 shape.Name = fileName
                 IO.File.Delete(fileName)
             End If
