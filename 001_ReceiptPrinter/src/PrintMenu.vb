@@ -103,7 +103,7 @@ Module PrintMenu
     Private Function ReadTemplates() As BillTemplate()
         ReDim Templates(0)
         Try
-            Dim sheet As Microsoft.Office.Interop.Excel.Worksheet = app.Worksheets("#$小菜鸟票据打印数据<请不要修改和删除它>#$")
+            Dim sheet As Microsoft.Office.Interop.Excel.Worksheet = app.Worksheets(DataSheetName)
             Dim i As Integer
             Dim lastIndex As Integer = Val(ReadSheetCell(sheet, 2, 2).ToString) - 1
 

@@ -13,7 +13,7 @@ Public Class ReceiptRibbon
     Private Sub EditTemplateButton_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles EditTemplateButton.Click
         ' Nothing means there are no saved templates, so the picker is never shown empty.
         If ReceiptData.ListReceiptNames() Is Nothing Then
-            MsgBox("您还没有票据票据，请点新增票据。", 64, "小菜鸟票据软件")
+            MsgBox("您还没有票据票据，请点新增票据。", MsgBoxStyle.Information, "小菜鸟票据软件")
             Exit Sub
         End If
         Dim picker As New Form3()
@@ -34,7 +34,7 @@ Public Class ReceiptRibbon
 
     Private Sub PrintButton_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles PrintButton.Click
         If PrintMenu.Templates Is Nothing Then
-            MsgBox("提示：您没有票据模板。", 64, "小菜鸟票据软件")
+            MsgBox("提示：您没有票据模板。", MsgBoxStyle.Information, "小菜鸟票据软件")
             Exit Sub
         End If
         ' The menu opens at the mouse's screen position at the time of the click.

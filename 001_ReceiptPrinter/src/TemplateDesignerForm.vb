@@ -390,12 +390,12 @@ Public Class TemplateDesignerForm
 
     Private Sub TemplateDesignerForm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If TypeOf Me.ActiveControl Is TextBoxBase Then Exit Sub ''keys typed in a text box edit its text
-        If e.KeyValue = 46 Then ''delete
+        If e.KeyValue = Keys.Delete Then ''delete
             IsModified = True
             Canvas.ImagePanel.Controls.Remove(Me.selectedField)
             Me.selectedField.Dispose()
         End If
-        If e.KeyValue = 45 Then ''insert
+        If e.KeyValue = Keys.Insert Then ''insert
             CopyField()
         End If
     End Sub
@@ -708,8 +708,8 @@ Public Class TemplateDesignerForm
         Try
             If Canvas.BitmapChanged Then
                 ''保存图片 保存到指定的单元中
-                Dim sheet As excel.Worksheet = ReceiptData.app.Worksheets("#$小菜鸟票据打印数据<请不要修改和删除它>#$")
-                sheet.Unprotect("SHEET_PASSWORD_PLACEHOLDER")
+                Dim sheet As excel.Worksheet = ReceiptData.app.Worksheets(DataSheetName)
+                sheet.Unprotect(SheetPassword)
                 If Canvas.DataFileName <> "" Then ''存在原图片
                     For Each s As excel.Shape In sheet.Shapes
                         If s.Name = Canvas.DataFileName Then
@@ -726,7 +726,7 @@ Public Class TemplateDesignerForm
                 Dim pictureHeight As Single = Canvas.Picture.Height
                 Dim shape As excel.Shape = sheet.Shapes.AddPicture(fileName, Microsoft.Office.Core.MsoTriState.msoTrue, Microsoft.Office.Core.MsoTriState.msoTrue, 100, 5800, pictureWidth, pictureHeight)
                 shape.Name = fileName
-                sheet.Protect("SHEET_PASSWORD_PLACEHOLDER")
+                sheet.Protect(SheetPassword)
                 IO.File.Delete(fileName)
                 Canvas.BitmapChanged = False ''是新图片
             End If
@@ -736,8 +736,8 @@ Public Class TemplateDesignerForm
     End Sub
     Private Sub SaveLogoPicture()
         Try
-            Dim sheet As excel.Worksheet = ReceiptData.app.Worksheets("#$小菜鸟票据打印数据<请不要修改和删除它>#$")
-            sheet.Unprotect("SHEET_PASSWORD_PLACEHOLDER")
+            Dim sheet As excel.Worksheet = ReceiptData.app.Worksheets(DataSheetName)
+            sheet.Unprotect(SheetPassword)
             If logo.DataFileName <> "" Then ''存在原图片
                 For Each s As excel.Shape In sheet.Shapes
                     If s.Name = logo.DataFileName Then
@@ -756,7 +756,7 @@ Public Class TemplateDesignerForm
                 shape.Name = fileName
                 IO.File.Delete(fileName)
             End If
-            sheet.Protect("SHEET_PASSWORD_PLACEHOLDER")
+            sheet.Protect(SheetPassword)
 
         Catch ex As Exception
             MsgBox("错误：保存票据LOGO时出现错误。" + vbCrLf + "详情：" + ex.ToString + vbCrLf + "错误号：0X80003", MsgBoxStyle.Critical, "小菜鸟票据软件")
