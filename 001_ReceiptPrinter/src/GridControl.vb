@@ -528,7 +528,7 @@ Public Class GridControl
     Private Function DataRowHeight() As Single
         '取得每一行宽
         Dim i As Single
-        i = CType(Me.Height, Single) - 1
+        i = Me.Height - 1
         If HasTitleRow = True Then
             i = i - TitleRowHeight '去标题区宽
         End If
@@ -546,8 +546,8 @@ Public Class GridControl
         Dim w, h As Single
         Dim sb As SolidBrush
         Dim rf As RectangleF
-        w = CType(Me.Width - 1, Single)
-        h = CType(Me.Height - 1, Single)
+        w = Me.Width - 1
+        h = Me.Height - 1
         sb = New SolidBrush(Color.Black)
         rf = New RectangleF(0, 0, handleSize, handleSize)
         g.FillRectangle(sb, rf)
@@ -666,8 +666,8 @@ Public Class GridControl
         Dim w, h As Single
         Dim rf As RectangleF
         Dim r As Region
-        w = CType(Me.Width - 1, Single)
-        h = CType(Me.Height - 1, Single)
+        w = Me.Width - 1
+        h = Me.Height - 1
         ' -1 means no handle. The codes are 1 to 8 clockwise from top-left and 0 for the move
         ' grip. Codes 9 and 10 are set elsewhere for column and row splitters.
         activeHandle = -1
@@ -974,17 +974,17 @@ Public Class GridControl
                     If TitleCells(i).Width <= 0 Then TitleCells(i).Width = minimumColumnWidth
                     total += TitleCells(i).Width
                 Next
-                If total < CType(Me.Width - 1, Single) Then
-                    TitleCells(ColumnCount - 1).Width = CType(Me.Width - 1, Single) - total + TitleCells(ColumnCount - 1).Width
+                If total < Me.Width - 1 Then
+                    TitleCells(ColumnCount - 1).Width = Me.Width - 1 - total + TitleCells(ColumnCount - 1).Width
                 End If
-                If total > CType(Me.Width - 1, Single) Then
+                If total > Me.Width - 1 Then
                     ' When too wide, it walks from the last column. Each column that cannot absorb
                     ' the excess is set to minimumColumnWidth, and the first one that can takes the remaining
                     ' space.
                     For i = ColumnCount - 1 To 0 Step -1
                         total -= TitleCells(i).Width
-                        If total + minimumColumnWidth <= CType(Me.Width - 1, Single) Then
-                            TitleCells(i).Width = CType(Me.Width - 1, Single) - total
+                        If total + minimumColumnWidth <= Me.Width - 1 Then
+                            TitleCells(i).Width = Me.Width - 1 - total
                             Exit For
                         End If
                         TitleCells(i).Width = minimumColumnWidth
@@ -997,7 +997,7 @@ Public Class GridControl
         End SyncLock
         ' If the width cannot give every column minimumColumnWidth, the control is widened, for example to 8 × 15
         ' + 1 = 121. That raises Resize, which runs this fitting again at the new width.
-        If CType(Me.Width - 1, Single) < ColumnCount * minimumColumnWidth Then Me.Width = CType((ColumnCount * minimumColumnWidth + 1), Single)
+        If Me.Width - 1 < ColumnCount * minimumColumnWidth Then Me.Width = ColumnCount * minimumColumnWidth + 1
     End Sub
     ''' <summary>
     ''' Sizes SubRow1Cells to SubRow1Columns and fits it to the width in the same way as FitTitleColumns. It
@@ -1013,14 +1013,14 @@ Public Class GridControl
                 If SubRow1Cells(i).Width <= 0 Then SubRow1Cells(i).Width = minimumColumnWidth
                 total += SubRow1Cells(i).Width
             Next
-            If total < CType(Me.Width - 1, Single) Then
-                SubRow1Cells(SubRow1Columns - 1).Width = CType(Me.Width - 1, Single) - total + SubRow1Cells(SubRow1Columns - 1).Width
+            If total < Me.Width - 1 Then
+                SubRow1Cells(SubRow1Columns - 1).Width = Me.Width - 1 - total + SubRow1Cells(SubRow1Columns - 1).Width
             End If
-            If total > CType(Me.Width - 1, Single) Then
+            If total > Me.Width - 1 Then
                 For i = SubRow1Columns - 1 To 0 Step -1
                     total -= SubRow1Cells(i).Width
-                    If total + minimumColumnWidth <= CType(Me.Width - 1, Single) Then
-                        SubRow1Cells(i).Width = CType(Me.Width - 1, Single) - total
+                    If total + minimumColumnWidth <= Me.Width - 1 Then
+                        SubRow1Cells(i).Width = Me.Width - 1 - total
                         Exit For
                     End If
                     SubRow1Cells(i).Width = minimumColumnWidth
@@ -1029,7 +1029,7 @@ Public Class GridControl
             End If
             ' Widening here happens inside SyncLock, and the Resize it raises re-enters FitSubRow1Columns on
             ' the same thread. Monitor locks are re-entrant, so this does not block.
-            If CType(Me.Width - 1, Single) < SubRow1Columns * minimumColumnWidth Then Me.Width = CType((SubRow1Columns * minimumColumnWidth + 1), Single)
+            If Me.Width - 1 < SubRow1Columns * minimumColumnWidth Then Me.Width = SubRow1Columns * minimumColumnWidth + 1
         End SyncLock
     End Sub
     Private Sub FitSubRow2Columns()
@@ -1041,21 +1041,21 @@ Public Class GridControl
                 If SubRow2Cells(i).Width <= 0 Then SubRow2Cells(i).Width = minimumColumnWidth
                 total += SubRow2Cells(i).Width
             Next
-            If total < CType(Me.Width - 1, Single) Then
-                SubRow2Cells(SubRow2Columns - 1).Width = CType(Me.Width - 1, Single) - total + SubRow2Cells(SubRow2Columns - 1).Width
+            If total < Me.Width - 1 Then
+                SubRow2Cells(SubRow2Columns - 1).Width = Me.Width - 1 - total + SubRow2Cells(SubRow2Columns - 1).Width
             End If
-            If total > CType(Me.Width - 1, Single) Then
+            If total > Me.Width - 1 Then
                 For i = SubRow2Columns - 1 To 0 Step -1
                     total -= SubRow2Cells(i).Width
-                    If total + minimumColumnWidth <= CType(Me.Width - 1, Single) Then
-                        SubRow2Cells(i).Width = CType(Me.Width - 1, Single) - total
+                    If total + minimumColumnWidth <= Me.Width - 1 Then
+                        SubRow2Cells(i).Width = Me.Width - 1 - total
                         Exit For
                     End If
                     SubRow2Cells(i).Width = minimumColumnWidth
                     total += minimumColumnWidth
                 Next
             End If
-            If CType(Me.Width - 1, Single) < SubRow2Columns * minimumColumnWidth Then Me.Width = CType((SubRow2Columns * minimumColumnWidth + 1), Single)
+            If Me.Width - 1 < SubRow2Columns * minimumColumnWidth Then Me.Width = SubRow2Columns * minimumColumnWidth + 1
         End SyncLock
     End Sub
     Dim overColumnSplit, draggingColumnSplit As Boolean '鼠标是否在边缘线附近 是否选中了边线
@@ -1549,7 +1549,7 @@ Public Class GridControl
         '----第三步：子标题 
         If HasSubRow1 = True Then
             x = 0
-            y = CType(Me.Height - 1, Single) - SubRow1Height
+            y = Me.Height - 1 - SubRow1Height
             h = SubRow1Height
             If HasSubRow2 Then
                 y -= SubRow2Height
@@ -1569,7 +1569,7 @@ Public Class GridControl
         '----第三步：子标题 
         If HasSubRow2 = True Then
             x = 0
-            y = CType(Me.Height - 1, Single) - SubRow2Height
+            y = Me.Height - 1 - SubRow2Height
             h = SubRow2Height
             For i = 0 To SubRow2Cells.Length - 1 Step 1
                 If SubRow2Cells(i).font Is Nothing Then
@@ -1793,7 +1793,7 @@ Public Class GridControl
         End If
         '---------行内容----------
         bandTop = 0
-        bandBottom = CType(Me.Height - 1, Single)
+        bandBottom = Me.Height - 1
         If HasTitleRow Then bandTop = TitleRowHeight
         If HasSubRow1 Then bandBottom -= SubRow1Height
         If HasSubRow2 Then bandBottom -= SubRow2Height
@@ -1813,8 +1813,8 @@ Public Class GridControl
             Next
         End If
         '----------- 子标题1
-        bandTop = CType(Me.Height - 1, Single)
-        bandBottom = CType(Me.Height - 1, Single)
+        bandTop = Me.Height - 1
+        bandBottom = Me.Height - 1
         If HasSubRow1 Then
             bandTop -= SubRow1Height
             If HasSubRow2 Then
@@ -1838,8 +1838,8 @@ Public Class GridControl
             End If
         End If
         ' 子标题2
-        bandTop = CType(Me.Height - 1, Single)
-        bandBottom = CType(Me.Height - 1, Single)
+        bandTop = Me.Height - 1
+        bandBottom = Me.Height - 1
         If HasSubRow2 Then
             bandTop -= SubRow2Height
             If e.Y > bandTop + 3 And e.Y < bandBottom - 3 Then
@@ -1881,7 +1881,7 @@ Public Class GridControl
                 Next
             Case = 1
                 bandTop = 0
-                bandBottom = CType(Me.Height - 1, Single)
+                bandBottom = Me.Height - 1
                 If HasTitleRow Then bandTop = TitleRowHeight
                 If HasSubRow1 Then bandBottom -= SubRow1Height
                 If HasSubRow2 Then bandBottom -= SubRow2Height
@@ -1892,8 +1892,8 @@ Public Class GridControl
                     cellLeft += TitleCells(i).Width
                 Next
             Case 2 '子标题1
-                bandTop = CType(Me.Height - 1, Single)
-                bandBottom = CType(Me.Height - 1, Single)
+                bandTop = Me.Height - 1
+                bandBottom = Me.Height - 1
                 bandTop -= SubRow1Height
                 If HasSubRow2 Then
                     bandBottom -= SubRow2Height
@@ -1906,8 +1906,8 @@ Public Class GridControl
                     cellLeft += SubRow1Cells(i).Width
                 Next
             Case 3 ' 子标题2
-                bandTop = CType(Me.Height - 1, Single)
-                bandBottom = CType(Me.Height - 1, Single)
+                bandTop = Me.Height - 1
+                bandBottom = Me.Height - 1
                 bandTop -= SubRow2Height
                 For i = 0 To SelectedIndex
                     If i = SelectedIndex Then

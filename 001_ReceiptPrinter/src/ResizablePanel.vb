@@ -104,7 +104,7 @@ Public Class ResizablePanel
             p.DashStyle = Drawing2D.DashStyle.Dot
             g.DrawRectangle(p, rc)
         Else
-            p = New Pen(Color.Black, CType(Me.BorderWidth, Single))
+            p = New Pen(Color.Black, Me.BorderWidth)
             FillBorder(g, rc)
         End If
         p.Dispose()
