@@ -217,12 +217,13 @@ namespace upd {
             try { document.Load(fileName); }
             catch (Exception ex) { this.versionFileFailed = true; info.error = ex.ToString(); return info; }
             XmlNode xmlNode = document.SelectSingleNode("up");
+            XmlNodeList children = xmlNode.ChildNodes;
             try {
                 XmlElement element = (XmlElement)xmlNode;
                 info.version = element.GetAttribute("bb");
                 info.summary = element.GetAttribute("sm");
                 short i = 0;
-                foreach (XmlNode child in xmlNode.ChildNodes) {
+                foreach (XmlNode child in children) {
                     Array.Resize(ref info.files, i + 1);
                     element = (XmlElement)child;
                     info.files[i].version = element.GetAttribute("bb");
